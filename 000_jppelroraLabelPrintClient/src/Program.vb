@@ -1,0 +1,27 @@
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
+
+''' <summary>
+''' 起動処理。第1引数のプログラムIDが示す画面・処理を、残りの引数を渡して開く。
+''' </summary>
+Public Module Program
+
+    ''' <summary>プログラムID → 起動処理（残りの引数を受け取り、終了コードを返す）</summary>
+    Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer))
+
+    <STAThread>
+    Public Function Main(args As String()) As Integer
+        If args.Length = 0 OrElse Not Programs.ContainsKey(args(0)) Then
+            Console.Error.WriteLine("使い方: LabelPrintClient.exe PROGRAM_ID [引数…]")
+            Console.Error.WriteLine("PROGRAM_ID: " & String.Join(", ", Programs.Keys))
+            Return 2
+        End If
+        If Not SystemContext.Initialize() Then
+            Console.Error.WriteLine(SystemContext.ErrorMessage)
+            Return 1
+        End If
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        Return Programs(args(0))(args.Skip(1).ToArray())
+    End Function
+
+End Module
