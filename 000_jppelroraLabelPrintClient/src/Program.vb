@@ -24,4 +24,11 @@ Public Module Program
         Return Programs(args(0))(args.Skip(1).ToArray())
     End Function
 
+    ''' <summary>画面を開き、閉じられるまで待つ。</summary>
+    Private Function ShowForm(form As Form) As Integer
+        If form Is Nothing OrElse form.IsDisposed Then Return 1
+        Application.Run(form)
+        Return 0
+    End Function
+
 End Module

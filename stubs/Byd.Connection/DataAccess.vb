@@ -1,7 +1,7 @@
 ' Stand-in for Byd.Connection.DataAccess (an outside data-access library that can't be had).
-' One shared connection per process over Npgsql to PostgreSQL; the connection string is read from
-' the program's configuration (connectionStrings "LabelPrintClient"), else from the environment
-' variable LABELPRINT_CONNECTION.
+' One shared connection per process over Npgsql to PostgreSQL; the connection string is the
+' environment variable LABELPRINT_CONNECTION when it is set, else the program's configuration
+' (connectionStrings "LabelPrintClient").
 Imports System.Configuration
 Imports Npgsql
 
@@ -29,9 +29,9 @@ Namespace Byd.Connection
 
         Public Shared ReadOnly Property ConnectionString As String
             Get
-                Dim setting = ConfigurationManager.ConnectionStrings("LabelPrintClient")
-                If setting IsNot Nothing Then Return setting.ConnectionString
-                Return Environment.GetEnvironmentVariable("LABELPRINT_CONNECTION")
+                Dim fromEnvironment = Environment.GetEnvironmentVariable("LABELPRINT_CONNECTION")
+                If Not String.IsNullOrEmpty(fromEnvironment) Then Return fromEnvironment
+                Return ConfigurationManager.ConnectionStrings("LabelPrintClient").ConnectionString
             End Get
         End Property
 

@@ -1,4 +1,4 @@
--- LabelPrintClient seed: the login member, PC and users, and the setting rows the screens read.
+-- Seed: the login member, PC and users (LabelPrintClient.exe.config logs in as M0001 / P01 / U001).
 -- Re-runnable: each row is inserted only when its key is missing.
 
 INSERT INTO T070UsrLinMst (com_member_id, com_pc_id, login_user_id, login_user_name, login_group_id, login_group_nm, del_kbn, toroku_ymd, koshin_ymd) VALUES
