@@ -1,5 +1,6 @@
 ' Stand-in for Byd.Connection.PreparedQuery (an outside data-access library that can't be had).
 ' Runs one SQL text with ":name" parameters through Npgsql, inside the DataAccess's open transaction.
+Imports System.Text.RegularExpressions
 Imports Npgsql
 Imports NpgsqlTypes
 
@@ -15,8 +16,18 @@ Namespace Byd.Connection
 
         Friend Sub New(owner As DataAccess, sql As String)
             m_Owner = owner
-            m_Sql = sql
+            m_Sql = ToPostgreSql(sql)
         End Sub
+
+        ''' <summary>
+        ''' Access writes "UPDATE T SET T.col = …"; PostgreSQL takes the SET columns without the table name.
+        ''' </summary>
+        Private Shared Function ToPostgreSql(sql As String) As String
+            Dim update = Regex.Match(sql, "^\s*UPDATE\s+(\w+)\s+SET\b(.*?)(\bWHERE\b|$)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If Not update.Success Then Return sql
+            Dim setList = Regex.Replace(update.Groups(2).Value, "\b" & update.Groups(1).Value & "\.(\w+\s*=)", "$1", RegexOptions.IgnoreCase)
+            Return sql.Substring(0, update.Groups(2).Index) & setList & sql.Substring(update.Groups(2).Index + update.Groups(2).Length)
+        End Function
 
         ''' <summary>Declares a parameter that Insert fills from the column of the same name.</summary>
         Public Sub SetString(name As String)
