@@ -30,3 +30,14 @@ load "$root/stubs/Byd.Connection/access_dialect.sql"
 database="$root/008_jppelroraLabelPrintClientZ01I01V/src/Database"
 for f in "$database"/Tables/*.sql "$database"/Seed/*.sql; do load "$f"; done
 echo "PostgreSQL: database $db ready on 127.0.0.1:5432"
+
+# CUPS with the cups-pdf queue "PDF" (the printer of the reports; PDFs land under ~/PDF/).
+if ! lpstat -r 2>/dev/null | grep -q "is running"; then
+    cupsd
+    for i in $(seq 30); do lpstat -r 2>/dev/null | grep -q "is running" && break; sleep 1; done
+fi
+if ! lpstat -p PDF >/dev/null 2>&1; then
+    lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+    lpadmin -d PDF
+fi
+echo "CUPS: printer PDF ready"
