@@ -6,7 +6,9 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Public Module Program
 
     ''' <summary>プログラムID → 起動処理（残りの引数を受け取り、終了コードを返す）</summary>
-    Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer))
+    Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer)) From {
+        {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))}
+    }
 
     <STAThread>
     Public Function Main(args As String()) As Integer
@@ -22,6 +24,12 @@ Public Module Program
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         Return Programs(args(0))(args.Skip(1).ToArray())
+    End Function
+
+    ''' <summary>システム設定（引数に遷移元の画面IDがあれば集約条件設定のタブで開く）</summary>
+    Public Function OpenOptionForm(args As String()) As Form
+        If args.Length > 0 Then Return New M29P01V01.OptionForm(args(0))
+        Return New M29P01V01.OptionForm()
     End Function
 
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>

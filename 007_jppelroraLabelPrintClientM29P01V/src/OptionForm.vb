@@ -393,13 +393,13 @@ Partial Public Class OptionForm
               CType(Me.frgGrid.DataSource, DataTable))
     End If
 
-    ' On success the first tab's snapshot is retaken, so the saved values no longer count as
+    ' On success the saved tab's snapshot is retaken, so the saved values no longer count as
     ' changes when leaving the tab.
     If ret Then
       Dim tmp As String = MessageManger.GetMessage("I0742010013", {"コントロールマスタ"})
       MessageBox.Show(tmp, "情報", MessageBoxButtons.OK, MessageBoxIcon.Information)
-      ' コントロールマスタ/TAB完了時の比較処理
-      fnc.CloneOptChangeTab01()
+      ' 保存したTABの比較処理
+      If TabPage1.CanFocus Then fnc.CloneOptChangeTab01() Else fnc.CloneOptChangeTab02()
     Else
       Dim tmp As String = MessageManger.GetMessage("E0742019013", {"コントロールマスタ"})
       MessageBox.Show(tmp, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)

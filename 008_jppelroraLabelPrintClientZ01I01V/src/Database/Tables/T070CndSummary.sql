@@ -1,0 +1,27 @@
+-- Column order matters: EntT070SysControl inserts without a column list.
+CREATE TABLE IF NOT EXISTS T070CndSummary (
+    com_member_id varchar NOT NULL,
+    com_pc_id varchar NOT NULL,
+    login_group_id varchar NOT NULL,
+    login_user_id varchar NOT NULL,
+    comprint_no varchar NOT NULL,
+    shuyaku_kbn varchar,
+    okyakusama_kanri_no varchar,
+    haisoyoteidd_ymd varchar,
+    goirai_kokyaku_key_cd varchar,
+    goirai_kokyaku_nm varchar,
+    goirai_tel varchar,
+    goirai_adr varchar,
+    otodoke_kokyaku_key_cd varchar,
+    otodoke_kokyaku_nm varchar,
+    otodoke_tel varchar,
+    otodoke_adr varchar,
+    haitatsushitei_ymd varchar,
+    kiji1 varchar,
+    kiji2 varchar,
+    toroku_ymd timestamp,
+    koshin_ymd timestamp,
+    koshin_login_group_id varchar,
+    koshin_login_user_id varchar,
+    PRIMARY KEY (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no)
+);

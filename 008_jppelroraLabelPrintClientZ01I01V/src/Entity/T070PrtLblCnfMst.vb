@@ -1,0 +1,29 @@
+Imports Byd.Connection
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
+
+Namespace Entity
+
+    ''' <summary>
+    ''' T70_印刷ラベル保管管理（会員・PC・ユーザーごとの送り状 comprint_no と、その扱いの区分）
+    ''' </summary>
+    Public Class T070PrtLblCnfMst
+
+        ''' <summary>ログイン中のユーザーの送り状（printNo が空でなければその送り状だけ）</summary>
+        ''' <param name="da">使う接続（Nothing なら共有の接続）</param>
+        Public Shared Function GetPrintNoData(da As DataAccess, printNo As String) As DataTable
+            Dim table As New DataTable()
+            Dim sql = "SELECT * FROM T070PrtLblCnfMst WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND login_user_id = :login_user_id"
+            If printNo <> String.Empty Then sql &= " AND comprint_no = :comprint_no"
+            Using query = If(da, DataAccess.GetInstance()).CreatePreparedQuery(sql & " ORDER BY comprint_no")
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("login_user_id", SystemContext.LoginUserID)
+                If printNo <> String.Empty Then query.SetString("comprint_no", printNo)
+                query.Fill(table)
+            End Using
+            Return table
+        End Function
+
+    End Class
+
+End Namespace
