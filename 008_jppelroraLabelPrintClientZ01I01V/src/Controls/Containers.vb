@@ -1,12 +1,18 @@
 Namespace Controls
 
-    ''' <summary>タブ</summary>
+    ''' <summary>タブ。Selecting の処理中に選択が別のタブへ移されたときは、その選択を残す。</summary>
     Public Class TabControlEx
         Inherits TabControl
 
         Public Property Group As GroupKey
         Public Property GuideText As String
         Public Property Value As Object
+
+        Protected Overrides Sub OnSelecting(e As TabControlCancelEventArgs)
+            MyBase.OnSelecting(e)
+            ' 元の切り替えを続けると、見出しは移した先なのに元の切り替え先のページが出てしまう
+            If SelectedIndex <> e.TabPageIndex Then e.Cancel = True
+        End Sub
     End Class
 
     ''' <summary>パネル</summary>
