@@ -11,7 +11,6 @@ Namespace Controls
     ''' <summary>コントロールのグループ（0:なし）</summary>
     Public Enum GroupKey As Short
         None = 0
-        Group1 = 1
     End Enum
 
     ''' <summary>日付の表示形式</summary>
