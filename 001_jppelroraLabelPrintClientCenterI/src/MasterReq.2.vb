@@ -6,7 +6,6 @@ Imports Byd.Connection
 
 Partial Public Class MasterReq
     Inherits BaseRequest
-    Private Const c_MapZipPasswd As String = "<ZIP_PASSWORD>"
 
     'マスタ格納パス(処理ターゲット)
 

@@ -59,7 +59,7 @@ Partial Public Class MasterReq
                         Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
                             ' Numbers go in unquoted, so GetSqlNumber reparses them first. A
                             ' value it cannot parse throws, and no statement is returned.
-                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlNumber(sLine(j)))
+                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlDecimalNumber(sLine(j)))
 
                         Case "DATETIME"
                             ' SetDateString turns compact values such as 20071231 into
@@ -71,7 +71,7 @@ Partial Public Class MasterReq
                 ElseIf SystemContext.SysInfo.SQLType = 0 Then
                     Select Case htColumnsSetting(j)("ColumnType").ToString.ToUpper
                         Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
-                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlNumber(sLine(j)))
+                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlDecimalNumber(sLine(j)))
 
                         Case "DATETIME"
                             Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =  " & SqlHelper.GetSqlCharForString(SetDateString(sLine(j))) & " ")
@@ -147,7 +147,7 @@ Partial Public Class MasterReq
 
                     Select Case htColumnsSetting(j)("ColumnType").ToString.ToUpper
                         Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
-                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlNumber(sLine(j)))
+                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlDecimalNumber(sLine(j)))
 
                         Case "DATETIME"
                             Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =  " & SqlHelper.GetSqlCharForString(SetDateString(sLine(j))) & " ")
@@ -157,7 +157,7 @@ Partial Public Class MasterReq
                 ElseIf SystemContext.SysInfo.SQLType = 0 Then
                     Select Case htColumnsSetting(j)("ColumnType").ToString.ToUpper
                         Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
-                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlNumber(sLine(j)))
+                            Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlDecimalNumber(sLine(j)))
 
                         Case "DATETIME"
                             Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =  " & SqlHelper.GetSqlCharForString(SetDateString(sLine(j))) & " ")
@@ -473,7 +473,7 @@ Partial Public Class MasterReq
     ''' decimal point and an exponent are allowed, but thousands separators are not. " 012.50 "
     ''' gives "12.50" and "1.5E2" gives "150", while "1,000" throws FormatException.
     ''' </summary>
-    Private Function GetSqlNumber(ByVal str As String) As String
+    Private Function GetSqlDecimalNumber(ByVal str As String) As String
         Return Decimal.Parse(str, NumberStyles.Float, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
     End Function
 
