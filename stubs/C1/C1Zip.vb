@@ -70,6 +70,16 @@ Namespace C1.C1Zip
             End Using
         End Sub
 
+        ''' <summary>Adds the files of the folder that match the pattern, named by their path inside it.</summary>
+        Public Sub AddFolder(folder As String, searchPattern As String, includeSubfolders As Boolean)
+            Using zip = m_Owner.Read()
+                For Each name In Directory.GetFiles(folder, searchPattern, If(includeSubfolders, SearchOption.AllDirectories, SearchOption.TopDirectoryOnly))
+                    zip.UpdateFile(name, Path.GetDirectoryName(name).Substring(folder.TrimEnd("\"c, "/"c).Length))
+                Next
+                zip.Save()
+            End Using
+        End Sub
+
         Public ReadOnly Property Count As Integer
             Get
                 Return Names().Count
