@@ -373,8 +373,8 @@ Public Class CenterServiceAction
 
                         Dim newRow As DataRow
                         newRow = masterReqSendData.NewRow()
-                        newRow("MasterCategory") = diffMasterHash.Keys(i).ToString
-                        newRow("MasterVersion") = diffMasterHash.Values(i).ToString
+                        newRow("MasterCategory") = diffMasterHash.Keys.Cast(Of Object).ElementAt(i).ToString
+                        newRow("MasterVersion") = diffMasterHash.Values.Cast(Of Object).ElementAt(i).ToString
                         newRow("BeforeCheckDate") = String.Empty
 
                         masterReqSendData.Rows.Add(newRow)
@@ -1998,15 +1998,15 @@ Public Class CenterServiceAction
                 ' to 5 for this mapping to hold.
                 Select Case kubun
                     Case "1"
-                        kind = SendKind.NewYupacYoyaku
+                        kind = SendKind.YUPAC_YOYAKU
                     Case "2"
-                        kind = SendKind.BetumononiceAfter
+                        kind = SendKind.YUPAC_KARIHIKIUKE
                     Case "3"
-                        kind = SendKind.YubinOld
+                        kind = SendKind.YUBIN_YOYAKU
                     Case "4"
-                        kind = SendKind.SitenRenkei
+                        kind = SendKind.SHITEN_RENKEI
                     Case "5"
-                        kind = SendKind.Mail
+                        kind = SendKind.MAIL_RENKEI
                 End Select
                 denReq.Request(kind, putData, centerSysDate, resultInfo)
 
@@ -2636,7 +2636,7 @@ L2:
                         ' memberDicRow is not checked.
                         If rtnBl Then
                             If ExecuteFlg.YUPAC_YOYAKU Then
-                                rtnStr = SendData(dAccess, SendKind.NewYupacYoyaku.ToString("D"), login_user_id, ProcessID, DataRowCount)
+                                rtnStr = SendData(dAccess, SendKind.YUPAC_YOYAKU.ToString("D"), login_user_id, ProcessID, DataRowCount)
                                 If Not rtnStr = String.Empty Then
                                     rtnBl = False
                                 End If
@@ -2645,7 +2645,7 @@ L2:
 
                         If rtnBl Then
                             If ExecuteFlg.YUBIN_YOYAKU Then
-                                rtnStr = SendData(dAccess, SendKind.YubinOld.ToString("D"), login_user_id, ProcessID, DataRowCount)
+                                rtnStr = SendData(dAccess, SendKind.YUBIN_YOYAKU.ToString("D"), login_user_id, ProcessID, DataRowCount)
                                 If Not rtnStr = String.Empty Then
                                     rtnBl = False
                                 End If
@@ -2655,7 +2655,7 @@ L2:
                         'メールサービス連携　フラグが立っている場合に発生する
                         If rtnBl Then
                             If ExecuteFlg.MAIL_RENKEI Then
-                                rtnStr = SendData(dAccess, SendKind.Mail.ToString("D"), login_user_id, ProcessID, DataRowCount)
+                                rtnStr = SendData(dAccess, SendKind.MAIL_RENKEI.ToString("D"), login_user_id, ProcessID, DataRowCount)
                                 If Not rtnStr = String.Empty Then
                                     rtnBl = False
                                 End If
@@ -2667,7 +2667,7 @@ L2:
                     If rtnBl Then
                         ' Branch linkage is not gated by ReservOptUtlPbyFlg.
                         If ExecuteFlg.SHITEN_RENKEI Then
-                            rtnStr = SendData(dAccess, SendKind.SitenRenkei.ToString("D"), login_user_id, ProcessID, DataRowCount)
+                            rtnStr = SendData(dAccess, SendKind.SHITEN_RENKEI.ToString("D"), login_user_id, ProcessID, DataRowCount)
                             If Not rtnStr = String.Empty Then
                                 rtnBl = False
                             End If
