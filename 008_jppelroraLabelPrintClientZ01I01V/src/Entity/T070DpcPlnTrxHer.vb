@@ -3,8 +3,15 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 
 Namespace Entity
 
+    ''' <summary>
+    ''' T70_個別事前設計ヘッダ（出荷データ）。ヘッダは同じ7列のキーで T070DpcPlnTrxHer_1/_2/_3 に分かれる。
+    ''' </summary>
     Public Class T070DpcPlnTrxHer
 
+        ''' <summary>ヘッダの7列のキー</summary>
+        Friend Shared ReadOnly Keys As String() = {"com_member_id", "com_pc_id", "login_group_id", "login_user_id", "kanri_no", "meisai_no", "meisai_eda_no"}
+
+        ''' <summary>ヘッダ1行（各表の列と同名の項目。Nothing の項目は書き込まない）</summary>
         Public Class HeadRow
             Public com_member_id, com_pc_id, login_group_id, login_user_id, kanri_no, meisai_no, meisai_eda_no As String
             Public syuyaku_kanri_no, moto_commember_id, moto_pc_id, moto_login_group_id, moto_login_user_id, moto_login_group_nm As String
@@ -58,6 +65,211 @@ Namespace Entity
             Public matome_shinainshizei_kingaku, matome_shinakazei_kingaku, field_yobi01, field_yobi02, field_yobi03 As String
             Public field_yobi04, field_yobi05, field_yobi06, field_yobi07, field_yobi08, field_yobi09, field_yobi10 As String
         End Class
+
+        ''' <summary>直近の業務処理で起きた例外</summary>
+        Public Shared Property BizEx As Exception
+
+        ''' <summary>_1/_2/_3 を結合し、条件（" AND …"）に合う行の表 n の列と、キーをつないだ primary_key を返す。</summary>
+        Private Shared Function GetData(dAccess As DataAccess, n As Integer, condition As String, orderBy As String) As DataTable
+            Dim table As New DataTable
+            Dim join = Function(t As String) String.Join(" AND ", Keys.Select(Function(k) "T070DpcPlnTrxHer_1." & k & " = " & t & "." & k))
+            Using query = dAccess.CreatePreparedQuery(
+                "SELECT T070DpcPlnTrxHer_" & n & ".*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "T070DpcPlnTrxHer_1." & k)) & " AS primary_key" &
+                " FROM (T070DpcPlnTrxHer_1 INNER JOIN T070DpcPlnTrxHer_2 ON " & join("T070DpcPlnTrxHer_2") & ")" &
+                " INNER JOIN T070DpcPlnTrxHer_3 ON " & join("T070DpcPlnTrxHer_3") &
+                " WHERE 1 = 1 " & condition & If(String.IsNullOrEmpty(orderBy), String.Empty, " ORDER BY " & orderBy))
+                query.Fill(table)
+            End Using
+            Return table
+        End Function
+
+        Public Shared Function GetT070DpcPlnTrxHerData1(dAccess As DataAccess, condition As String, orderBy As String) As DataTable
+            Return GetData(dAccess, 1, condition, orderBy)
+        End Function
+
+        Public Shared Function GetT070DpcPlnTrxHerData2(dAccess As DataAccess, condition As String, orderBy As String) As DataTable
+            Return GetData(dAccess, 2, condition, orderBy)
+        End Function
+
+        Public Shared Function GetT070DpcPlnTrxHerData3(dAccess As DataAccess, condition As String, orderBy As String) As DataTable
+            Return GetData(dAccess, 3, condition, orderBy)
+        End Function
+
+        ''' <summary>送信種別 kubun（1～5）でまだ送っていない出荷（withDeleted が False なら削除区分0のみ、processID があれば作業テーブルの管理番号のみ）の全列</summary>
+        Public Function GetSosinData(dAccess As DataAccess, kubun As String, processID As String, withDeleted As Boolean) As DataTable
+            Dim sentColumn = New String() {"yoyakumake_ymd", "khikiukemake_ymd", "yoyakumake_ymd", "saki_renkeisoshin_ymd", "oguchifdmake_ymd"}(CInt(kubun) - 1)
+            Dim condition = " AND T070DpcPlnTrxHer_1.com_member_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComMemberID) &
+                " AND T070DpcPlnTrxHer_1.com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComPcID) &
+                " AND T070DpcPlnTrxHer_3." & sentColumn & " IS NULL" & If(withDeleted, String.Empty, " AND T070DpcPlnTrxHer_3.del_kbn = '0'")
+            If processID <> String.Empty Then
+                condition &= " AND T070DpcPlnTrxHer_1.kanri_no IN (SELECT value01 FROM T070WrkTblFwdDat WHERE machine_id = " &
+                    Utility.SqlHelper.GetSqlCharForString(SystemContext.MachineId) & " AND process_id = " & Utility.SqlHelper.GetSqlCharForString(processID) & ")"
+            End If
+            Dim order = "T070DpcPlnTrxHer_1.kanri_no, T070DpcPlnTrxHer_1.meisai_no, T070DpcPlnTrxHer_1.meisai_eda_no"
+            Dim result = GetData(dAccess, 1, condition, order)
+            result.PrimaryKey = New DataColumn() {result.Columns("primary_key")}
+            For n = 2 To 3
+                Dim part = GetData(dAccess, n, condition, order)
+                For Each key In Keys
+                    part.Columns.Remove(key)
+                Next
+                part.PrimaryKey = New DataColumn() {part.Columns("primary_key")}
+                result.Merge(part)
+            Next
+            result.AcceptChanges()
+            Return result
+        End Function
+
+        ''' <summary>追跡番号の出荷の管理番号（なければ空）</summary>
+        Public Shared Function GetKanNoByTsuisekiNo(tsuisekiNo As String) As String
+            Return ScalarByTsuisekiNo("kanri_no", tsuisekiNo)
+        End Function
+
+        ''' <summary>追跡番号の出荷のうち最も大きい管理番号（なければ空）</summary>
+        Public Shared Function GetMaxKANRI_NO(tsuisekiNo As String) As String
+            Return ScalarByTsuisekiNo("MAX(kanri_no)", tsuisekiNo)
+        End Function
+
+        Private Shared Function ScalarByTsuisekiNo(expression As String, tsuisekiNo As String) As String
+            Using query = DataAccess.GetInstance().CreatePreparedQuery(
+                "SELECT " & expression & " FROM T070DpcPlnTrxHer_1 WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND tsuiseki_no = :tsuiseki_no")
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("tsuiseki_no", tsuisekiNo)
+                Dim row = query.GetFirstRow()
+                Return If(row Is Nothing, String.Empty, DBHelper.GetString(row(0)))
+            End Using
+        End Function
+
+        ''' <summary>追跡状況（ステータス、引受・配達完了・事故の日時）を出荷に反映する</summary>
+        Public Shared Sub UpdateTsuisekiNo(dAccess As DataAccess, kanriNo As String, statusRow As DataRow, acdStatusLbkXst As String)
+            SetColumns(dAccess, kanriNo, "3", {"hai_statusmeisai_cd", "hai_statussyuyaku_cd", "khikiuke_sagyo_ymd", "haikan_sagyo_ymd", "jiko_sagyo_ymd"},
+                       {Field(statusRow, "TsuisekiInfoStatusCD"), Field(statusRow, "TsuisekiStatusHojoCD"), DateField(statusRow, "HikiukeDate"),
+                        DateField(statusRow, "HikanDate"), DateField(statusRow, "JikoDate")})
+        End Sub
+
+        ''' <summary>事故となった出荷の追跡番号を外し、事故日時を記録する</summary>
+        Public Shared Sub ClearTsuisekiNo(dAccess As DataAccess, kanriNo As String, statusRow As DataRow)
+            SetColumns(dAccess, kanriNo, "1", {"tsuiseki_no"}, {Nothing})
+            SetColumns(dAccess, kanriNo, "3", {"jiko_sagyo_ymd"}, {DateField(statusRow, "JikoDate")})
+        End Sub
+
+        ''' <summary>入金済みの代引送金情報（送金区分・入金日）を出荷に反映する</summary>
+        Public Shared Sub UpdDaibikiSokinJyoho(dAccess As DataAccess, kanriNo As String, seisanRow As DataRow)
+            SetColumns(dAccess, kanriNo, "3", {"daibiki_sokin_kbn", "matome_nyukin_ymd", "daibikisokin_sagyo_ymd"},
+                       {Field(seisanRow, "NyukinStatus"), Field(seisanRow, "NyukinDate"), Now()})
+        End Sub
+
+        Public Shared Sub UpdateRenkeisosinYMD(dAccess As DataAccess, kanriNo As String)
+            SetColumns(dAccess, kanriNo, "3", {"saki_renkeisoshin_ymd"}, {Now()})
+        End Sub
+
+        Public Shared Sub UpdateYoyakumakeYMD(dAccess As DataAccess, kanriNo As String)
+            SetColumns(dAccess, kanriNo, "3", {"yoyakumake_ymd"}, {Now()})
+        End Sub
+
+        Public Shared Sub UpdateKhikiukemakeYMD(dAccess As DataAccess, kanriNo As String)
+            SetColumns(dAccess, kanriNo, "3", {"khikiukemake_ymd"}, {Now()})
+        End Sub
+
+        Public Shared Sub UpdateoguchifdmakeYMD(dAccess As DataAccess, kanriNo As String)
+            SetColumns(dAccess, kanriNo, "3", {"oguchifdmake_ymd"}, {Now()})
+        End Sub
+
+        Public Shared Sub UpdateInputHojoKbn(dAccess As DataAccess, kanriNo As String, inputHojoKbn As String)
+            SetColumns(dAccess, kanriNo, "3", {"input_hojo_kbn"}, {inputHojoKbn})
+        End Sub
+
+        Private Shared Function Now() As String
+            Return Utility.SqlHelper.GetNowDateTime().ToString("yyyy/MM/dd HH:mm:ss")
+        End Function
+
+        ''' <summary>ログイン中の会員・PCの管理番号の行の列を更新する（表 T070DpcPlnTrxHer_n）</summary>
+        Private Shared Sub SetColumns(dAccess As DataAccess, kanriNo As String, n As String, columns As String(), values As String())
+            Using query = dAccess.CreatePreparedQuery(
+                "UPDATE T070DpcPlnTrxHer_" & n & " SET " & String.Join(", ", columns.Select(Function(c) c & " = :" & c)) &
+                " WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND kanri_no = :kanri_no")
+                For i = 0 To columns.Length - 1
+                    query.SetString(columns(i), values(i))
+                Next
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("kanri_no", kanriNo)
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
+
+        Private Shared Function Field(row As DataRow, name As String) As String
+            Return If(row.Table.Columns.Contains(name), DBHelper.GetString(row(name)), Nothing)
+        End Function
+
+        ''' <summary>yyyyMMdd[HHmmss] の項目を日時の文字列に（空・なしは Nothing）</summary>
+        Private Shared Function DateField(row As DataRow, name As String) As String
+            Dim text = If(Field(row, name), String.Empty).Trim()
+            If text.Length < 8 Then Return Nothing
+            Return DateTime.ParseExact(text.PadRight(14, "0"c).Substring(0, 14), "yyyyMMddHHmmss", Nothing).ToString("yyyy/MM/dd HH:mm:ss")
+        End Function
+
+        ''' <summary>ログイン中の会員・PCの管理番号の行を表 tableName から削除する</summary>
+        Public Sub DeleteTableData(dAccess As DataAccess, kanriNo As String, tableName As String)
+            Using query = dAccess.CreatePreparedQuery(
+                "DELETE FROM " & tableName & " WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND kanri_no = :kanri_no")
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("kanri_no", kanriNo)
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
+
+        Public Sub InsertHeadData_1(dAccess As DataAccess, head As HeadRow)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_1", head, Keys, True)
+        End Sub
+
+        Public Sub InsertHeadData_2(dAccess As DataAccess, head As HeadRow)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_2", head, Keys, True)
+        End Sub
+
+        ''' <summary>連携で受けたヘッダ3を登録する（旧形式 "1" では新形式の項目が Nothing のまま書かれない）</summary>
+        Public Sub InsertHeadData_3_SyukkaRenkeiData(dAccess As DataAccess, head As HeadRow, syukkaRenkeiDatakbn As String)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_3", head, Keys, True)
+        End Sub
+
+        Public Sub UpdateHeadData_1(dAccess As DataAccess, head As HeadRow)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_1", head, Keys, False)
+        End Sub
+
+        Public Sub UpdateHeadData_2(dAccess As DataAccess, head As HeadRow)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_2", head, Keys, False)
+        End Sub
+
+        ''' <summary>連携で受けたヘッダ3を更新する（isPrintUpdate が False なら印刷日時の列は変えない）</summary>
+        Public Sub UpdateHeadData_3_SyukkaRenkeiData(dAccess As DataAccess, head As HeadRow, syukkaRenkeiDatakbn As String, isPrintUpdate As Boolean)
+            WriteRow(dAccess, "T070DpcPlnTrxHer_3", head, Keys, False, If(isPrintUpdate, New String() {}, {"okuriprint_ymd", "hikaeprint_ymd"}))
+        End Sub
+
+        ''' <summary>
+        ''' 行クラスの項目のうち表にある列を挿入（isInsert）またはキーで更新する。Nothing の項目と except の列は書かず、
+        ''' 文字列以外の列の空文字は NULL にする。
+        ''' </summary>
+        Friend Shared Sub WriteRow(dAccess As DataAccess, tableName As String, row As Object, keyColumns As String(), isInsert As Boolean, Optional except As String() = Nothing)
+            Dim schema As New DataTable
+            Using query = dAccess.CreatePreparedQuery("SELECT * FROM " & tableName & " WHERE 1 = 0")
+                query.Fill(schema)
+            End Using
+            Dim values = row.GetType().GetFields().Where(Function(f) schema.Columns.Contains(f.Name) AndAlso f.GetValue(row) IsNot Nothing AndAlso
+                                                             (except Is Nothing OrElse Not except.Contains(f.Name))).ToDictionary(Function(f) f.Name, Function(f) CStr(f.GetValue(row)))
+            Dim sql = If(isInsert,
+                "INSERT INTO " & tableName & " (" & String.Join(", ", values.Keys) & ") VALUES (" & String.Join(", ", values.Keys.Select(Function(k) ":" & k)) & ")",
+                "UPDATE " & tableName & " SET " & String.Join(", ", values.Keys.Except(keyColumns).Select(Function(k) k & " = :" & k)) &
+                " WHERE " & String.Join(" AND ", keyColumns.Select(Function(k) k & " = :" & k)))
+            Using query = dAccess.CreatePreparedQuery(sql)
+                For Each pair In values
+                    Dim isText = schema.Columns(pair.Key).DataType Is GetType(String)
+                    query.SetString(pair.Key, If(pair.Value = String.Empty AndAlso Not isText, Nothing, pair.Value))
+                Next
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
 
     End Class
 
