@@ -1,4 +1,6 @@
+Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
+Imports jp.pelrora.LabelPrintClient.Z02I01V01
 
 ''' <summary>
 ''' 起動処理。第1引数のプログラムIDが示す画面・処理を、残りの引数を渡して開く。
@@ -6,7 +8,9 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Public Module Program
 
     ''' <summary>プログラムID → 起動処理（残りの引数を受け取り、終了コードを返す）</summary>
-    Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer))
+    Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer)) From {
+        {"Z02I01V01", Function(a) If(IsSuccess(RunCenterService(a)), 0, 1)}
+    }
 
     <STAThread>
     Public Function Main(args As String()) As Integer
@@ -29,6 +33,80 @@ Public Module Program
         If form Is Nothing OrElse form.IsDisposed Then Return 1
         Application.Run(form)
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' センター連携 Z02I01V01：CenterServiceAction の Shared の入口 args(0) を実行し、返した内容を表示して返す。
+    ''' DataAccess の引数には共有の接続を渡し（マスタ・クライアントの取得と反映を除き、その処理を一つのトランザクションで
+    ''' 行い、正常なら確定）、ExecuteFlg には残りの引数で名指しした項目を True にして渡す。送信データ（sendData）は
+    ''' メニューと同じく先にバージョン確認をして得る（MasterDownload・TableUpdate はマスタ、ClientSetupDownload は
+    ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。
+    ''' </summary>
+    Public Function RunCenterService(args As String()) As Object
+        Dim action = If(args.Length > 0, args(0), String.Empty)
+        Dim entry = GetType(CenterServiceAction).GetMethods(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).
+            Where(Function(m) m.Name = action).OrderBy(Function(m) m.GetParameters().Length).FirstOrDefault()
+        If entry Is Nothing Then Throw New ArgumentException("CenterServiceAction に入口 " & action & " がありません。")
+        Dim rest As New Queue(Of String)(args.Skip(1))
+        Dim access As DataAccess = Nothing
+        Dim values As New List(Of Object)
+        For Each p In entry.GetParameters()
+            Dim type = If(p.ParameterType.IsByRef, p.ParameterType.GetElementType(), p.ParameterType)
+            If type Is GetType(DataAccess) Then
+                access = DataAccess.GetInstance()
+                values.Add(access)
+            ElseIf type Is GetType(CenterServiceAction.ExecuteFlg) Then
+                Dim flags As New CenterServiceAction.ExecuteFlg()
+                Do While rest.Count > 0
+                    GetType(CenterServiceAction.ExecuteFlg).GetProperty(rest.Dequeue()).SetValue(flags, True)
+                Loop
+                values.Add(flags)
+            ElseIf type Is GetType(DataTable) AndAlso Not p.ParameterType.IsByRef Then
+                Dim master As DataTable = Nothing, client As DataTable = Nothing, centerSysDate As String = String.Empty
+                Dim message = CenterServiceAction.VersionCheck(master, client, centerSysDate)
+                If message <> String.Empty Then
+                    Console.WriteLine(message)
+                    Return message
+                End If
+                values.Add(If(action = "ClientSetupDownload", client, master))
+            ElseIf type Is GetType(String) Then
+                values.Add(If(p.ParameterType.IsByRef, String.Empty, If(p.Name = "login_user_id", SystemContext.LoginUserID, If(rest.Count > 0, rest.Dequeue(), String.Empty))))
+            Else
+                values.Add(If(type.IsValueType, Activator.CreateInstance(type), Nothing))
+            End If
+        Next
+        Dim ownTransaction = access IsNot Nothing AndAlso Not {"MasterDownload", "TableUpdate", "ClientSetupDownload"}.Contains(action)
+        If ownTransaction Then access.BeginTransaction()
+        Dim arguments = values.ToArray()
+        Dim result As Object
+        Try
+            result = entry.Invoke(Nothing, arguments)
+        Catch ex As Reflection.TargetInvocationException
+            If ownTransaction Then access.Rollback()
+            Throw ex.InnerException
+        End Try
+        Dim ok = IsSuccess(result)
+        If ownTransaction Then
+            If ok Then access.Commit() Else access.Rollback()
+        End If
+        Console.WriteLine(action & ": " & If(result Is Nothing, "(終了)", If(ok AndAlso TypeOf result Is String, "正常終了", result.ToString())))
+        For i = 0 To arguments.Length - 1
+            If entry.GetParameters()(i).ParameterType.IsByRef AndAlso arguments(i) IsNot Nothing Then
+                Console.WriteLine(entry.GetParameters()(i).Name & ":")
+                If TypeOf arguments(i) Is DataTable Then
+                    For Each row As DataRow In CType(arguments(i), DataTable).Rows
+                        Console.WriteLine("  " & String.Join(", ", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & row(c).ToString())))
+                    Next
+                Else
+                    Console.WriteLine("  " & arguments(i).ToString())
+                End If
+            End If
+        Next
+        Return result
+    End Function
+
+    Private Function IsSuccess(result As Object) As Boolean
+        Return result Is Nothing OrElse Object.Equals(result, String.Empty) OrElse Object.Equals(result, True)
     End Function
 
 End Module

@@ -1,5 +1,6 @@
 ' Stand-in for Byd.Connection.PreparedQuery (an outside data-access library that can't be had).
 ' Runs one SQL text with ":name" parameters through Npgsql, inside the DataAccess's open transaction.
+' Access writes names in brackets ([Table].[Column]): they are passed on unbracketed.
 Imports Npgsql
 Imports NpgsqlTypes
 
@@ -28,8 +29,11 @@ Namespace Byd.Connection
             m_Values(name) = value
         End Sub
 
+        Private Shared ReadOnly s_BracketedName As New Text.RegularExpressions.Regex("'(?:[^']|'')*'|\[(\w+)\]")
+
         Private Function CreateCommand() As NpgsqlCommand
-            Dim command As New NpgsqlCommand(m_Sql, m_Owner.OpenConnection(), m_Owner.Transaction)
+            Dim sql = s_BracketedName.Replace(m_Sql, Function(m) If(m.Groups(1).Success, m.Groups(1).Value, m.Value))
+            Dim command As New NpgsqlCommand(sql, m_Owner.OpenConnection(), m_Owner.Transaction)
             For Each pair In m_Values
                 AddValue(command, pair.Key, pair.Value)
             Next

@@ -1,0 +1,26 @@
+-- 会員取扱施設連携辞書: 出荷元（会員・PC・ユーザー）と取扱施設（syu_…）の連携、マスタ更新で T060 から作る
+CREATE TABLE IF NOT EXISTS T070MemberHndlngPlcLnkageDic (
+    com_member_id varchar NOT NULL,
+    com_pc_id varchar NOT NULL,
+    login_user_id varchar NOT NULL,
+    syu_com_member_id varchar NOT NULL,
+    syu_com_pc_id varchar NOT NULL,
+    syu_login_user_id varchar NOT NULL,
+    moto_com_member_nm varchar,
+    moto_com_pc_nm varchar,
+    moto_login_user_nm varchar,
+    syu_entry_nm varchar,
+    syu_com_member_nm varchar,
+    syu_com_pc_nm varchar,
+    syu_login_user_nm varchar,
+    apl_stt_ymd integer NOT NULL,
+    apl_tmt_ymd integer,
+    ScrLstDspOrdNum varchar,
+    PytClnHndlngPlcDiv varchar,
+    TrcNumClnHndlngPlcDiv varchar,
+    toroku_ymd timestamp,
+    koshin_ymd timestamp,
+    koshin_login_group_id varchar,
+    koshin_login_user_id varchar,
+    PRIMARY KEY (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id, apl_stt_ymd)
+);
