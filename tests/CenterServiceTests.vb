@@ -53,11 +53,18 @@ Public Class CenterServiceTests
     End Sub
 
     <Fact>
-    Public Sub VersionCheckRecordsTheCenterDateAndListsWhatIsNewer()
+    Public Sub VersionCheckRecordsTheCenterDateAndClosesDeletedRanges()
+        Sql("DELETE FROM T070TsuisekiNo WHERE com_member_id = 'M0001'")
+        Sql("INSERT INTO T070TsuisekiNo (com_member_id, com_pc_id, TsuisekiNoShikibetsuCD, KamotsuShohinCD, TsuisekiNoFrom, TsuisekiNoTo, canter_send_flg, canter_delete_flg, RcdAplTmtYmd)" &
+            " VALUES ('M0001', 'P01', '01', '100', '1000000000', '1000000999', '0', '0', '99991231')")
+        Directory.CreateDirectory(Path.Combine(m_Data, "tsuiseki"))
+        File.WriteAllText(Path.Combine(m_Data, "tsuiseki", "deleted.csv"), "01,100,1000000000,1000000999,1000000500,1000000999,20991231,1,1")
+
         Assert.Equal("", Run("VersionCheck"))
         Dim today = Date.Now.ToString("yyyyMMdd")
         Assert.All({"01", "02", "06"}, Sub(sbt) Assert.StartsWith(today, Value("SELECT before_check_date FROM T070VerInf WHERE com_member_id = 'M0001' AND ver_sbt = :v", "v", sbt)))
         Assert.Single(Received("133406H10I01"))
+        Assert.Equal("1000000000-1,1000000500-0", Value("SELECT string_agg(TsuisekiNoFrom || '-' || canter_delete_flg, ',' ORDER BY TsuisekiNoFrom) FROM T070TsuisekiNo WHERE com_member_id = 'M0001'"))
     End Sub
 
     <Fact>

@@ -46,7 +46,11 @@ Public Module Program
         Dim action = If(args.Length > 0, args(0), String.Empty)
         Dim entry = GetType(CenterServiceAction).GetMethods(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).
             Where(Function(m) m.Name = action).OrderBy(Function(m) m.GetParameters().Length).FirstOrDefault()
-        If entry Is Nothing Then Throw New ArgumentException("CenterServiceAction に入口 " & action & " がありません。")
+        If entry Is Nothing Then
+            Dim message = "CenterServiceAction に入口 " & action & " がありません。"
+            Console.Error.WriteLine(message)
+            Return message
+        End If
         Dim rest As New Queue(Of String)(args.Skip(1))
         Dim access As DataAccess = Nothing
         Dim values As New List(Of Object)

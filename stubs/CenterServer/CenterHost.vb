@@ -3,6 +3,8 @@
 ' and its data folder:
 '   master/<01|02>/<MasterCategory>/<yyyyMMddHHmmss>.dat   master tables and their versions
 '   client/<version>/…                                      client setup files of each version
+'   tsuiseki/deleted.csv     tracking-number ranges the center deleted: ShikibetsuCD,KamotsuShohinCD,
+'                            From,To[,split From,To,ExpirationDate,TsuisekiLoop,TsuisekiClass]
 '   received/<InterfaceCategory>/…                          what the clients posted (written here)
 ' Replies: root element per interface with CenterSysDate, ReturnCD, ErrorInfo and AdTsuutiFlg; files
 ' go as parts of an unquoted multipart boundary, zipped in two layers (outer zip with the member's
@@ -112,6 +114,24 @@ Public Class CenterHost
             reply.Add(info, "VersionKanriTekiyoTaishoID", String.Empty)
             reply.Add(info, "NewMasterUpdate", String.Empty)
             reply.Add(info, "NewVersionClientNo", client)
+        End If
+        Dim deleted = Path.Combine(m_Data, "tsuiseki", "deleted.csv")
+        If File.Exists(deleted) Then
+            For Each line In File.ReadAllLines(deleted).Where(Function(l) l.Trim() <> String.Empty)
+                Dim f = line.Split(","c)
+                Dim range = reply.Add(reply.Doc.DocumentElement, "DeleteTsuisekiNo")
+                reply.Add(range, "TsuisekiNoShikibetsuCD", f(0))
+                reply.Add(range, "KamotsuShohinCD", f(1))
+                Dim numbers = reply.Add(range, "DeleteSumiTsuisekiNo")
+                reply.Add(numbers, "StartTsuisekiNoFrom", f(2))
+                reply.Add(numbers, "EndTsuisekiNoTo", f(3))
+                reply.Add(range, "TsuisekiNoDeleteDate", Date.Now.ToString("yyyyMMddHHmmss"))
+                Dim split = reply.Add(range, "DeleteBunTsuisekiNoWariateInfo")
+                Dim names = {"StartTsuisekiNoFrom", "EndTsuisekiNoTo", "ExpirationDate", "TsuisekiLoop", "TsuisekiClass"}
+                For i = 0 To If(f.Length >= 9, names.Length - 1, -1)
+                    reply.Add(split, names(i), f(4 + i))
+                Next
+            Next
         End If
         Return reply
     End Function
