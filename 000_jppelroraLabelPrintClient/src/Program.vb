@@ -7,7 +7,8 @@ Public Module Program
 
     ''' <summary>プログラムID → 起動処理（残りの引数を受け取り、終了コードを返す）</summary>
     Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer)) From {
-        {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))}
+        {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))},
+        {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))}
     }
 
     <STAThread>
@@ -30,6 +31,12 @@ Public Module Program
     Public Function OpenOptionForm(args As String()) As Form
         If args.Length > 0 Then Return New M29P01V01.OptionForm(args(0))
         Return New M29P01V01.OptionForm()
+    End Function
+
+    ''' <summary>メールソフト連携設定（ログイン中の会員・PC・ユーザーの設定）</summary>
+    Public Function OpenMailSettingsForm(args As String()) As Form
+        Return New MailSettings.MailSettingsForm(SystemContext.LoginGroupID, SystemContext.LoginUserID,
+            SystemContext.LoginUserNM, SystemContext.ComMemberID, SystemContext.ComPcID)
     End Function
 
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>
