@@ -309,7 +309,7 @@ Public Class MailTextRepository
         sql.AppendLine(",koshin_login_group_id = :koshin_login_group_id")
         ' The placeholder name must match the SetString name below exactly; it is spelled kosin
         ' here and in the parameter.
-        sql.AppendLine(",kosin_login_user_id = :kosin_login_user_id")
+        sql.AppendLine(",koshin_login_user_id = :kosin_login_user_id")
         sql.AppendLine(" WHERE 1=1           ")
         ' Only member, PC and login user identify the row; this must stay in step with
         ' GetMstMailText's WHERE clause.
