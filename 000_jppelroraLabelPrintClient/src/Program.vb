@@ -1,4 +1,5 @@
 Imports Byd.Connection
+Imports jp.pelrora.LabelPrintClient.Z01I01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports jp.pelrora.LabelPrintClient.Z02I01V01
 
@@ -11,7 +12,8 @@ Public Module Program
     Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer)) From {
         {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))},
         {"Z02I01V01", Function(a) If(IsSuccess(RunCenterService(a)), 0, 1)},
-        {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))}
+        {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))},
+        {"420107H06P01V01", Function(a) ShowForm(OpenConsolidationForm(a))}
     }
 
     <STAThread>
@@ -40,6 +42,20 @@ Public Module Program
     Public Function OpenMailSettingsForm(args As String()) As Form
         Return New MailSettings.MailSettingsForm(SystemContext.LoginGroupID, SystemContext.LoginUserID,
             SystemContext.LoginUserNM, SystemContext.ComMemberID, SystemContext.ComPcID)
+    End Function
+
+    ''' <summary>
+    ''' 集約処理（引数：起動画面モード 0 事前設計一覧・1 事前設計作成連携一覧・2 出荷処理一覧、管理番号…）。一覧画面と同じく、
+    ''' 選んだ管理番号をこの端末の作業テーブル（処理ID 420107H06P01V01）に置いてから開く。
+    ''' </summary>
+    Public Function OpenConsolidationForm(args As String()) As Form
+        Dim work As New DataTable()
+        work.Columns.Add("value01")
+        For Each kanriNo In args.Skip(1)
+            work.Rows.Add(kanriNo)
+        Next
+        Entity.T070WrkTblFwdDat.UpdateT070WrkTblFwdDat(work, Consolidation.ConsolidationForm.FORM_ID)
+        Return New Consolidation.ConsolidationForm(Consolidation.ConsolidationForm.FORM_ID, If(args.Length > 0, CInt(args(0)), 0))
     End Function
 
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>

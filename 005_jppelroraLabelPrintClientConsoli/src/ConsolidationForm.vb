@@ -315,7 +315,7 @@ Public Class ConsolidationForm
     ''' <remarks></remarks>
     Private Sub btnShuyakuJyoken_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnShuyakuJyoken.Click
         ' FORM_ID is passed so the conditions dialog knows which screen's conditions it edits.
-        Dim fm As New jp.pelrora.LabelPrintClient.M29P01V01.Frm420107M29P01V01(FORM_ID)
+        Dim fm As New jp.pelrora.LabelPrintClient.M29P01V01.OptionForm(FORM_ID)
         ' The form is hidden while the conditions dialog is open modally and shown again only
         ' after that dialog closes.
         Me.Hide()

@@ -76,16 +76,14 @@ Namespace Byd.Connection
             End Using
         End Function
 
-        ''' <summary>Runs the statement once per row, the declared parameters taken from the row.</summary>
+        ''' <summary>Runs the statement once per row, the declared parameters taken from the row (afterwards they hold the last row's values).</summary>
         Public Sub Insert(table As DataTable)
             For Each row As DataRow In table.Rows
                 If row.RowState = DataRowState.Deleted Then Continue For
-                Using command = CreateCommand()
-                    For Each name In m_RowParameters
-                        AddValue(command, name, row(name))
-                    Next
-                    command.ExecuteNonQuery()
-                End Using
+                For Each name In m_RowParameters
+                    m_Values(name) = row(name)
+                Next
+                ExecuteNoQuery()
             Next
         End Sub
 

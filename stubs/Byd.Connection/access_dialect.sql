@@ -16,6 +16,9 @@ CREATE OR REPLACE FUNCTION format(timestamptz, text) RETURNS text
     'SELECT to_char($1, replace(replace(replace(replace(replace(lower($2), ''hh'', ''HH24''), ''nn'', ''MI''), ''yyyy'', ''YYYY''), ''mm'', ''MM''), ''dd'', ''DD''))';
 CREATE OR REPLACE FUNCTION clng(text) RETURNS bigint
     LANGUAGE sql IMMUTABLE AS 'SELECT round($1::numeric)::bigint';
+-- Access CStr(value): the value as text.
+CREATE OR REPLACE FUNCTION cstr(anyelement) RETURNS text
+    LANGUAGE sql IMMUTABLE AS 'SELECT $1::text';
 -- Access concatenates text with "+".
 DROP OPERATOR IF EXISTS + (text, text);
 CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);

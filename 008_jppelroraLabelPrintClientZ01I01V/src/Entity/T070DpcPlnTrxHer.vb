@@ -74,7 +74,7 @@ Namespace Entity
             Dim table As New DataTable
             Dim join = Function(t As String) String.Join(" AND ", Keys.Select(Function(k) "T070DpcPlnTrxHer_1." & k & " = " & t & "." & k))
             Using query = dAccess.CreatePreparedQuery(
-                "SELECT T070DpcPlnTrxHer_" & n & ".*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "T070DpcPlnTrxHer_1." & k)) & " AS primary_key" &
+                "SELECT T070DpcPlnTrxHer_" & n & ".*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "CStr(T070DpcPlnTrxHer_1." & k & ")")) & " AS primary_key" &
                 " FROM (T070DpcPlnTrxHer_1 INNER JOIN T070DpcPlnTrxHer_2 ON " & join("T070DpcPlnTrxHer_2") & ")" &
                 " INNER JOIN T070DpcPlnTrxHer_3 ON " & join("T070DpcPlnTrxHer_3") &
                 " WHERE 1 = 1 " & condition & If(String.IsNullOrEmpty(orderBy), String.Empty, " ORDER BY " & orderBy))

@@ -24,6 +24,21 @@ Namespace Entity
             Return table
         End Function
 
+        ''' <summary>送り状種別 comprint_no と名称 report_type_nm（userKubn が "1" ならログイン中のユーザーの、ほかは会員・PCの全ユーザーの送り状）</summary>
+        Public Shared Function GetOkurijyoShubetuByUserKubn(userKubn As String) As DataTable
+            Dim table As New DataTable()
+            Dim sql = "SELECT DISTINCT CNF.comprint_no, RPT.report_type_nm FROM T070PrtLblCnfMst AS CNF INNER JOIN T070DefLdgShtMst AS RPT ON CNF.comprint_no = RPT.comprint_no" &
+                " WHERE CNF.com_member_id = :com_member_id AND CNF.com_pc_id = :com_pc_id"
+            If userKubn = "1" Then sql &= " AND CNF.login_user_id = :login_user_id"
+            Using query = DataAccess.GetInstance().CreatePreparedQuery(sql & " ORDER BY CNF.comprint_no")
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("login_user_id", SystemContext.LoginUserID)
+                query.Fill(table)
+            End Using
+            Return table
+        End Function
+
     End Class
 
 End Namespace
