@@ -732,6 +732,8 @@ Public Class DpcPlanTrxDao
                 '印字番号
                 sbSql.AppendLine(" AND Her.print_no = " & SqlHelper.GetSqlCharForString(stPrintNo))
             End If
+            '入力省略区分（グループ行と同じく Null は '0'）
+            sbSql.AppendLine(" AND " & SqlHelper.NvlFunction("Her3.hikikaekin_syuyaku_kbn", "'0'") & " = " & SqlHelper.GetSqlCharForString(argDrRow.Item("hikikaekin_syuyaku_kbn")))
 
             '移動先ID(作成概要)
             If strSakiComMemberID = String.Empty Then
