@@ -22,3 +22,8 @@ CREATE OR REPLACE FUNCTION cstr(anyelement) RETURNS text
 -- Access concatenates text with "+".
 DROP OPERATOR IF EXISTS + (text, text);
 CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
+-- Access Now() reads the clock; PostgreSQL's now() keeps the transaction's start, so code waiting inside a
+-- transaction for the next second would wait for ever. public.now() reads the clock and is found first.
+CREATE OR REPLACE FUNCTION public.now() RETURNS timestamptz
+    LANGUAGE sql VOLATILE AS 'SELECT clock_timestamp()';
+DO $$ BEGIN EXECUTE 'ALTER DATABASE ' || quote_ident(current_database()) || ' SET search_path = public, pg_catalog'; END $$;

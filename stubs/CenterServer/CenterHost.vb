@@ -15,7 +15,7 @@ Imports System.Text
 Imports System.Xml
 Imports Ionic.Zip
 
-Public Class CenterHost
+Partial Public Class CenterHost
     Implements IDisposable
 
     Private ReadOnly m_Listener As New HttpListener()
@@ -75,11 +75,20 @@ Public Class CenterHost
         Dim fields As New Dictionary(Of String, String)
         Dim files As New Dictionary(Of String, Byte())
         ReadForm(context.Request, fields, files)
+        If Not fields.ContainsKey("BODY") Then
+            Send(context.Response, Tracking(fields))
+            Return
+        End If
         Dim request As New XmlDocument()
         request.LoadXml(fields("BODY"))
+        Send(context.Response, Respond(request, files))
+    End Sub
+
+    ''' <summary>The reply to a request (its XML and the files posted with it).</summary>
+    Private Function Respond(request As XmlDocument, files As Dictionary(Of String, Byte())) As Reply
         Dim category = Text(request, "InterfaceCategory")
         Dim member = Text(request, "MemberNo")
-        Keep(category, "request.xml", Encoding.UTF8.GetBytes(fields("BODY")))
+        Keep(category, "request.xml", Encoding.UTF8.GetBytes(request.OuterXml))
         For Each file In files
             Keep(category, file.Key, file.Value)
         Next
@@ -90,12 +99,16 @@ Public Class CenterHost
             Case "133406H10I01" : reply = VersionInfo(request)
             Case "133406H20I01" : reply = Master(request, member)
             Case "133406H20I02" : reply = ClientSetUp(request, member)
+            Case "133406H30I05" : reply = LinkageUpload(request, member, files)
+            Case "133406H20I06" : reply = LinkageDownload(request, member)
+            Case "133406H30I04" : reply = Denfd(request, member, files)
+            Case "133406H30I02" : reply = Software(request, member, files)
             Case Else
                 reply = New Reply(request.DocumentElement.Name.Replace("Req", "Res"))
                 reply.Fail("8999", "このインターフェイス（" & category & "）にはセンターの代わりが応答しません。")
         End Select
-        Send(context.Response, reply)
-    End Sub
+        Return reply
+    End Function
 
     ''' <summary>Interface 1: the versions the center holds (masters by category, newest client).</summary>
     Private Function VersionInfo(request As XmlDocument) As Reply

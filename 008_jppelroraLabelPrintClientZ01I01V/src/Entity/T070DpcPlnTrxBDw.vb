@@ -22,7 +22,7 @@ Namespace Entity
         Public Shared Function GetT070DpcPlnTrxBDwData(dAccess As DataAccess, condition As String, orderBy As String) As DataTable
             Dim table As New DataTable
             Using query = dAccess.CreatePreparedQuery(
-                "SELECT T070DpcPlnTrxBDw.*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "T070DpcPlnTrxBDw." & k)) & " AS primary_key" &
+                "SELECT T070DpcPlnTrxBDw.*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "CStr(T070DpcPlnTrxBDw." & k & ")")) & " AS primary_key" &
                 " FROM T070DpcPlnTrxBDw WHERE 1 = 1 " & condition & If(String.IsNullOrEmpty(orderBy), String.Empty, " ORDER BY " & orderBy))
                 query.Fill(table)
             End Using

@@ -5,7 +5,7 @@ CREATE TABLE IF NOT EXISTS T070DpcPlnTrxBDw (
     login_group_id varchar NOT NULL,
     login_user_id varchar NOT NULL,
     kanri_no varchar NOT NULL,
-    meisai_no varchar NOT NULL,
+    meisai_no integer NOT NULL,
     syuyaku_kanri_no varchar,
     shohin_cd varchar,
     shohin_nm varchar,
