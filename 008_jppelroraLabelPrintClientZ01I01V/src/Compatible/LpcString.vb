@@ -1,6 +1,9 @@
 Namespace Compatible
 
-    ''' <summary>エンコーディングのバイト数で扱う文字列</summary>
+    ''' <summary>
+    ''' エンコーディングのバイト数で扱う文字列。UTF-16 では BaseRequest.LpcLength と同じく表示幅で数える
+    ''' （半角 1・全角 2・BOM 0、サロゲートの組で 2）。
+    ''' </summary>
     Public Class LpcString
 
         Private ReadOnly m_Value As String
@@ -16,7 +19,7 @@ Namespace Compatible
             Dim result As New Text.StringBuilder
             Dim position = 0
             For Each c In m_Value
-                Dim size = m_Encoding.GetByteCount(c.ToString())
+                Dim size = Width(c)
                 If position >= startIndex Then
                     If position + size > startIndex + length Then Exit For
                     result.Append(c)
@@ -24,6 +27,18 @@ Namespace Compatible
                 position += size
             Next
             Return result.ToString()
+        End Function
+
+        Private Function Width(c As Char) As Integer
+            If Not TypeOf m_Encoding Is Text.UnicodeEncoding Then Return m_Encoding.GetByteCount(c.ToString())
+            Select Case Convert.ToInt32(c)
+                Case &HFEFF, &HFFFE, &HDC00 To &HDFFF
+                    Return 0
+                Case 32 To 125, 8254, 65377 To 65439
+                    Return 1
+                Case Else
+                    Return 2
+            End Select
         End Function
 
     End Class

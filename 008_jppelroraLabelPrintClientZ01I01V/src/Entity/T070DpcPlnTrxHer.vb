@@ -69,14 +69,24 @@ Namespace Entity
         ''' <summary>直近の業務処理で起きた例外</summary>
         Public Shared Property BizEx As Exception
 
-        ''' <summary>_1/_2/_3 を結合し、条件（" AND …"）に合う行の表 n の列と、キーをつないだ primary_key を返す。</summary>
-        Private Shared Function GetData(dAccess As DataAccess, n As Integer, condition As String, orderBy As String) As DataTable
+        ''' <summary>送信する明細（商品行）の列</summary>
+        Private Shared ReadOnly LineColumns As String() = {"shohin_cd", "shohin_nm", "shohin_suryo", "shohin_jyuryo", "shohin_tanka", "shohin_kingaku", "shohin_biko01", "shohin_biko02",
+            "shohin_biko03", "shohin_biko04", "shohin_biko05", "shohin_biko06", "shohin_biko07", "shohin_biko08", "shohin_biko09", "shohin_biko10", "tax_rate_kbn"}
+
+        ''' <summary>
+        ''' _1/_2/_3 を結合し、条件（" AND …"）に合う行の表 n の列と、キーをつないだ primary_key を返す。lines なら明細と結合し、
+        ''' 明細1行ごとの行（表 1 には明細の列）で、primary_key に明細番号を足す。
+        ''' </summary>
+        Private Shared Function GetData(dAccess As DataAccess, n As Integer, condition As String, orderBy As String, Optional lines As Boolean = False) As DataTable
             Dim table As New DataTable
-            Dim join = Function(t As String) String.Join(" AND ", Keys.Select(Function(k) "T070DpcPlnTrxHer_1." & k & " = " & t & "." & k))
+            Dim join = Function(t As String, count As Integer) String.Join(" AND ", Keys.Take(count).Select(Function(k) "T070DpcPlnTrxHer_1." & k & " = " & t & "." & k))
             Using query = dAccess.CreatePreparedQuery(
-                "SELECT T070DpcPlnTrxHer_" & n & ".*, " & String.Join(" + '|' + ", Keys.Select(Function(k) "CStr(T070DpcPlnTrxHer_1." & k & ")")) & " AS primary_key" &
-                " FROM (T070DpcPlnTrxHer_1 INNER JOIN T070DpcPlnTrxHer_2 ON " & join("T070DpcPlnTrxHer_2") & ")" &
-                " INNER JOIN T070DpcPlnTrxHer_3 ON " & join("T070DpcPlnTrxHer_3") &
+                "SELECT T070DpcPlnTrxHer_" & n & ".*, " & If(lines AndAlso n = 1, String.Join(", ", LineColumns.Select(Function(c) "T070DpcPlnTrxBDw." & c)) & ", ", String.Empty) &
+                String.Join(" + '|' + ", Keys.Select(Function(k) "CStr(T070DpcPlnTrxHer_1." & k & ")")) &
+                If(lines, " + '|' + IIf(IsNull(T070DpcPlnTrxBDw.meisai_no), '', CStr(T070DpcPlnTrxBDw.meisai_no))", String.Empty) & " AS primary_key" &
+                " FROM " & If(lines, "(", String.Empty) & "(T070DpcPlnTrxHer_1 INNER JOIN T070DpcPlnTrxHer_2 ON " & join("T070DpcPlnTrxHer_2", 7) & ")" &
+                " INNER JOIN T070DpcPlnTrxHer_3 ON " & join("T070DpcPlnTrxHer_3", 7) &
+                If(lines, ") LEFT JOIN T070DpcPlnTrxBDw ON " & join("T070DpcPlnTrxBDw", 5), String.Empty) &
                 " WHERE 1 = 1 " & condition & If(String.IsNullOrEmpty(orderBy), String.Empty, " ORDER BY " & orderBy))
                 query.Fill(table)
             End Using
@@ -95,21 +105,27 @@ Namespace Entity
             Return GetData(dAccess, 3, condition, orderBy)
         End Function
 
-        ''' <summary>送信種別 kubun（1～5）でまだ送っていない出荷（withDeleted が False なら削除区分0のみ、processID があれば作業テーブルの管理番号のみ）の全列</summary>
+        ''' <summary>
+        ''' 送信種別 kubun（1～5）でまだ送っていない出荷（withDeleted が False なら削除区分0のみ、processID があれば作業テーブルの管理番号のみ）の
+        ''' 全列。明細1行ごとの行で、明細の列（品名・数量…）を持つ。種別ごとの出荷：ゆうパック予約・仮引受はゆうパック（郵便種別 0）、
+        ''' 郵便予約はそれ以外、支店連携は支店連携区分 1、メール連携はお届け通知メールを送る（区分 1・宛先・追跡番号のある）出荷。
+        ''' </summary>
         Public Function GetSosinData(dAccess As DataAccess, kubun As String, processID As String, withDeleted As Boolean) As DataTable
             Dim sentColumn = New String() {"yoyakumake_ymd", "khikiukemake_ymd", "yoyakumake_ymd", "saki_renkeisoshin_ymd", "oguchifdmake_ymd"}(CInt(kubun) - 1)
+            Dim kind = New String() {"T070DpcPlnTrxHer_1.yubin_sbt = '0'", "T070DpcPlnTrxHer_1.yubin_sbt = '0'", "T070DpcPlnTrxHer_1.yubin_sbt <> '0'",
+                "T070DpcPlnTrxHer_2.shiten_renkei_kbn = '1'", "T070DpcPlnTrxHer_1.goirai_todokemail_kbn = '1' AND T070DpcPlnTrxHer_1.goirai_mail1_adr <> '' AND T070DpcPlnTrxHer_1.tsuiseki_no <> ''"}(CInt(kubun) - 1)
             Dim condition = " AND T070DpcPlnTrxHer_1.com_member_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComMemberID) &
-                " AND T070DpcPlnTrxHer_1.com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComPcID) &
+                " AND T070DpcPlnTrxHer_1.com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComPcID) & " AND " & kind &
                 " AND T070DpcPlnTrxHer_3." & sentColumn & " IS NULL" & If(withDeleted, String.Empty, " AND T070DpcPlnTrxHer_3.del_kbn = '0'")
             If processID <> String.Empty Then
                 condition &= " AND T070DpcPlnTrxHer_1.kanri_no IN (SELECT value01 FROM T070WrkTblFwdDat WHERE machine_id = " &
                     Utility.SqlHelper.GetSqlCharForString(SystemContext.MachineId) & " AND process_id = " & Utility.SqlHelper.GetSqlCharForString(processID) & ")"
             End If
-            Dim order = "T070DpcPlnTrxHer_1.kanri_no, T070DpcPlnTrxHer_1.meisai_no, T070DpcPlnTrxHer_1.meisai_eda_no"
-            Dim result = GetData(dAccess, 1, condition, order)
+            Dim order = "T070DpcPlnTrxHer_1.kanri_no, T070DpcPlnTrxHer_1.meisai_no, T070DpcPlnTrxHer_1.meisai_eda_no, T070DpcPlnTrxBDw.meisai_no"
+            Dim result = GetData(dAccess, 1, condition, order, True)
             result.PrimaryKey = New DataColumn() {result.Columns("primary_key")}
             For n = 2 To 3
-                Dim part = GetData(dAccess, n, condition, order)
+                Dim part = GetData(dAccess, n, condition, order, True)
                 For Each key In Keys
                     part.Columns.Remove(key)
                 Next

@@ -38,12 +38,15 @@ ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberFarDic (com_member_id, com_pc_id, far_mot_cd, apl_stt_ymd, apl_tmt_ymd, mot_far_nm, opt_fix_dat_kbn,
     shop_cop_cd, shop_cd, LbrCorCod, LbrOBsCod, toroku_ymd, koshin_ymd) VALUES
-    ('M0001', 'P01', 'F01', 20000101, 99991231, '本社料金', '0', '1000', '131001', '1000', '131001', now(), now())
+    ('M0001', 'P01', 'F01', 20000101, 99991231, '本社料金', '0', '1000', '131001', '1000', '131001', now(), now()),
+    ('M0002', 'P002', 'F21', 20000101, 99991231, '連携料金', '0', '1000', '131003', '1000', '131003', now(), now())
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberFarPdtDic (com_member_id, com_pc_id, far_mot_cd, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd, ent_cod, bes_cod, dep001_cod, dep002_cod) VALUES
     ('M0001', 'P01', 'F01', '00101', 20000101, 99991231, '1310010001', '000001', '0000000001', '000001'),
-    ('M0001', 'P01', 'F01', '00301', 20000101, 99991231, '1310010001', '000001', '0000000001', '000002')
+    ('M0001', 'P01', 'F01', '00301', 20000101, 99991231, '1310010001', '000001', '0000000001', '000002'),
+    ('M0002', 'P002', 'F21', '00101', 20000101, 99991231, '1310030001', '000001', '0000000001', '000001'),
+    ('M0002', 'P002', 'F21', '00301', 20000101, 99991231, '1310030001', '000001', '0000000001', '000002')
 ON CONFLICT DO NOTHING;
 
 -- 支店連携の連携先店舗
