@@ -70,7 +70,8 @@ Public Module Program
     ''' DataAccess の引数には共有の接続を渡し（マスタ・クライアントの取得と反映を除き、その処理を一つのトランザクションで
     ''' 行い、正常なら確定）、ExecuteFlg には残りの引数で名指しした項目を True にして渡す。送信データ（sendData）は
     ''' メニューと同じく先にバージョン確認をして得る（MasterDownload・TableUpdate はマスタ、ClientSetupDownload は
-    ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。
+    ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。ログイン時のセンター日時を
+    ''' 読む入口（ServerToiawase・TsuisekiInfoStatus・CollectSeisanInfo）は、ログイン画面と同じく先にログイン情報を送る。
     ''' </summary>
     Public Function RunCenterService(args As String()) As Object
         Dim action = If(args.Length > 0, args(0), String.Empty)
@@ -81,6 +82,7 @@ Public Module Program
             Console.Error.WriteLine(message)
             Return message
         End If
+        If SystemContext.centerSysDate = String.Empty AndAlso {"ServerToiawase", "TsuisekiInfoStatus", "CollectSeisanInfo"}.Contains(action) Then CenterServiceAction.LoginInfoSend()
         Dim rest As New Queue(Of String)(args.Skip(1))
         Dim access As DataAccess = Nothing
         Dim values As New List(Of Object)
