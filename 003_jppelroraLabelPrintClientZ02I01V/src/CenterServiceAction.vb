@@ -962,8 +962,8 @@ Public Class CenterServiceAction
                 '出荷元
                 Dim dv As System.Data.DataView = New System.Data.DataView(sendData, "not syuyaku_kanri_no is null", "kanri_no", System.Data.DataViewRowState.CurrentRows)
                 ' SetWorkData stores the consolidation numbers in the work table and returns an IN
-                ' filter on them, or "" when there are none. " OR " is inserted only when the
-                ' first filter is non-empty.
+                ' filter on them, or "" when there are none. " OR " is inserted only when both
+                ' filters are non-empty.
                 wheresb7 = wheresb7 & SetWorkData("syuyaku_kanri_no", dv.ToTable(True, New String() {"syuyaku_kanri_no"}))
 
                 If Not wheresb7.Equals(String.Empty) Then
@@ -972,7 +972,7 @@ Public Class CenterServiceAction
 
                 '手入力出荷元
                 dv = New System.Data.DataView(sendData, "syuyaku_kanri_no is null and not yuso_kosu_syuyaku_no is null", "kanri_no", System.Data.DataViewRowState.CurrentRows)
-                wheresb7 = wheresb7 & wheresb8 & SetWorkData("yuso_kosu_syuyaku_no", dv.ToTable(True, New String() {"yuso_kosu_syuyaku_no"}))
+                wheresb7 = wheresb7 & If(dv.Count = 0, String.Empty, wheresb8) & SetWorkData("yuso_kosu_syuyaku_no", dv.ToTable(True, New String() {"yuso_kosu_syuyaku_no"}))
 
                 If Not wheresb7.Equals(String.Empty) Then
 

@@ -265,7 +265,7 @@ Namespace Entity
 
         ''' <summary>
         ''' 行クラスの項目のうち表にある列を挿入（isInsert）またはキーで更新する。Nothing の項目と except の列は書かず、
-        ''' 文字列以外の列の空文字は NULL にする。
+        ''' 空文字は NULL にする（送り手の NULL は空の要素で届く）。
         ''' </summary>
         Friend Shared Sub WriteRow(dAccess As DataAccess, tableName As String, row As Object, keyColumns As String(), isInsert As Boolean, Optional except As String() = Nothing)
             Dim schema As New DataTable
@@ -280,8 +280,7 @@ Namespace Entity
                 " WHERE " & String.Join(" AND ", keyColumns.Select(Function(k) k & " = :" & k)))
             Using query = dAccess.CreatePreparedQuery(sql)
                 For Each pair In values
-                    Dim isText = schema.Columns(pair.Key).DataType Is GetType(String)
-                    query.SetString(pair.Key, If(pair.Value = String.Empty AndAlso Not isText, Nothing, pair.Value))
+                    query.SetString(pair.Key, If(pair.Value = String.Empty, Nothing, pair.Value))
                 Next
                 query.ExecuteNoQuery()
             End Using

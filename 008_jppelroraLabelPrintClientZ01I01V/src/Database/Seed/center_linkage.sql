@@ -57,7 +57,8 @@ ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberPdtBchShpLnkageDic (com_member_id, com_pc_id, login_user_id, lin_shop_seq, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd,
     ent_cod, bes_cod, dep001_cod, dep002_cod) VALUES
-    ('M0001', 'P01', 'U001', '01', '00101', 20000101, 99991231, '1310020001', '000001', '0000000001', '000003')
+    ('M0001', 'P01', 'U001', '01', '00101', 20000101, 99991231, '1310020001', '000001', '0000000001', '000003'),
+    ('M0001', 'P01', 'U001', '01', '00301', 20000101, 99991231, '1310020001', '000001', '0000000001', '000004')
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T060LPMember (LblPrtMemberNum, RcdAplSttYmd, RcdAplTmtYmd, MemberInChrgBchShpCod, SysDelFlg) VALUES
