@@ -55,6 +55,7 @@ Public Module Program
     ''' 行い、正常なら確定）、ExecuteFlg には残りの引数で名指しした項目を True にして渡す。送信データ（sendData）は
     ''' メニューと同じく先にバージョン確認をして得る（MasterDownload・TableUpdate はマスタ、ClientSetupDownload は
     ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。
+    ''' ログイン時のセンター日時を使う入口（追跡状況・一括送金・サーバー問合せ）は、ログインと同じく先にユーザー一覧を送る。
     ''' </summary>
     Public Function RunCenterService(args As String()) As Object
         Dim action = If(args.Length > 0, args(0), String.Empty)
@@ -64,6 +65,13 @@ Public Module Program
             Dim message = "CenterServiceAction に入口 " & action & " がありません。"
             Console.Error.WriteLine(message)
             Return message
+        End If
+        If SystemContext.centerSysDate = String.Empty AndAlso {"TsuisekiInfoStatus", "CollectSeisanInfo", "ServerToiawase"}.Contains(action) Then
+            Dim login = CenterServiceAction.LoginInfoSend()
+            If login <> String.Empty Then
+                Console.WriteLine(login)
+                Return login
+            End If
         End If
         Dim rest As New Queue(Of String)(args.Skip(1))
         Dim access As DataAccess = Nothing

@@ -110,7 +110,7 @@ Public Class PCHanbetsuCDNewReq
         If SystemContext.SysInfo.SQLType = 1 Then
             strManagementObject = SystemContext.SysInfo.ApplicationDrive
         Else
-            strManagementObject = Environment.SystemDirectory.Substring(0, 2)
+            strManagementObject = Left(Environment.SystemDirectory, 2)
         End If
 
         '要求データ作成

@@ -22,8 +22,10 @@ Namespace Byd.Connection
 
         ''' <summary>
         ''' Access writes "UPDATE T SET T.col = …"; PostgreSQL takes the SET columns without the table name.
+        ''' Access's Now() is the clock when it runs; PostgreSQL's now() stays at the transaction's start.
         ''' </summary>
         Private Shared Function ToPostgreSql(sql As String) As String
+            sql = Regex.Replace(sql, "\bNow\(\)", "clock_timestamp()", RegexOptions.IgnoreCase)
             Dim update = Regex.Match(sql, "^\s*UPDATE\s+(\w+)\s+SET\b(.*?)(\bWHERE\b|$)", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             If Not update.Success Then Return sql
             Dim setList = Regex.Replace(update.Groups(2).Value, "\b" & update.Groups(1).Value & "\.(\w+\s*=)", "$1", RegexOptions.IgnoreCase)

@@ -6,6 +6,7 @@
 '   tsuiseki/deleted.csv     tracking-number ranges the center deleted: ShikibetsuCD,KamotsuShohinCD,
 '                            From,To[,split From,To,ExpirationDate,TsuisekiLoop,TsuisekiClass]
 '   received/<InterfaceCategory>/…                          what the clients posted (written here)
+'   tsuiseki/…, pc/…, members/…  tracking numbers, statuses, settlements, PCs and users (see CenterTracking)
 ' Replies: root element per interface with CenterSysDate, ReturnCD, ErrorInfo and AdTsuutiFlg; files
 ' go as parts of an unquoted multipart boundary, zipped in two layers (outer zip with the member's
 ' password holding an inner zip of the same name).
@@ -15,7 +16,7 @@ Imports System.Text
 Imports System.Xml
 Imports Ionic.Zip
 
-Public Class CenterHost
+Partial Public Class CenterHost
     Implements IDisposable
 
     Private ReadOnly m_Listener As New HttpListener()
@@ -78,18 +79,24 @@ Public Class CenterHost
         Dim request As New XmlDocument()
         request.LoadXml(fields("BODY"))
         Dim category = Text(request, "InterfaceCategory")
-        Dim member = Text(request, "MemberNo")
+        Dim member = Text(request, "MemberNo"), pc = Text(request, "PCID")
         Keep(category, "request.xml", Encoding.UTF8.GetBytes(fields("BODY")))
         For Each file In files
             Keep(category, file.Key, file.Value)
         Next
-        Console.WriteLine(Date.Now.ToString("HH:mm:ss") & " " & category & " from " & member & "/" & Text(request, "PCID"))
+        Console.WriteLine(Date.Now.ToString("HH:mm:ss") & " " & category & " from " & member & "/" & pc)
 
         Dim reply As Reply
         Select Case category
             Case "133406H10I01" : reply = VersionInfo(request)
             Case "133406H20I01" : reply = Master(request, member)
             Case "133406H20I02" : reply = ClientSetUp(request, member)
+            Case "133406H10I02" : reply = OverlapCheck(request, member, pc)
+            Case "133406H20I03" : reply = TsuisekiNoNew(request, member, pc)
+            Case "133406H20I04" : reply = Updates(request, member, "TsuisekiInfoStatusNewResInfo", "TsuisekiInfoStatusResultInfo", "status.csv", "TsuisekiStatusUpdate")
+            Case "133406H20I05" : reply = Updates(request, member, "CollectSeisanInfoNewResInfo", "CollectSeisanInfoResultInfo", "seisan.csv", "RenrakuDate")
+            Case "133406H30I01" : reply = PCHanbetsuCD(request, member, pc)
+            Case "133406H30I03" : reply = SoftMember(request, member, pc, files)
             Case Else
                 reply = New Reply(request.DocumentElement.Name.Replace("Req", "Res"))
                 reply.Fail("8999", "このインターフェイス（" & category & "）にはセンターの代わりが応答しません。")

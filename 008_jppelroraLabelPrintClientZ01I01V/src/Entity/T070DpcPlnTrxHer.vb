@@ -141,9 +141,9 @@ Namespace Entity
             End Using
         End Function
 
-        ''' <summary>追跡状況（ステータス、引受・配達完了・事故の日時）を出荷に反映する</summary>
+        ''' <summary>追跡状況（最新ステータス→集約、補助ステータス→明細、引受・配達完了・事故の日時）を出荷に反映する</summary>
         Public Shared Sub UpdateTsuisekiNo(dAccess As DataAccess, kanriNo As String, statusRow As DataRow, acdStatusLbkXst As String)
-            SetColumns(dAccess, kanriNo, "3", {"hai_statusmeisai_cd", "hai_statussyuyaku_cd", "khikiuke_sagyo_ymd", "haikan_sagyo_ymd", "jiko_sagyo_ymd"},
+            SetColumns(dAccess, kanriNo, "3", {"hai_statussyuyaku_cd", "hai_statusmeisai_cd", "khikiuke_sagyo_ymd", "haikan_sagyo_ymd", "jiko_sagyo_ymd"},
                        {Field(statusRow, "TsuisekiInfoStatusCD"), Field(statusRow, "TsuisekiStatusHojoCD"), DateField(statusRow, "HikiukeDate"),
                         DateField(statusRow, "HikanDate"), DateField(statusRow, "JikoDate")})
         End Sub
@@ -154,10 +154,10 @@ Namespace Entity
             SetColumns(dAccess, kanriNo, "3", {"jiko_sagyo_ymd"}, {DateField(statusRow, "JikoDate")})
         End Sub
 
-        ''' <summary>入金済みの代引送金情報（送金区分・入金日）を出荷に反映する</summary>
+        ''' <summary>入金済みの一括送金情報（送金額・入金日・経理日・決済種別）を出荷に反映する</summary>
         Public Shared Sub UpdDaibikiSokinJyoho(dAccess As DataAccess, kanriNo As String, seisanRow As DataRow)
-            SetColumns(dAccess, kanriNo, "3", {"daibiki_sokin_kbn", "matome_nyukin_ymd", "daibikisokin_sagyo_ymd"},
-                       {Field(seisanRow, "NyukinStatus"), Field(seisanRow, "NyukinDate"), Now()})
+            SetColumns(dAccess, kanriNo, "3", {"matome_sokin_amn", "matome_nyukin_ymd", "matome_keiri_ymd", "matome_kessai_sbt", "daibikisokin_sagyo_ymd"},
+                       {Field(seisanRow, "SokinPrice"), Field(seisanRow, "NyukinDate"), Field(seisanRow, "KeiriDate"), Field(seisanRow, "KessaiSbt"), Now()})
         End Sub
 
         Public Shared Sub UpdateRenkeisosinYMD(dAccess As DataAccess, kanriNo As String)
