@@ -189,7 +189,7 @@ Public Class CenterServiceTests
         Return If(Directory.Exists(folder), Directory.GetFiles(folder, "*request.xml"), New String() {})
     End Function
 
-    Private Shared Function FreePort() As Integer
+    Friend Shared Function FreePort() As Integer
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
@@ -197,7 +197,7 @@ Public Class CenterServiceTests
         Return port
     End Function
 
-    Private Shared Sub Sql(text As String, ParamArray nameValues As String())
+    Friend Shared Sub Sql(text As String, ParamArray nameValues As String())
         Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
             For i = 0 To nameValues.Length - 1 Step 2
                 query.SetString(nameValues(i), nameValues(i + 1))
@@ -206,7 +206,7 @@ Public Class CenterServiceTests
         End Using
     End Sub
 
-    Private Shared Function Value(text As String, ParamArray nameValues As String()) As String
+    Friend Shared Function Value(text As String, ParamArray nameValues As String()) As String
         Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
             For i = 0 To nameValues.Length - 1 Step 2
                 query.SetString(nameValues(i), nameValues(i + 1))
