@@ -11,7 +11,8 @@ Public Module Program
     Friend ReadOnly Programs As New Dictionary(Of String, Func(Of String(), Integer)) From {
         {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))},
         {"Z02I01V01", Function(a) If(IsSuccess(RunCenterService(a)), 0, 1)},
-        {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))}
+        {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))},
+        {"420107I01P01V01", Function(a) ShowForm(OpenReportPrintForm(a))}
     }
 
     <STAThread>
@@ -40,6 +41,11 @@ Public Module Program
     Public Function OpenMailSettingsForm(args As String()) As Form
         Return New MailSettings.MailSettingsForm(SystemContext.LoginGroupID, SystemContext.LoginUserID,
             SystemContext.LoginUserNM, SystemContext.ComMemberID, SystemContext.ComPcID)
+    End Function
+
+    ''' <summary>帳票印刷（引数は起動元のプログラムIDと印刷する出荷の管理番号）</summary>
+    Public Function OpenReportPrintForm(args As String()) As Form
+        Return New DeliveryLabels.ReportPrintForm(args.Skip(1).ToList(), If(args.Length > 0, args(0), String.Empty))
     End Function
 
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>

@@ -560,7 +560,7 @@ Public Class LabelReportRepository
                                         ByVal argSortInfo As DataTable, _
                                         ByVal argTsuisekiNo As DataTable)
 
-        Dim report As New ReceiptPrintData
+        Dim report As New Ent420107I01R07
 
         Dim dtReport As DataTable = report.GetPrintData(juryoshoID, argCondition, argSortInfo, argTsuisekiNo)
 
@@ -667,7 +667,7 @@ Public Class LabelReportRepository
 #Region "配達時間帯指定郵便控"
     Public Shared Sub Print420107I01R14(ByVal juryoshoID As String, _
                                         ByVal argCondition As DataTable)
-        Dim repSubBack As New ReceiptLabelReportData
+        Dim repSubBack As New Ent420107I01R14
 
         Dim dtReportBack As DataTable = repSubBack.GetPrintData(juryoshoID, _
                                                                 argCondition)

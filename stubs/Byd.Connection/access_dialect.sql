@@ -19,3 +19,6 @@ CREATE OR REPLACE FUNCTION clng(text) RETURNS bigint
 -- Access concatenates text with "+".
 DROP OPERATOR IF EXISTS + (text, text);
 CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
+-- Access Str(number): the number as text, with a leading space when it is not negative.
+CREATE OR REPLACE FUNCTION str(numeric) RETURNS text
+    LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN $1 < 0 THEN '''' ELSE '' '' END || $1::text';

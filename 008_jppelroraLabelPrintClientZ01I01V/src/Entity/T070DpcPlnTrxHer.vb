@@ -69,6 +69,49 @@ Namespace Entity
         ''' <summary>直近の業務処理で起きた例外</summary>
         Public Shared Property BizEx As Exception
 
+        ''' <summary>出荷1件の内容（ヘッダ）</summary>
+        Public Structure T070DpcPlnTrxData
+            Public Head As HeadRow
+        End Structure
+
+        ''' <summary>ログイン中の会員・PCの管理番号の出荷（最初の明細のヘッダ）。なければ Nothing</summary>
+        Public Shared Function CreateTransactionStructure(kanriNo As String) As T070DpcPlnTrxData?
+            Dim condition = " AND T070DpcPlnTrxHer_1.com_member_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComMemberID) &
+                " AND T070DpcPlnTrxHer_1.com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComPcID) &
+                " AND T070DpcPlnTrxHer_1.kanri_no = " & Utility.SqlHelper.GetSqlCharForString(kanriNo)
+            Dim head As New HeadRow()
+            Dim found = False
+            For n = 1 To 3
+                Dim table = GetData(DataAccess.GetInstance(), n, condition, "T070DpcPlnTrxHer_1.meisai_no, T070DpcPlnTrxHer_1.meisai_eda_no")
+                If table.Rows.Count = 0 Then Return Nothing
+                For Each f In GetType(HeadRow).GetFields().Where(Function(c) table.Columns.Contains(c.Name))
+                    f.SetValue(head, If(IsDBNull(table.Rows(0)(f.Name)), Nothing, Convert.ToString(table.Rows(0)(f.Name))))
+                Next
+            Next
+            Return New T070DpcPlnTrxData With {.Head = head}
+        End Function
+
+        ''' <summary>管理番号の一覧を作業テーブル（WorkTable の CONSTANT01）に新しいキーで入れ、そのキーを返す</summary>
+        Public Shared Function InsWorkTable(kanriNoList As List(Of String)) As String
+            Dim key = Guid.NewGuid().ToString("N")
+            For Each kanriNo In kanriNoList
+                Using query = DataAccess.GetInstance().CreatePreparedQuery("INSERT INTO WorkTable (WK_KEY, CONSTANT01) VALUES (:wk_key, :constant01)")
+                    query.SetString("wk_key", key)
+                    query.SetString("constant01", kanriNo)
+                    query.ExecuteNoQuery()
+                End Using
+            Next
+            Return key
+        End Function
+
+        ''' <summary>作業テーブルからキーの行を消す</summary>
+        Public Shared Sub DelWorkTable(key As String)
+            Using query = DataAccess.GetInstance().CreatePreparedQuery("DELETE FROM WorkTable WHERE WK_KEY = :wk_key")
+                query.SetString("wk_key", key)
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
+
         ''' <summary>_1/_2/_3 を結合し、条件（" AND …"）に合う行の表 n の列と、キーをつないだ primary_key を返す。</summary>
         Private Shared Function GetData(dAccess As DataAccess, n As Integer, condition As String, orderBy As String) As DataTable
             Dim table As New DataTable

@@ -35,6 +35,18 @@ Namespace Utility
             Return String.IsNullOrWhiteSpace(value)
         End Function
 
+        ''' <summary>
+        ''' 税込み金額 amount に含まれる消費税（税率 rate ％）。端数は calcKbn が "1" なら切り上げ、"2" なら四捨五入、ほかは切り捨て。
+        ''' </summary>
+        Public Function In_Tax_Calc(amount As Long, rate As Decimal, calcKbn As String) As Decimal
+            Dim tax = amount * rate / (100D + rate)
+            Select Case calcKbn.Trim()
+                Case "1" : Return Math.Ceiling(tax)
+                Case "2" : Return Math.Round(tax, MidpointRounding.AwayFromZero)
+                Case Else : Return Math.Floor(tax)
+            End Select
+        End Function
+
         ''' <summary>ファイルがあれば削除する（読取専用も外して削除）。</summary>
         Public Sub DeleteFile(path As String)
             If Not File.Exists(path) Then Return

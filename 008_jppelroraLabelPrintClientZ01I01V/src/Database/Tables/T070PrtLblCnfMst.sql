@@ -8,5 +8,6 @@ CREATE TABLE IF NOT EXISTS T070PrtLblCnfMst (
     convenience_uketori_kbn varchar DEFAULT '0',
     ittai_picking_kbn varchar DEFAULT '0',
     ittai_paid_kbn varchar DEFAULT '0',
+    yobi2_kbn varchar,
     PRIMARY KEY (com_member_id, com_pc_id, login_user_id, comprint_no)
 );

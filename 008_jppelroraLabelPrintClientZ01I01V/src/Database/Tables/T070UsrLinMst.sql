@@ -6,6 +6,10 @@ CREATE TABLE IF NOT EXISTS T070UsrLinMst (
     login_group_id varchar,
     login_group_nm varchar,
     del_kbn varchar DEFAULT '0',
+    betsunou_sashidashihyo_prt_kbn varchar,
+    kounou_sashidashihyo_prt_kbn varchar,
+    seikyu_tax_calc_kbn varchar,
+    reduced_tax_calc_kbn varchar,
     toroku_ymd timestamp,
     koshin_ymd timestamp,
     PRIMARY KEY (com_member_id, com_pc_id, login_user_id)

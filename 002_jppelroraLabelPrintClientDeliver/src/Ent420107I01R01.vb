@@ -10,7 +10,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 ''' Report data for the summary of prepared postal items, grouped by sender and postage class,
 ''' with rows numbered for page breaks.
 ''' </summary>
-Public Class LabelReportData
+Public Class Ent420107I01R01
 	Inherits EntReportDataBase
 
        ''' <summary>

@@ -10,7 +10,7 @@ Imports System
 ''' ピッキングリストのレポートデータエンティティクラスの定義
 ''' </summary>
 ''' <remarks></remarks>
-Public Class PickingListReportData
+Public Class Ent420107I01R11
     Inherits EntReportDataBase
 
     ''' <summary>

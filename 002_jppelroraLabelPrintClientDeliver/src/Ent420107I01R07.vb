@@ -11,7 +11,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 ''' on-screen list, GetPrintData serves the actual print run, and UpdatePrintData stamps the issued
 ''' receipt ID onto the printed shipments.
 ''' </summary>
-Public Class ReceiptPrintData
+Public Class Ent420107I01R07
     Inherits EntReportDataBase
 
 #Region "一覧表データ取得"
@@ -707,7 +707,7 @@ Public Class ReceiptPrintData
 
             Dim dt2 As DataTable
 
-            Dim dataEntReportDatadepo1 As New LabelReportData
+            Dim dataEntReportDatadepo1 As New Ent420107I01R01
             dt2 = dataEntReportDatadepo1.GetOfficeName(entCod, BEsCod, Dep001Cod, Dep002Cod)
 
             ' If no office row is found, the codes are still returned but all names, the zip and

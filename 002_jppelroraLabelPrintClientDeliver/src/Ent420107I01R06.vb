@@ -5,7 +5,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01
 ''' <summary>
 ''' 420107 個別帳票（郵便物ラベル）データ取得処理クラス
 ''' </summary>
-Public Class ShippingLabelReportData2
+Public Class Ent420107I01R06
     Inherits EntReportDataBase
 
 #Region " メソッド定義 "
@@ -162,10 +162,8 @@ Public Class ShippingLabelReportData2
             sb.AppendLine("           )LEFT OUTER JOIN T021Office AS OFI                    ")
             sb.AppendLine("            ON (OFI.CorCod = MFD.shop_cop_cd                     ")
             sb.AppendLine("            AND OFI.OBsCod = MFD.shop_cd                         ")
-            ' Unlike the MLD and MFD range checks above, the OFI bounds are compared as quoted
-            ' literals.
-            sb.AppendLine("            AND OFI.RcdAplSttYmd <='" & Utility.SqlHelper.ConvertSqlDataToLng() & "'")
-            sb.AppendLine("            AND OFI.RcdAplTmtYmd >='" & Utility.SqlHelper.ConvertSqlDataToLng() & "')")
+            sb.AppendLine("            AND OFI.RcdAplSttYmd <=" & Utility.SqlHelper.ConvertSqlDataToLng())
+            sb.AppendLine("            AND OFI.RcdAplTmtYmd >=" & Utility.SqlHelper.ConvertSqlDataToLng() & ")")
             sb.AppendLine("           )            ")
             sb.AppendLine("WHERE 1=1 ")
             sb.AppendLine(" AND H3.del_kbn = '0'                                ")
@@ -192,7 +190,7 @@ Public Class ShippingLabelReportData2
             ' aliases, and its ORDER BY keyword becomes a comma so it extends the list above.
             sb.AppendLine(GetSortString(form).Replace("T070DpcPlnTrxHer_1", "H1").Replace("T070DpcPlnTrxHer_3", "H3").Replace("ORDER BY", ","))
 
-            Using query As Priralor.Connection.PreparedQuery = Priralor.Connection.DataAccess.GetInstance().CreatePreparedQuery(sb.ToString())
+            Using query As Byd.Connection.PreparedQuery = Byd.Connection.DataAccess.GetInstance().CreatePreparedQuery(sb.ToString())
                 query.Fill(objDt)
             End Using
 

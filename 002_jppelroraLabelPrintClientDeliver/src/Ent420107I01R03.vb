@@ -6,7 +6,7 @@ Imports Byd.Connection
 ''' <summary>
 ''' ShippingSummaryData の帳票用データクラス
 ''' </summary>
-Public Class ShippingSummaryData
+Public Class Ent420107I01R03
 	Inherits EntReportDataBase
 	''' <summary>
 	''' SELECTコマンドの実行
@@ -109,8 +109,8 @@ Public Class ShippingSummaryData
 		sql.AppendLine("            LEFT OUTER JOIN  T021AddressKajo AS ADR             ")
            sql.AppendLine("            ON (ADR.AdrCod = H1.todoke_kokyaku_jis             ")
            ' Only the address record in effect today matches, with both bounds inclusive.
-           sql.AppendLine("            AND ADR.RcdAplSttYmd <='" & SqlHelper.ConvertSqlDataToLng() & "'")
-           sql.AppendLine("            AND ADR.RcdAplTmtYmd >='" & SqlHelper.ConvertSqlDataToLng() & "')")
+           sql.AppendLine("            AND ADR.RcdAplSttYmd <='" & SqlHelper.GetNowDate().ToString("yyyyMMdd") & "'")
+           sql.AppendLine("            AND ADR.RcdAplTmtYmd >='" & SqlHelper.GetNowDate().ToString("yyyyMMdd") & "')")
            sql.AppendLine("           )INNER JOIN T070DpcPlnTrxHer_2 AS H2                 ")
 		sql.AppendLine("            ON H1.com_member_id = H2.com_member_id              ")
 		sql.AppendLine("            AND H1.com_pc_id = H2.com_pc_id                     ")

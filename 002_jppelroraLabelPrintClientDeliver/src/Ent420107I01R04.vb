@@ -9,7 +9,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 ''' Fills the delivery label table with one row per kanri_no. Each row holds up to five item lines,
 ''' formatted codes and a composed handling note.
 ''' </summary>
-Public Class DeliveryLabelData
+Public Class Ent420107I01R04
     Inherits EntReportDataBase
 
     ''' <summary>レポートデータの取得メソッド</summary>

@@ -5,7 +5,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 ''' <summary>
 ''' 送り状印刷データ取得　エンティティ（複数個口の場合は摘要に個数を表示）
 ''' </summary>
-Public Class ShipmentLabelData
+Public Class Ent420107I01R05
 	Inherits EntReportDataBase
 
 	''' <summary>
@@ -157,8 +157,8 @@ Public Class ShipmentLabelData
 		buf.AppendLine("           )LEFT OUTER JOIN T021Office AS OFI                    ")
 		buf.AppendLine("            ON (OFI.CorCod = MFD.shop_cop_cd                      ")
 		buf.AppendLine("            AND OFI.OBsCod = MFD.shop_cd                         ")
-		buf.AppendLine("            AND OFI.RcdAplSttYmd <='" & SqlHelper.ConvertSqlDataToLng() & "'")
-		buf.AppendLine("            AND OFI.RcdAplTmtYmd >='" & SqlHelper.ConvertSqlDataToLng() & "')")
+		buf.AppendLine("            AND OFI.RcdAplSttYmd <=" & SqlHelper.ConvertSqlDataToLng())
+		buf.AppendLine("            AND OFI.RcdAplTmtYmd >=" & SqlHelper.ConvertSqlDataToLng() & ")")
 		buf.AppendLine("           )            ")
 		buf.AppendLine("WHERE 1=1 ")
 

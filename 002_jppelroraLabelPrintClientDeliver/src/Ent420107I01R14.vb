@@ -7,7 +7,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 ''' <summary>
 ''' 書留等一覧データクラス
 ''' </summary>
-Public Class ReceiptLabelReportData
+Public Class Ent420107I01R14
     Inherits EntReportDataBase
 
 #Region "GetKakitomeichiran : 書留等一覧取得メソッド"

@@ -6,7 +6,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01
 ''' with item, code and payment data, then enriched per row with sender and office data, remarks, QR
 ''' values and page groups.
 ''' </summary>
-Public Class ShippingLabelReportData
+Public Class Ent420107I01R02
     Inherits EntReportDataBase
 
 #Region "Mamber"

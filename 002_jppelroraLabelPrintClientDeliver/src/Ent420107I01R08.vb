@@ -8,7 +8,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Entity
 ''' Builds label rows for the selected records: one row per merged item, numbered within each
 ''' shipment, with totals and tax on each shipment's last row.
 ''' </summary>
-Public Class ShippingLabelDataLoader : Inherits EntReportDataBase
+Public Class Ent420107I01R08 : Inherits EntReportDataBase
     ''' <summary>
     ''' form supplies the kanri number list and the sort order. Errors from the query or
     ''' processing are rethrown to the caller.
