@@ -43,6 +43,17 @@ Namespace Controls
             DataSource = items
         End Sub
 
+        ''' <summary>
+        ''' 一覧の行が増減して作り直すとき、一覧の位置（DataManager.Position）の行を選んだままにする
+        ''' （Mono は作り直すと選択を外し、SelectedValue が Nothing になる）。
+        ''' </summary>
+        Protected Overrides Sub SetItemsCore(items As IList)
+            MyBase.SetItemsCore(items)
+            If DataManager IsNot Nothing AndAlso SelectedIndex = -1 AndAlso DataManager.Position >= 0 AndAlso DataManager.Position < Me.Items.Count Then
+                SelectedIndex = DataManager.Position
+            End If
+        End Sub
+
         Protected Overrides Sub OnEnter(e As EventArgs)
             If Not FocusColor.IsEmpty Then BackColor = FocusColor
             MyBase.OnEnter(e)
