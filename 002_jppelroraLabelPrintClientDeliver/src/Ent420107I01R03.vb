@@ -4,7 +4,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports Byd.Connection
 
 ''' <summary>
-''' ShippingSummaryData の帳票用データクラス
+''' 都道府県別 発送個数・料金集計表（420107I01R03）の帳票用データクラス
 ''' </summary>
 Public Class Ent420107I01R03
 	Inherits EntReportDataBase
