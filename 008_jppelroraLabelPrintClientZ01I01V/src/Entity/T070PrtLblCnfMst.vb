@@ -27,7 +27,7 @@ Namespace Entity
         ''' <summary>ログイン中のユーザーの送り状の追跡番号の区切り（"4-4-4" のような桁数の並び。なければ空）</summary>
         Public Shared Function GetYobi2Kbn(printNo As String) As String
             Dim table = GetPrintNoData(Nothing, printNo)
-            Return If(table.Rows.Count = 0, String.Empty, DBHelper.GetString(table.Rows(0)("yobi2_kbn")))
+            Return If(printNo = String.Empty OrElse table.Rows.Count = 0, String.Empty, DBHelper.GetString(table.Rows(0)("yobi2_kbn")))
         End Function
 
     End Class
