@@ -13,7 +13,8 @@ Public Module Program
         {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))},
         {"Z02I01V01", Function(a) If(IsSuccess(RunCenterService(a)), 0, 1)},
         {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))},
-        {"420107H06P01V01", Function(a) ShowForm(OpenConsolidationForm(a))}
+        {"420107H06P01V01", Function(a) ShowForm(OpenConsolidationForm(a))},
+        {"420107I01P01V01", Function(a) ShowForm(OpenReportPrintForm(a))}
     }
 
     <STAThread>
@@ -56,6 +57,11 @@ Public Module Program
         Next
         Entity.T070WrkTblFwdDat.UpdateT070WrkTblFwdDat(work, Consolidation.ConsolidationForm.FORM_ID)
         Return New Consolidation.ConsolidationForm(Consolidation.ConsolidationForm.FORM_ID, If(args.Length > 0, CInt(args(0)), 0))
+    End Function
+
+    ''' <summary>帳票印刷（引数は起動元のプログラムIDと印刷する出荷の管理番号）</summary>
+    Public Function OpenReportPrintForm(args As String()) As Form
+        Return New DeliveryLabels.ReportPrintForm(args.Skip(1).ToList(), If(args.Length > 0, args(0), String.Empty))
     End Function
 
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>
