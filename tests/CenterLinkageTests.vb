@@ -35,6 +35,7 @@ Public Class CenterLinkageTests
             Sql("DELETE FROM " & table & " WHERE com_member_id IN ('M0001', 'M0002')")
         Next
         Sql("UPDATE T070MemberDic SET env_kbn = '0', ReservOptUtlPbyFlg = '1' WHERE com_member_id IN ('M0001', 'M0002')")
+        Sql("UPDATE T070MemberLinDic SET far_mot_cd = 'F001', siten_ren_kahi_kbn = '1' WHERE com_member_id = 'M0001' AND login_user_id = 'U001'")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -90,7 +91,7 @@ Public Class CenterLinkageTests
         Shipment(Facility, "202506010001000000000011", "tsuiseki_no=123456789011", "goirai_todokemail_kbn=1", "goirai_mail1_adr=irai@example.jp",
                  "goirai_kokyaku1_nm=" & New String("郵"c, 60), "shiten_renkei_kbn=1", "lin_shop_nm=銀座店", "okyakusama_kanri_no=OK-11",
                  "goirai_kokyaku_tel=03-1111-2222", "todoke_kokyaku_tel=03-3333-4444", "syuka_kokyaku_tel=03-5555-6666", "syuka_kokyaku_zip=1040061")
-        Shipment(Facility, "202506010001000000000012", "tsuiseki_no=223456789012", "yubin_sbt=2")
+        Shipment(Facility, "202506010001000000000012", "tsuiseki_no=223456789012", "yubin_sbt=8")
 
         Assert.Equal(True, Run("ExecuteCenterLinkageAction", "YUPAC_YOYAKU", "YUBIN_YOYAKU", "MAIL_RENKEI", "SHITEN_RENKEI"))
 
@@ -122,7 +123,7 @@ Public Class CenterLinkageTests
     <Fact>
     Public Sub DataSosinSendDataAndShukkaSakiInjiInfoRunAlone()
         Shipment(Facility, "202506010001000000000011", "tsuiseki_no=123456789011", "goirai_todokemail_kbn=1", "goirai_mail1_adr=irai@example.jp")
-        Shipment(Facility, "202506010001000000000012", "tsuiseki_no=223456789012", "yubin_sbt=2", "shiten_renkei_kbn=1", "lin_shop_nm=銀座店", "okyakusama_kanri_no=OK-12",
+        Shipment(Facility, "202506010001000000000012", "tsuiseki_no=223456789012", "yubin_sbt=8", "shiten_renkei_kbn=1", "lin_shop_nm=銀座店", "okyakusama_kanri_no=OK-12",
                  "goirai_kokyaku_tel=03-1111-2222", "todoke_kokyaku_tel=03-3333-4444", "syuka_kokyaku_tel=03-5555-6666", "syuka_kokyaku_zip=1040061")
         Shipment(Facility, "20250601P002000000000013", "tsuiseki_no=323456789013", "moto_commember_id=M0002", "moto_pc_id=P002", "moto_login_group_id=G21", "moto_login_user_id=U201")
 
@@ -139,11 +140,11 @@ Public Class CenterLinkageTests
     Public Sub ServerToiawaseShowsTheCommunicationError()
         m_Center.Dispose()
         m_Center = Nothing
-        SystemContext.centerSysDate = String.Empty
-        Using boxes As New MessageBoxes(DialogResult.No, DialogResult.No)
+        SystemContext.centerSysDate = Date.Now.ToString("yyyyMMddHHmmss")
+        Using boxes As New MessageBoxes(DialogResult.No)
             Assert.Null(Run("ServerToiawase"))
-            Assert.Equal(3, boxes.Shown.Count)
-            Assert.Contains("[133406H20I04]" & vbCrLf & "サーバとの通信処理中にエラーが発生しました", boxes.Shown(2))
+            Assert.Equal(2, boxes.Shown.Count)
+            Assert.Contains("[133406H20I04]" & vbCrLf & "サーバとの通信処理中にエラーが発生しました", boxes.Shown(1))
         End Using
     End Sub
 

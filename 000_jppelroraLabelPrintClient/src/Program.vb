@@ -13,7 +13,8 @@ Public Module Program
         {"420107M29P01V01", Function(a) ShowForm(OpenOptionForm(a))},
         {"Z02I01V01", Function(a) If(IsSuccess(RunCenterService(a)), 0, 1)},
         {"420107S07P01V01", Function(a) ShowForm(OpenMailSettingsForm(a))},
-        {"420107H06P01V01", Function(a) ShowForm(OpenConsolidationForm(a))}
+        {"420107H06P01V01", Function(a) ShowForm(OpenConsolidationForm(a))},
+        {"420107I01P01V01", Function(a) ShowForm(OpenReportPrintForm(a))}
     }
 
     <STAThread>
@@ -58,6 +59,11 @@ Public Module Program
         Return New Consolidation.ConsolidationForm(Consolidation.ConsolidationForm.FORM_ID, If(args.Length > 0, CInt(args(0)), 0))
     End Function
 
+    ''' <summary>帳票印刷（引数は起動元のプログラムIDと印刷する出荷の管理番号）</summary>
+    Public Function OpenReportPrintForm(args As String()) As Form
+        Return New DeliveryLabels.ReportPrintForm(args.Skip(1).ToList(), If(args.Length > 0, args(0), String.Empty))
+    End Function
+
     ''' <summary>画面を開き、閉じられるまで待つ。</summary>
     Private Function ShowForm(form As Form) As Integer
         If form Is Nothing OrElse form.IsDisposed Then Return 1
@@ -70,8 +76,8 @@ Public Module Program
     ''' DataAccess の引数には共有の接続を渡し（マスタ・クライアントの取得と反映を除き、その処理を一つのトランザクションで
     ''' 行い、正常なら確定）、ExecuteFlg には残りの引数で名指しした項目を True にして渡す。送信データ（sendData）は
     ''' メニューと同じく先にバージョン確認をして得る（MasterDownload・TableUpdate はマスタ、ClientSetupDownload は
-    ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。ログイン時のセンター日時を
-    ''' 読む入口（ServerToiawase・TsuisekiInfoStatus・CollectSeisanInfo）は、ログイン画面と同じく先にログイン情報を送る。
+    ''' クライアント）。login_user_id はログインユーザー、ほかの文字列の引数は残りの引数を順に渡す。
+    ''' ログイン時のセンター日時を使う入口（追跡状況・一括送金・サーバー問合せ）は、ログインと同じく先にユーザー一覧を送る。
     ''' </summary>
     Public Function RunCenterService(args As String()) As Object
         Dim action = If(args.Length > 0, args(0), String.Empty)
@@ -82,7 +88,13 @@ Public Module Program
             Console.Error.WriteLine(message)
             Return message
         End If
-        If SystemContext.centerSysDate = String.Empty AndAlso {"ServerToiawase", "TsuisekiInfoStatus", "CollectSeisanInfo"}.Contains(action) Then CenterServiceAction.LoginInfoSend()
+        If SystemContext.centerSysDate = String.Empty AndAlso {"TsuisekiInfoStatus", "CollectSeisanInfo", "ServerToiawase"}.Contains(action) Then
+            Dim login = CenterServiceAction.LoginInfoSend()
+            If login <> String.Empty Then
+                Console.WriteLine(login)
+                Return login
+            End If
+        End If
         Dim rest As New Queue(Of String)(args.Skip(1))
         Dim access As DataAccess = Nothing
         Dim values As New List(Of Object)

@@ -22,8 +22,6 @@ CREATE OR REPLACE FUNCTION cstr(anyelement) RETURNS text
 -- Access concatenates text with "+".
 DROP OPERATOR IF EXISTS + (text, text);
 CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat);
--- Access Now() reads the clock; PostgreSQL's now() keeps the transaction's start, so code waiting inside a
--- transaction for the next second would wait for ever. public.now() reads the clock and is found first.
-CREATE OR REPLACE FUNCTION public.now() RETURNS timestamptz
-    LANGUAGE sql VOLATILE AS 'SELECT clock_timestamp()';
-DO $$ BEGIN EXECUTE 'ALTER DATABASE ' || quote_ident(current_database()) || ' SET search_path = public, pg_catalog'; END $$;
+-- Access Str(number): the number as text, with a leading space when it is not negative.
+CREATE OR REPLACE FUNCTION str(numeric) RETURNS text
+    LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN $1 < 0 THEN '''' ELSE '' '' END || $1::text';

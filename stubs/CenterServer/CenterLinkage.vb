@@ -142,7 +142,7 @@ Partial Public Class CenterHost
             For Each upload In Directory.GetFiles(uploadFolder, "upload_*.zip").OrderBy(Function(f) f, StringComparer.Ordinal)
                 Dim parts = Path.GetFileNameWithoutExtension(upload).Split("_"c)
                 Dim member = parts(1), pc = parts(2)
-                Dim entries = Unzip(File.ReadAllBytes(upload), String.Empty)
+                Dim entries = ZipEntries(File.ReadAllBytes(upload), String.Empty)
                 Dim request As New XmlDocument()
                 request.Load(New MemoryStream(entries.First(Function(e) e.Key.StartsWith("send_")).Value))
                 Dim reply = If(request.DocumentElement.Name = "BlockWebservicesInfo",
@@ -192,8 +192,8 @@ Partial Public Class CenterHost
 
     ''' <summary>The entries of a zip made as Pack makes it.</summary>
     Private Shared Function Unpack(data As Byte(), password As String) As Dictionary(Of String, Byte())
-        Dim entries = Unzip(data, password)
-        Return If(s_Offline, entries, Unzip(entries.Values.Single(), String.Empty))
+        Dim entries = ZipEntries(data, password)
+        Return If(s_Offline, entries, ZipEntries(entries.Values.Single(), String.Empty))
     End Function
 
     Private Shared Function Zip(password As String, entries As Dictionary(Of String, Byte())) As Byte()
@@ -207,7 +207,7 @@ Partial Public Class CenterHost
         End Using
     End Function
 
-    Private Shared Function Unzip(data As Byte(), password As String) As Dictionary(Of String, Byte())
+    Private Shared Function ZipEntries(data As Byte(), password As String) As Dictionary(Of String, Byte())
         Dim entries As New Dictionary(Of String, Byte())
         Using archive = ZipFile.Read(New MemoryStream(data))
             If password <> String.Empty Then archive.Password = password

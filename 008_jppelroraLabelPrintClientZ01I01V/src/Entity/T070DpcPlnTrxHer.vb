@@ -69,6 +69,49 @@ Namespace Entity
         ''' <summary>直近の業務処理で起きた例外</summary>
         Public Shared Property BizEx As Exception
 
+        ''' <summary>出荷1件の内容（ヘッダ）</summary>
+        Public Structure T070DpcPlnTrxData
+            Public Head As HeadRow
+        End Structure
+
+        ''' <summary>ログイン中の会員・PCの管理番号の出荷（最初の明細のヘッダ）。なければ Nothing</summary>
+        Public Shared Function CreateTransactionStructure(kanriNo As String) As T070DpcPlnTrxData?
+            Dim condition = " AND T070DpcPlnTrxHer_1.com_member_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComMemberID) &
+                " AND T070DpcPlnTrxHer_1.com_pc_id = " & Utility.SqlHelper.GetSqlCharForString(SystemContext.ComPcID) &
+                " AND T070DpcPlnTrxHer_1.kanri_no = " & Utility.SqlHelper.GetSqlCharForString(kanriNo)
+            Dim head As New HeadRow()
+            Dim found = False
+            For n = 1 To 3
+                Dim table = GetData(DataAccess.GetInstance(), n, condition, "T070DpcPlnTrxHer_1.meisai_no, T070DpcPlnTrxHer_1.meisai_eda_no")
+                If table.Rows.Count = 0 Then Return Nothing
+                For Each f In GetType(HeadRow).GetFields().Where(Function(c) table.Columns.Contains(c.Name))
+                    f.SetValue(head, If(IsDBNull(table.Rows(0)(f.Name)), Nothing, Convert.ToString(table.Rows(0)(f.Name))))
+                Next
+            Next
+            Return New T070DpcPlnTrxData With {.Head = head}
+        End Function
+
+        ''' <summary>管理番号の一覧を作業テーブル（WorkTable の CONSTANT01）に新しいキーで入れ、そのキーを返す</summary>
+        Public Shared Function InsWorkTable(kanriNoList As List(Of String)) As String
+            Dim key = Guid.NewGuid().ToString("N")
+            For Each kanriNo In kanriNoList
+                Using query = DataAccess.GetInstance().CreatePreparedQuery("INSERT INTO WorkTable (WK_KEY, CONSTANT01) VALUES (:wk_key, :constant01)")
+                    query.SetString("wk_key", key)
+                    query.SetString("constant01", kanriNo)
+                    query.ExecuteNoQuery()
+                End Using
+            Next
+            Return key
+        End Function
+
+        ''' <summary>作業テーブルからキーの行を消す</summary>
+        Public Shared Sub DelWorkTable(key As String)
+            Using query = DataAccess.GetInstance().CreatePreparedQuery("DELETE FROM WorkTable WHERE WK_KEY = :wk_key")
+                query.SetString("wk_key", key)
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
+
         ''' <summary>送信する明細（商品行）の列</summary>
         Private Shared ReadOnly LineColumns As String() = {"shohin_cd", "shohin_nm", "shohin_suryo", "shohin_jyuryo", "shohin_tanka", "shohin_kingaku", "shohin_biko01", "shohin_biko02",
             "shohin_biko03", "shohin_biko04", "shohin_biko05", "shohin_biko06", "shohin_biko07", "shohin_biko08", "shohin_biko09", "shohin_biko10", "tax_rate_kbn"}
@@ -157,9 +200,9 @@ Namespace Entity
             End Using
         End Function
 
-        ''' <summary>追跡状況（ステータス、引受・配達完了・事故の日時）を出荷に反映する</summary>
+        ''' <summary>追跡状況（最新ステータス→集約、補助ステータス→明細、引受・配達完了・事故の日時）を出荷に反映する</summary>
         Public Shared Sub UpdateTsuisekiNo(dAccess As DataAccess, kanriNo As String, statusRow As DataRow, acdStatusLbkXst As String)
-            SetColumns(dAccess, kanriNo, "3", {"hai_statusmeisai_cd", "hai_statussyuyaku_cd", "khikiuke_sagyo_ymd", "haikan_sagyo_ymd", "jiko_sagyo_ymd"},
+            SetColumns(dAccess, kanriNo, "3", {"hai_statussyuyaku_cd", "hai_statusmeisai_cd", "khikiuke_sagyo_ymd", "haikan_sagyo_ymd", "jiko_sagyo_ymd"},
                        {Field(statusRow, "TsuisekiInfoStatusCD"), Field(statusRow, "TsuisekiStatusHojoCD"), DateField(statusRow, "HikiukeDate"),
                         DateField(statusRow, "HikanDate"), DateField(statusRow, "JikoDate")})
         End Sub
@@ -170,10 +213,10 @@ Namespace Entity
             SetColumns(dAccess, kanriNo, "3", {"jiko_sagyo_ymd"}, {DateField(statusRow, "JikoDate")})
         End Sub
 
-        ''' <summary>入金済みの代引送金情報（送金区分・入金日）を出荷に反映する</summary>
+        ''' <summary>入金済みの一括送金情報（送金額・入金日・経理日・決済種別）を出荷に反映する</summary>
         Public Shared Sub UpdDaibikiSokinJyoho(dAccess As DataAccess, kanriNo As String, seisanRow As DataRow)
-            SetColumns(dAccess, kanriNo, "3", {"daibiki_sokin_kbn", "matome_nyukin_ymd", "daibikisokin_sagyo_ymd"},
-                       {Field(seisanRow, "NyukinStatus"), Field(seisanRow, "NyukinDate"), Now()})
+            SetColumns(dAccess, kanriNo, "3", {"matome_sokin_amn", "matome_nyukin_ymd", "matome_keiri_ymd", "matome_kessai_sbt", "daibikisokin_sagyo_ymd"},
+                       {Field(seisanRow, "SokinPrice"), Field(seisanRow, "NyukinDate"), Field(seisanRow, "KeiriDate"), Field(seisanRow, "KessaiSbt"), Now()})
         End Sub
 
         Public Shared Sub UpdateRenkeisosinYMD(dAccess As DataAccess, kanriNo As String)

@@ -8,6 +8,11 @@ Namespace Entity
     ''' </summary>
     Public Class T070Numbering
 
+        ''' <summary>採番区分 kind の次の番号（初めは 1）を払い出す。共有の接続で書く。</summary>
+        Public Shared Function GetNo(kind As String) As Integer
+            Return GetNo(DataAccess.GetInstance(), kind)
+        End Function
+
         ''' <summary>採番区分 kind の次の番号（初めは 1）を払い出す。da のトランザクションの中で書く。</summary>
         Public Shared Function GetNo(da As DataAccess, kind As String) As Integer
             Const Key As String = " WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND numbering_kbn = :numbering_kbn"

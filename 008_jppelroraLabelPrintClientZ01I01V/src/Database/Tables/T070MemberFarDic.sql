@@ -1,4 +1,4 @@
--- 会員料金辞書: 会員・PCの料金元コードごとの委託・取次店コード、マスタ更新で T060 から作る
+-- 会員料金辞書: 会員・PCの料金元コードごとの料金（任意固定データ区分 opt_fix_dat_kbn ほか）、マスタ更新で T060 から作る
 CREATE TABLE IF NOT EXISTS T070MemberFarDic (
     com_member_id varchar NOT NULL,
     com_pc_id varchar NOT NULL,

@@ -1,4 +1,4 @@
--- 会員料金商品辞書: 料金元コード・貨物商品ごとの事業所コード（ent/bes/dep001/dep002）、マスタ更新で T060 から作る
+-- 会員料金商品辞書（会員・PC・料金元・貨物商品コードごとのお客様コードと料金支払方法、適用期間は yyyymmdd の数値）
 CREATE TABLE IF NOT EXISTS T070MemberFarPdtDic (
     com_member_id varchar NOT NULL,
     com_pc_id varchar NOT NULL,
