@@ -30,10 +30,11 @@ INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_y
     ('M0002', 'P002', 'U201', 20000101, 99991231, '連携 次郎', 'F21', '0', '0', '0')
 ON CONFLICT DO NOTHING;
 
--- 種別の組 → 貨物商品（ゆうパック 601 は貨物商品コード 101、郵便 801 は 801 で郵便種別コード 21010）
+-- 種別の組 → 貨物商品（ゆうパック 601 は貨物商品コード 101、チルドゆうパック 602 は 102、郵便 801 は 801 で郵便種別コード 21010）
 INSERT INTO T070ConvrnPslClaCgoPdt (yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, label_print_shohin_cd,
     kamotsu_shohin_cd, tyui_cd, yubin_sbt_cd) VALUES
     ('0', '0', '0', '0', '0', '601', '101', '00', ''),
+    ('0', '1', '0', '0', '0', '602', '102', '00', ''),
     ('8', '0', '0', '0', '0', '801', '801', '00', '21010')
 ON CONFLICT DO NOTHING;
 
@@ -46,6 +47,7 @@ ON CONFLICT DO NOTHING;
 INSERT INTO T070MemberFarPdtDic (com_member_id, com_pc_id, far_mot_cd, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd, ent_cod, bes_cod, dep001_cod, dep002_cod, LblPrtMemberPytMtdCod) VALUES
     ('M0001', 'P01', 'F001', '601', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1'),
     ('M0001', 'P01', 'F001', '801', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1'),
+    ('M0001', 'P01', 'F001', '602', 20000101, 99991231, '10000001', '00000001', '00000001', '00000002', '1'),
     ('M0002', 'P002', 'F21', '601', 20000101, 99991231, '10000003', '00000001', '00000001', '00000001', '1'),
     ('M0002', 'P002', 'F21', '801', 20000101, 99991231, '10000003', '00000001', '00000001', '00000002', '1')
 ON CONFLICT DO NOTHING;
