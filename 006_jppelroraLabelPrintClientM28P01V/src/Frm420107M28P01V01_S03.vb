@@ -104,8 +104,8 @@ Public Class Frm420107M28P01V01_S03
         Me._skRpxName = Me._selectRow("report_file_nm").ToString.Split(".")(0)
 
         'バックアップ様式が存在するかどうか
-        If Not fnc.CheckPrintformExist(SystemContext.ComMemberID, SystemContext.LoginGroupID, SystemContext.LoginUserID, _skRpxName, Fnc420107M28P01V01.FileType.RPX_FILE, False) Then
-            ' Disabled when CheckPrintformExist finds no RPX_FILE for the insert layout.
+        If Not fnc.CheckPrintformExist(SystemContext.ComMemberID, SystemContext.LoginGroupID, SystemContext.LoginUserID, _skRpxName, Fnc420107M28P01V01.FileType.RPXBACK_FILE, False) Then
+            ' Disabled when CheckPrintformExist finds no backup of the insert layout.
             rdoBackUp.Enabled = False
         End If
 

@@ -304,6 +304,9 @@ Public Class ucSetFreeItem
         Me.lblFreeArea1.Text = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).lblFreeArea1.Text
         Me.lblFreeArea2.Text = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).lblFreeArea2.Text
         Me.lblFreeArea3.Text = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).lblFreeArea3.Text
+        For Each key In Me.MappingItem.Keys.ToList()
+            Me.MappingItem(key) = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).MappingItem(key)
+        Next
 
         Me.chkItemBreak0.Checked = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).chkItemBreak0.Checked
         Me.chkItemBreak1.Checked = Me._form.freeItemAreaList.Item(Me._firstGroupIndex).chkItemBreak1.Checked

@@ -344,6 +344,8 @@ Namespace C1.Win.C1FlexGrid
             If e.RowIndex < 0 Then Return
             Dim column = ColumnAt(e.ColumnIndex)
             If column IsNot Nothing AndAlso column.ComboList.Contains("...") Then
+                ' The button does not edit the cell: an edit the double click began would write its old text over the handler's.
+                If IsCurrentCellInEditMode Then CancelEdit() : EndEdit()
                 RaiseEvent CellButtonClick(Me, New RowColEventArgs(e.RowIndex + 1, e.ColumnIndex + m_FixedCols))
             End If
         End Sub

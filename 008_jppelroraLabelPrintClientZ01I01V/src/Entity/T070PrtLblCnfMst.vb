@@ -24,6 +24,22 @@ Namespace Entity
             Return table
         End Function
 
+        ''' <summary>ログイン中のユーザーの送り状 ht("comprint_no") の行を、そのコピーの送り状（comprint_no#コピー番号）にも作る。</summary>
+        Public Shared Sub SelectInsertCopyData(da As DataAccess, ht As Hashtable)
+            Using query = da.CreatePreparedQuery(
+                "INSERT INTO T070PrtLblCnfMst (com_member_id, com_pc_id, login_user_id, comprint_no, RcdAplSttYmd, RcdAplTmtYmd," &
+                " convenience_uketori_kbn, ittai_picking_kbn, ittai_paid_kbn) SELECT com_member_id, com_pc_id, login_user_id, :copy_print_no," &
+                " RcdAplSttYmd, RcdAplTmtYmd, convenience_uketori_kbn, ittai_picking_kbn, ittai_paid_kbn FROM T070PrtLblCnfMst" &
+                " WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id AND login_user_id = :login_user_id AND comprint_no = :comprint_no")
+                query.SetString("copy_print_no", T070DefLdgShtMst.CopyPrintNo(ht))
+                query.SetString("com_member_id", SystemContext.ComMemberID)
+                query.SetString("com_pc_id", SystemContext.ComPcID)
+                query.SetString("login_user_id", SystemContext.LoginUserID)
+                query.SetString("comprint_no", ht("comprint_no").ToString())
+                query.ExecuteNoQuery()
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
