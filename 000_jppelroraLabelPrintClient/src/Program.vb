@@ -57,10 +57,15 @@ Public Module Program
         Return Nothing
     End Function
 
-    ''' <summary>画面をモーダルで開き、閉じられるまで待つ。</summary>
+    ''' <summary>画面をモーダルで開き、閉じられるまで待つ（開く時に No で閉じた詳細設定は、レイアウトファイルがない）。</summary>
     Private Function ShowDialogForm(form As Form) As Integer
         If form Is Nothing OrElse form.IsDisposed Then Return 1
-        form.ShowDialog()
+        Try
+            form.ShowDialog()
+        Catch ex As Exception When form.IsDisposed AndAlso form.DialogResult = DialogResult.No
+            Console.Error.WriteLine("レイアウトファイルがありません。")
+            Return 1
+        End Try
         Return 0
     End Function
 

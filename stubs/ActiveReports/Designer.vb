@@ -234,7 +234,8 @@ Namespace DataDynamics.ActiveReports.Design
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            Focus()
+            ' Select (not only Focus): the form's ActiveControl is where SendKeys (F03's undo/redo menu) sends its keys.
+            Me.Select()
             If e.Button <> MouseButtons.Left Then Return
             Dim p = ToInches(e.Location)
             Dim t = Bands().LastOrDefault(Function(x) p.Y >= x.Item2 - Band)
