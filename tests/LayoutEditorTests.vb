@@ -31,15 +31,16 @@ Public Class LayoutEditorTests
     Private Shared ReadOnly MemberFolder As String = Path.Combine(Folder, "printform", "M0001")
     Private Shared ReadOnly UserFile As String = Path.Combine(MemberFolder, "USER", "U001", "1100101.rpx")
     Private Shared ReadOnly OrgFile As String = Path.Combine(Folder, "printform", "org", "1100101.rpx")
+    Private Shared ReadOnly Templates As String = Environment.GetFolderPath(Environment.SpecialFolder.Templates)
+    ''' <summary>テストの前からある詳細設定の作業ファイル（テストが残したものだけ消す）</summary>
+    Private ReadOnly m_Working As String() = If(Directory.Exists(Templates), Directory.GetFiles(Templates), {})
 
     <DllImport("__Internal")>
     Private Shared Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
     End Function
 
     Shared Sub New()
-        ' Under the test runner the process is the runner's host in the SDK, so Application.StartupPath (the folder
-        ' the program keeps printform\ in, beside its exe) would name that: the command line names this folder instead,
-        ' as when the start runs from its own.
+        ' テストでは Application.StartupPath（printform\ を置くプログラムのフォルダ）がテストランナーを指すので、このフォルダにする。
         mono_runtime_set_main_args(1, {Path.Combine(Folder, "LabelPrintClient.exe")})
     End Sub
 
@@ -52,6 +53,7 @@ Public Class LayoutEditorTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Execute("DELETE FROM T070DefLdgShtMst WHERE comprint_no LIKE '%#%'; DELETE FROM T070PrtLblCnfMst WHERE comprint_no LIKE '%#%'")
         If Directory.Exists(MemberFolder) Then Directory.Delete(MemberFolder, True)
+        If Directory.Exists(Templates) Then Array.ForEach(Directory.GetFiles(Templates).Except(m_Working).ToArray(), AddressOf File.Delete)
     End Sub
 
     Private Shared Sub Execute(sql As String)
