@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Windows.Forms
 Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.CenterInterface
@@ -14,23 +12,17 @@ Imports Xunit
 ''' USB 取込とオフライン、追跡照会、ソフトウェア送信を行う。会員 M0002（連携元）の出荷を M0001 が取扱施設として扱う（seed）。
 ''' </summary>
 Public Class CenterLinkageTests
-    Implements IDisposable
+    Inherits CenterTest
 
-    Private Shared ReadOnly AppDir As String = AppDomain.CurrentDomain.BaseDirectory
     Private Const Facility As String = "M0001/P01/G01/U001"
     Private Const Origin As String = "M0002/P002/G21/U201"
-    Private ReadOnly m_Data As String = Path.Combine(Path.GetTempPath(), "linkage-" & Guid.NewGuid().ToString("N"))
-    Private m_Center As CenterServer.CenterHost
 
     Public Sub New()
-        Login.AsSeededUser()
-        Dim port = FreePort()
-        m_Center = New CenterServer.CenterHost(port, m_Data)
         Sql("DELETE FROM T070SigStgMst WHERE SYS_CODE_ID IN ('31', '33', '49', '59')")
         Sql("INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03) VALUES" &
             " ('33', '0', '30', '30', '20000'), ('31', '0', '1', NULL, NULL), ('31', '1', '1', NULL, NULL)")
         Sql("INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT03, CONSTANT04)" &
-            " SELECT '33', n::text, :url, '/center/' || n, '30000' FROM generate_series(1, 15) AS n", "url", "http://127.0.0.1:" & port)
+            " SELECT '33', n::text, :url, '/center/' || n, '30000' FROM generate_series(1, 15) AS n", "url", "http://127.0.0.1:" & m_Port)
         For Each table In {"T070DpcPlnTrxHer_1", "T070DpcPlnTrxHer_2", "T070DpcPlnTrxHer_3", "T070DpcPlnTrxBDw"}
             Sql("DELETE FROM " & table & " WHERE com_member_id IN ('M0001', 'M0002')")
         Next
@@ -38,11 +30,11 @@ Public Class CenterLinkageTests
         Sql("UPDATE T070MemberLinDic SET far_mot_cd = 'F001', siten_ren_kahi_kbn = '1' WHERE com_member_id = 'M0001' AND login_user_id = 'U001'")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_Center?.Dispose()
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
         Sql("UPDATE T070MemberDic SET env_kbn = '0', ReservOptUtlPbyFlg = '1' WHERE com_member_id IN ('M0001', 'M0002')")
         Sql("DELETE FROM T070SigStgMst WHERE SYS_CODE_ID = '59'")
-        For Each folder In {m_Data, Path.Combine(AppDir, "M0001"), Path.Combine(AppDir, "M0002"), Path.GetFullPath(SystemContext.USBDrive)}
+        For Each folder In {Path.Combine(AppDir, "M0002"), Path.GetFullPath(SystemContext.USBDrive)}
             If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Next
         Login.AsSeededUser()
@@ -276,25 +268,6 @@ Public Class CenterLinkageTests
         Return lines
     End Function
 
-    Private Function Received(category As String) As String()
-        Dim folder = Path.Combine(m_Data, "received", category)
-        Return If(Directory.Exists(folder), Directory.GetFiles(folder, "*request.xml"), New String() {})
-    End Function
-
-    ''' <summary>起動処理 Z02I01V01 から入口を実行する。</summary>
-    Private Shared Function Run(ParamArray args As String()) As Object
-        Return jp.pelrora.LabelPrintClient.Program.RunCenterService(args)
-    End Function
-
-    ''' <summary>会員/PC/グループ/ユーザーでログインする。</summary>
-    Private Shared Sub SignIn(owner As String)
-        Dim ids = owner.Split("/"c)
-        SystemContext.ComMemberID = ids(0)
-        SystemContext.ComPcID = ids(1)
-        SystemContext.LoginUserID = ids(3)
-        SystemContext.Initialize()
-    End Sub
-
     ''' <summary>
     ''' 出荷 1 件（ゆうパック、発送日・受付日は本日、届け先・依頼主あり、明細「品物 1」数量 2）。列=値 はヘッダ _1/_2/_3 のその列のある表に書く。
     ''' </summary>
@@ -316,31 +289,5 @@ Public Class CenterLinkageTests
             Sql("UPDATE " & table & " SET " & column & " = :v WHERE com_member_id = :m AND kanri_no = :k", "v", pair.Substring(column.Length + 1), "m", ids(0), "k", kanriNo)
         Next
     End Sub
-
-    Private Shared Function FreePort() As Integer
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Return port
-    End Function
-
-    Private Shared Sub Sql(text As String, ParamArray nameValues As String())
-        Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
-            For i = 0 To nameValues.Length - 1 Step 2
-                query.SetString(nameValues(i), nameValues(i + 1))
-            Next
-            query.ExecuteNoQuery()
-        End Using
-    End Sub
-
-    Private Shared Function Value(text As String, ParamArray nameValues As String()) As String
-        Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
-            For i = 0 To nameValues.Length - 1 Step 2
-                query.SetString(nameValues(i), nameValues(i + 1))
-            Next
-            Return DBHelper.GetString(query.GetFirstRow()(0))
-        End Using
-    End Function
 
 End Class

@@ -1,8 +1,5 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Windows.Forms
-Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.CenterInterface
 Imports jp.pelrora.LabelPrintClient.Z02I01V01
 Imports Xunit
@@ -12,16 +9,9 @@ Imports Xunit
 ''' バージョン確認・マスタ取得と反映・クライアント取得と更新を行う。センターはマスタ 2 表とクライアント 1.1.0 を持つ。
 ''' </summary>
 Public Class CenterServiceTests
-    Implements IDisposable
-
-    Private Shared ReadOnly AppDir As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly m_Data As String = Path.Combine(Path.GetTempPath(), "center-" & Guid.NewGuid().ToString("N"))
-    Private m_Center As CenterServer.CenterHost
+    Inherits CenterTest
 
     Public Sub New()
-        Login.AsSeededUser()
-        Dim port = FreePort()
-        m_Center = New CenterServer.CenterHost(port, m_Data)
         Held("01", "T021PostalCodeList", "20250601000000",
              "1000001,13101,20240101,99991231,0,東京都,千代田区,ﾄｳｷｮｳﾄ,ﾁﾖﾀﾞｸ,1,20250101000000,0",
              "1008799,13101,20240101,99991231,0,東京都,千代田区,ﾄｳｷｮｳﾄ,ﾁﾖﾀﾞｸ,1,20250101000000,0")
@@ -33,7 +23,7 @@ Public Class CenterServiceTests
         Sql("INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT04) VALUES" &
             " ('33', '0', '30', '30', '20000', NULL), ('31', '0', '1', NULL, NULL, NULL), ('49', '2', '0', NULL, NULL, NULL), ('49', '3', '1', NULL, NULL, NULL)")
         Sql("INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT03, CONSTANT04)" &
-            " SELECT '33', n::text, :url, '/center/' || n, '30000' FROM generate_series(1, 15) AS n", "url", "http://127.0.0.1:" & port)
+            " SELECT '33', n::text, :url, '/center/' || n, '30000' FROM generate_series(1, 15) AS n", "url", "http://127.0.0.1:" & m_Port)
         Sql("DELETE FROM T070VerInf WHERE com_member_id = 'M0001' AND com_pc_id = 'P01'")
         Sql("INSERT INTO T070VerInf (com_member_id, com_pc_id, ver_sbt, table_name, update_ver, download_ver, before_check_date) VALUES" &
             " ('M0001', 'P01', '01', 'T021PostalCodeList', '20240101000000', '20240101000000', :yesterday)," &
@@ -44,9 +34,9 @@ Public Class CenterServiceTests
         Sql("DELETE FROM T021SortNo")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_Center?.Dispose()
-        For Each folder In {m_Data, Path.Combine(AppDir, "upMaster"), Path.Combine(AppDir, "upClient"), Path.Combine(AppDir, "M0001")}
+    Public Overrides Sub Dispose()
+        MyBase.Dispose()
+        For Each folder In {Path.Combine(AppDir, "upMaster"), Path.Combine(AppDir, "upClient")}
             If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Next
         File.Delete(Path.Combine(AppDir, "CenterTestSetup.txt"))
@@ -172,47 +162,12 @@ Public Class CenterServiceTests
         End Sub
     End Class
 
-    Private Function Run(action As String) As Object
-        Return jp.pelrora.LabelPrintClient.Program.RunCenterService({action})
-    End Function
-
     Private Sub Held(category As String, table As String, version As String, ParamArray rows As String())
         Dim folder = Path.Combine(m_Data, "master", category, table)
         Directory.CreateDirectory(folder)
-        Dim layout = File.ReadAllText(Path.Combine(AppDir, "..", "..", "..", "..", "008_jppelroraLabelPrintClientZ01I01V", "src", "Database", "TableMap", table))
+        Dim layout = File.ReadAllText(LibraryFile("Database", "TableMap", table))
         Dim header = String.Join(",", layout.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split(","c)(0)))
         File.WriteAllLines(Path.Combine(folder, version & ".dat"), {header}.Concat(rows))
     End Sub
-
-    Private Function Received(category As String) As String()
-        Dim folder = Path.Combine(m_Data, "received", category)
-        Return If(Directory.Exists(folder), Directory.GetFiles(folder, "*request.xml"), New String() {})
-    End Function
-
-    Friend Shared Function FreePort() As Integer
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Return port
-    End Function
-
-    Friend Shared Sub Sql(text As String, ParamArray nameValues As String())
-        Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
-            For i = 0 To nameValues.Length - 1 Step 2
-                query.SetString(nameValues(i), nameValues(i + 1))
-            Next
-            query.ExecuteNoQuery()
-        End Using
-    End Sub
-
-    Friend Shared Function Value(text As String, ParamArray nameValues As String()) As String
-        Using query = DataAccess.GetInstance().CreatePreparedQuery(text)
-            For i = 0 To nameValues.Length - 1 Step 2
-                query.SetString(nameValues(i), nameValues(i + 1))
-            Next
-            Return DBHelper.GetString(query.GetFirstRow()(0))
-        End Using
-    End Function
 
 End Class

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports jp.pelrora.LabelPrintClient.CenterInterface
-Imports jp.pelrora.LabelPrintClient.Tests.CenterServiceTests
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports Xunit
 
@@ -10,20 +9,14 @@ Imports Xunit
 ''' 出荷は管理番号 K1～K3（追跡番号 100000001901～903）、前回の追跡・送金の版（AA/AB）は 3 日前の正午。
 ''' </summary>
 Public Class CenterTrackingTests
-    Implements IDisposable
+    Inherits CenterTest
 
-    Private Shared ReadOnly AppDir As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly m_Data As String = Path.Combine(Path.GetTempPath(), "center-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_Center As CenterServer.CenterHost
     Private ReadOnly m_LastVersion As String = Date.Now.AddDays(-3).ToString("yyyyMMdd") & "120000"
 
     Public Sub New()
-        Login.AsSeededUser()
         SystemContext.centerSysDate = String.Empty
-        Dim port = FreePort()
-        m_Center = New CenterServer.CenterHost(port, m_Data)
         Directory.CreateDirectory(Path.Combine(m_Data, "tsuiseki"))
-        Sql("UPDATE T070SigStgMst SET CONSTANT01 = :url WHERE SYS_CODE_ID = '33' AND CODE_NO <> '0'", "url", "http://127.0.0.1:" & port)
+        Sql("UPDATE T070SigStgMst SET CONSTANT01 = :url WHERE SYS_CODE_ID = '33' AND CODE_NO <> '0'", "url", "http://127.0.0.1:" & m_Port)
         Sql("INSERT INTO T070CodMst (syscode1, code_no, syscode_nm) VALUES ('追跡番号取得未使用率閾値', '1', '20') ON CONFLICT (syscode1, code_no) DO UPDATE SET syscode_nm = '20'")
         Sql("INSERT INTO T070VerInf (com_member_id, com_pc_id, ver_sbt, table_name, update_ver) VALUES ('M0001', 'P01', 'AA', ' ', :v), ('M0001', 'P01', 'AB', ' ', :v)" &
             " ON CONFLICT (com_member_id, com_pc_id, ver_sbt, table_name) DO UPDATE SET update_ver = :v", "v", m_LastVersion)
@@ -35,13 +28,6 @@ Public Class CenterTrackingTests
                 " VALUES ('M0001', 'P01', 'G01', 'U001', 'K1', '1', '0'), ('M0001', 'P01', 'G01', 'U001', 'K2', '1', '0'), ('M0001', 'P01', 'G01', 'U001', 'K3', '1', '0')")
         Next
         Sql("UPDATE T070DpcPlnTrxHer_1 SET tsuiseki_no = '10000000190' || substr(kanri_no, 2) WHERE com_member_id = 'M0001'")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_Center.Dispose()
-        For Each folder In {m_Data, Path.Combine(AppDir, "M0001")}
-            If Directory.Exists(folder) Then Directory.Delete(folder, True)
-        Next
     End Sub
 
     <Fact>
@@ -179,14 +165,5 @@ Public Class CenterTrackingTests
     Private Sub Data(name As String, ParamArray lines As String())
         File.WriteAllLines(Path.Combine(m_Data, "tsuiseki", name), lines)
     End Sub
-
-    Private Function Received(category As String) As String()
-        Dim folder = Path.Combine(m_Data, "received", category)
-        Return If(Directory.Exists(folder), Directory.GetFiles(folder, "*request.xml").OrderBy(Function(f) f).ToArray(), New String() {})
-    End Function
-
-    Private Function Run(action As String) As Object
-        Return jp.pelrora.LabelPrintClient.Program.RunCenterService({action})
-    End Function
 
 End Class

@@ -1,7 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Runtime.InteropServices
-Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.M28P01V01
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
@@ -27,60 +25,33 @@ Public Class LayoutEditorTests
         "INSERT INTO T070MstPrintrStg (com_member_id, com_pc_id, login_group_id, login_user_id, comprint_no, comprint_eda_no, printer_nm, tray_cd) VALUES ('M0001', 'P01', 'G01', 'U001', '1100101', 0, 'PDF', '');" &
         "UPDATE T070MemberDic SET LblLyoutrFncUtlPbyFlg = '1' WHERE com_member_id = 'M0001'"
 
-    Private Shared ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
-    Private Shared ReadOnly MemberFolder As String = Path.Combine(Folder, "printform", "M0001")
+    Private Shared ReadOnly MemberFolder As String = Path.Combine(AppDir, "printform", "M0001")
     Private Shared ReadOnly UserFile As String = Path.Combine(MemberFolder, "USER", "U001", "1100101.rpx")
-    Private Shared ReadOnly OrgFile As String = Path.Combine(Folder, "printform", "org", "1100101.rpx")
+    Private Shared ReadOnly OrgFile As String = Path.Combine(AppDir, "printform", "org", "1100101.rpx")
     Private Shared ReadOnly Templates As String = Environment.GetFolderPath(Environment.SpecialFolder.Templates)
     ''' <summary>テストの前からある詳細設定の作業ファイル（テストが残したものだけ消す）</summary>
     Private ReadOnly m_Working As String() = If(Directory.Exists(Templates), Directory.GetFiles(Templates), {})
 
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
-    End Function
-
     Shared Sub New()
-        ' テストでは Application.StartupPath（printform\ を置くプログラムのフォルダ）がテストランナーを指すので、このフォルダにする。
-        mono_runtime_set_main_args(1, {Path.Combine(Folder, "LabelPrintClient.exe")})
+        StartInTestFolder()
     End Sub
 
     Public Sub New()
-        Execute(Setup)
+        Sql(Setup)
         Login.AsSeededUser()
         If Directory.Exists(MemberFolder) Then Directory.Delete(MemberFolder, True)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Execute("DELETE FROM T070DefLdgShtMst WHERE comprint_no LIKE '%#%'; DELETE FROM T070PrtLblCnfMst WHERE comprint_no LIKE '%#%'")
+        Sql("DELETE FROM T070DefLdgShtMst WHERE comprint_no LIKE '%#%'; DELETE FROM T070PrtLblCnfMst WHERE comprint_no LIKE '%#%'")
         If Directory.Exists(MemberFolder) Then Directory.Delete(MemberFolder, True)
         If Directory.Exists(Templates) Then Array.ForEach(Directory.GetFiles(Templates).Except(m_Working).ToArray(), AddressOf File.Delete)
     End Sub
 
-    Private Shared Sub Execute(sql As String)
-        DataAccess.GetInstance().CreatePreparedQuery(sql).ExecuteNoQuery()
-    End Sub
-
-    Private Shared Function Values(sql As String) As String()
-        Dim table As New DataTable()
-        DataAccess.GetInstance().CreatePreparedQuery(sql).Fill(table)
-        Return table.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
-    End Function
-
     ''' <summary>起動処理が開くとおりに開く（edit は編集モードの選択に Answer で答えておく）。</summary>
     Private Shared Function Open(ParamArray args() As String) As Form
-        Dim form = jp.pelrora.LabelPrintClient.Program.OpenLayoutEditor(args)
-        form.Show()
-        Application.DoEvents()
-        Return form
+        Return Opened(jp.pelrora.LabelPrintClient.Program.OpenLayoutEditor(args))
     End Function
-
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return CType(parent.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Sub Click(parent As Control, name As String)
-        Find(Of Button)(parent, name).PerformClick()
-    End Sub
 
     ''' <summary>編集モードを選んで OK を押す。</summary>
     Private Shared Function Mode(radio As String) As Answer(Of Frm420107M28P01V01_S02)
@@ -134,7 +105,7 @@ Public Class LayoutEditorTests
 
     <Fact>
     Public Sub DetailedModeIsOfferedOnlyToMembersWhoMayUseItAndSwitchingModesAsksFirst()
-        Execute("UPDATE T070MemberDic SET LblLyoutrFncUtlPbyFlg = '0' WHERE com_member_id = 'M0001'")
+        Sql("UPDATE T070MemberDic SET LblLyoutrFncUtlPbyFlg = '0' WHERE com_member_id = 'M0001'")
         Login.AsSeededUser()
         Dim detailed As RadioButton = Nothing
         Using answer = New Answer(Of Frm420107M28P01V01_S02)(Sub(f)
@@ -145,8 +116,8 @@ Public Class LayoutEditorTests
         End Using
         Assert.False(detailed.Enabled)
 
-        Execute("UPDATE T070MemberDic SET LblLyoutrFncUtlPbyFlg = '1' WHERE com_member_id = 'M0001';" &
-                "INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 1, 0, 'ゆうパック（元払）', '1100101.rpx', '1', 3)")
+        Sql("UPDATE T070MemberDic SET LblLyoutrFncUtlPbyFlg = '1' WHERE com_member_id = 'M0001';" &
+            "INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 1, 0, 'ゆうパック（元払）', '1100101.rpx', '1', 3)")
         Login.AsSeededUser()
         Dim stayedOpen As Boolean
         Dim form As Form
@@ -254,7 +225,7 @@ Public Class LayoutEditorTests
 
     <Fact>
     Public Sub CopyRefusesATakenNameAndACopyNumberPast999()
-        Execute("INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 5, 999, '元払（控え）', '1100101#999.rpx', '0', 3)")
+        Sql("INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 5, 999, '元払（控え）', '1100101#999.rpx', '0', 3)")
         Using form = Open("1100101", "copy"), boxes As New MessageBoxes()
             Find(Of TextBox)(form, "txtRpxNM").Text = "元払（控え）"
             Click(form, "btnOk")
@@ -272,9 +243,9 @@ Public Class LayoutEditorTests
 
     ''' <summary>詳細編集した枝番 1（ユーザーの様式と、あれば一つ前の版）を用意する。</summary>
     Private Shared Sub DetailedBranch(withBackup As Boolean)
-        Execute("INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 1, 0, 'ゆうパック（元払）', '1100101.rpx', '2', 3);" &
-                "INSERT INTO T070SepDefLdgShtMstBDw (com_member_id, comreport_no, comprint_eda_no, group_no, group_eda_no) VALUES ('M0001', '1100101', 1, '0', '1');" &
-                "UPDATE T070MstPrintrStg SET comprint_eda_no = 1 WHERE comprint_no = '1100101'")
+        Sql("INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 1, 0, 'ゆうパック（元払）', '1100101.rpx', '2', 3);" &
+            "INSERT INTO T070SepDefLdgShtMstBDw (com_member_id, comreport_no, comprint_eda_no, group_no, group_eda_no) VALUES ('M0001', '1100101', 1, '0', '1');" &
+            "UPDATE T070MstPrintrStg SET comprint_eda_no = 1 WHERE comprint_no = '1100101'")
         Directory.CreateDirectory(Path.GetDirectoryName(UserFile))
         File.WriteAllText(UserFile, "今の版")
         If withBackup Then File.WriteAllText(UserFile & ".backup", "前の版")
@@ -309,29 +280,6 @@ Public Class LayoutEditorTests
         Assert.Empty(Values("SELECT * FROM T070SepDefLdgShtMstBDw WHERE comprint_eda_no <> 0"))
         Assert.Equal({"0"}, Values("SELECT comprint_eda_no FROM T070MstPrintrStg WHERE comprint_no = '1100101'"))
         Assert.Equal("0", jp.pelrora.LabelPrintClient.Z01I01V01.Entity.T070SepDefLdgShtMstHer.GetListRow("1100101")("edit_kbn"))
-    End Sub
-
-End Class
-
-''' <summary>Using の間、型 T のモーダル画面が開くたびに、人の代わりに act をする（選んでボタンを押す）。</summary>
-Public NotInheritable Class Answer(Of T As Form)
-    Implements IDisposable
-
-    Private ReadOnly m_Timer As New System.Windows.Forms.Timer() With {.Interval = 50}
-    Private ReadOnly m_Done As New List(Of Form)
-
-    Public Sub New(act As Action(Of T))
-        AddHandler m_Timer.Tick, Sub()
-                                     For Each f In Application.OpenForms.OfType(Of T)().Where(Function(x) x.Visible AndAlso Not m_Done.Contains(x)).ToList()
-                                         m_Done.Add(f)
-                                         act(f)
-                                     Next
-                                 End Sub
-        m_Timer.Start()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_Timer.Dispose()
     End Sub
 
 End Class

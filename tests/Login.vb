@@ -8,9 +8,15 @@ Imports Xunit
 Public Module Login
 
     Public Sub AsSeededUser()
-        SystemContext.ComMemberID = "M0001"
-        SystemContext.ComPcID = "P01"
-        SystemContext.LoginUserID = "U001"
+        SignIn("M0001/P01/G01/U001")
+    End Sub
+
+    ''' <summary>会員/PC/グループ/ユーザーでログインする。</summary>
+    Public Sub SignIn(owner As String)
+        Dim ids = owner.Split("/"c)
+        SystemContext.ComMemberID = ids(0)
+        SystemContext.ComPcID = ids(1)
+        SystemContext.LoginUserID = ids(3)
         SystemContext.Initialize()
     End Sub
 

@@ -1,4 +1,3 @@
-Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 Imports Xunit
@@ -19,24 +18,11 @@ Public Class MailSettingsFormTests
 
     Public Sub New()
         Login.AsSeededUser()
-        DataAccess.GetInstance().CreatePreparedQuery(Setup).ExecuteNoQuery()
+        Sql(Setup)
     End Sub
 
-    Private Shared Function Values(sql As String) As String()
-        Dim table As New DataTable()
-        DataAccess.GetInstance().CreatePreparedQuery(sql).Fill(table)
-        Return table.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
-    End Function
-
     Private Shared Function Open() As Form
-        Dim form = jp.pelrora.LabelPrintClient.Program.OpenMailSettingsForm({})
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
-    Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
+        Return Opened(jp.pelrora.LabelPrintClient.Program.OpenMailSettingsForm({}))
     End Function
 
     Private Shared Function Texts(list As DropDown) As String()
@@ -45,17 +31,14 @@ Public Class MailSettingsFormTests
 
     ''' <summary>適用を押し、確認に answer で答え、出たメッセージを返す。</summary>
     Private Shared Function Save(form As Form, Optional answer As DialogResult = DialogResult.OK) As String()
-        Using boxes As New MessageBoxes(answer)
-            Find(Of FunctionButton)(form, "btnSubmit").PerformClick()
-            Return boxes.Shown.ToArray()
-        End Using
+        Return Press(form, "btnSubmit", answer)
     End Function
 
     <Fact>
     Public Sub OpeningFillsTheListsAndShowsTheUsersStoredTemplate()
-        DataAccess.GetInstance().CreatePreparedQuery("INSERT INTO T070MstMailText (com_member_id, com_pc_id, login_group_id, login_user_id," &
+        Sql("INSERT INTO T070MstMailText (com_member_id, com_pc_id, login_group_id, login_user_id," &
             " mail_address_cc, mail_address_cc_free, mail_subject_keisho, mail_body_combo10, mail_body_text) VALUES" &
-            " ('M0001', 'P01', 'G01', 'U001', '02', 'cc@example.jp', '2', '01', '本文'), ('M0001', 'P01', 'G01', 'U002', '01', 'x', '1', '02', 'x')").ExecuteNoQuery()
+            " ('M0001', 'P01', 'G01', 'U001', '02', 'cc@example.jp', '2', '01', '本文'), ('M0001', 'P01', 'G01', 'U002', '01', 'x', '1', '02', 'x')")
         Using form = Open()
             Assert.Equal({"", "ご依頼主メールアドレス", "お届け先メールアドレス"}, Texts(Find(Of DropDown)(form, "cmbMAIL_ADDRESS_BCC")))
             Assert.Equal({"", "お届け先名", "ご依頼主名"}, Texts(Find(Of DropDown)(form, "cmbMAIL_BODY_DIRECT_SBT")))
@@ -98,7 +81,7 @@ Public Class MailSettingsFormTests
             Find(Of EditText)(form, "txtMAIL_ADDRESS_TO_FREE").Text = "shop@example.jp"
             Assert.Equal({MessageManger.GetMessage("I0742010009", "メールソフト連携設定")}, Save(form, DialogResult.Cancel))
             Assert.Equal("shop@example.jp", Find(Of EditText)(form, "txtMAIL_ADDRESS_TO_FREE").Text)
-            Find(Of FunctionButton)(form, "btnCancel").PerformClick()
+            Click(form, "btnCancel")
             Assert.True(form.IsDisposed)
         End Using
         Assert.Empty(Values(Saved))

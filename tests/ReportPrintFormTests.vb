@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Runtime.InteropServices
-Imports Byd.Connection
 Imports jp.pelrora.LabelPrintClient.DeliveryLabels
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Controls
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
@@ -14,29 +12,19 @@ Imports Xunit
 Public Class ReportPrintFormTests
     Implements IDisposable
 
-    Private Shared ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
     Private Shared ReadOnly PdfFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
 
-    <DllImport("__Internal")>
-    Private Shared Function mono_runtime_set_main_args(argc As Integer, argv As String()) As Integer
-    End Function
-
     Shared Sub New()
-        ' テストでは Application.StartupPath（knr_org\ を置くプログラムのフォルダ）がテストランナーを指すので、このフォルダにする。
-        mono_runtime_set_main_args(1, {Path.Combine(Folder, "LabelPrintClient.exe")})
+        StartInTestFolder()
     End Sub
 
     Public Sub New()
         ' 出荷・設定を seed（Database/Seed/report_printing.sql）のとおりに戻す
-        Dim root = New DirectoryInfo(Folder)
-        Do Until Directory.Exists(Path.Combine(root.FullName, "008_jppelroraLabelPrintClientZ01I01V"))
-            root = root.Parent
-        Loop
-        Execute("DELETE FROM T070MstPrtSrt; DELETE FROM T070MstPrtPic; DELETE FROM T070MstPrintrStg WHERE comprint_no LIKE '420107I01R%';" &
-                " DELETE FROM T070MemberFarPdtDic WHERE far_mot_cd = 'F001'; DELETE FROM T021SortNo WHERE PslNum IN ('1000001', '5300001');" &
-                " DELETE FROM T070DpcPlnTrxHer_1 WHERE kanri_no LIKE 'RP%'; DELETE FROM T070DpcPlnTrxHer_2 WHERE kanri_no LIKE 'RP%';" &
-                " DELETE FROM T070DpcPlnTrxHer_3 WHERE kanri_no LIKE 'RP%'; DELETE FROM T070DpcPlnTrxBDw WHERE kanri_no LIKE 'RP%';" &
-                File.ReadAllText(Path.Combine(root.FullName, "008_jppelroraLabelPrintClientZ01I01V", "src", "Database", "Seed", "report_printing.sql")))
+        Sql("DELETE FROM T070MstPrtSrt; DELETE FROM T070MstPrtPic; DELETE FROM T070MstPrintrStg WHERE comprint_no LIKE '420107I01R%';" &
+            " DELETE FROM T070MemberFarPdtDic WHERE far_mot_cd = 'F001'; DELETE FROM T021SortNo WHERE PslNum IN ('1000001', '5300001');" &
+            " DELETE FROM T070DpcPlnTrxHer_1 WHERE kanri_no LIKE 'RP%'; DELETE FROM T070DpcPlnTrxHer_2 WHERE kanri_no LIKE 'RP%';" &
+            " DELETE FROM T070DpcPlnTrxHer_3 WHERE kanri_no LIKE 'RP%'; DELETE FROM T070DpcPlnTrxBDw WHERE kanri_no LIKE 'RP%';" &
+            File.ReadAllText(LibraryFile("Database", "Seed", "report_printing.sql")))
         Login.AsSeededUser()
     End Sub
 
@@ -46,25 +34,8 @@ Public Class ReportPrintFormTests
         Next
     End Sub
 
-    Private Shared Sub Execute(sql As String)
-        DataAccess.GetInstance().CreatePreparedQuery(sql).ExecuteNoQuery()
-    End Sub
-
-    Private Shared Function Values(sql As String) As String()
-        Dim table As New DataTable()
-        DataAccess.GetInstance().CreatePreparedQuery(sql).Fill(table)
-        Return table.Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
-    End Function
-
     Private Shared Function Open(Optional startUpPGID As String = "420107M01P01V01") As ReportPrintForm
-        Dim form = CType(jp.pelrora.LabelPrintClient.Program.OpenReportPrintForm({startUpPGID, "RP0000000001", "RP0000000002"}), ReportPrintForm)
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
-    Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
-        Return CType(form.Controls.Find(name, True)(0), T)
+        Return Opened(CType(jp.pelrora.LabelPrintClient.Program.OpenReportPrintForm({startUpPGID, "RP0000000001", "RP0000000002"}), ReportPrintForm))
     End Function
 
     Private Shared Sub SelectReport(form As ReportPrintForm, code As String)
@@ -77,15 +48,6 @@ Public Class ReportPrintFormTests
         Find(Of DropDown)(form, "cmbColumn" & n).Value = column
         If order <> String.Empty Then Find(Of RadioButtonEx)(form, "rdoOrder" & n & order).Checked = True
     End Sub
-
-    ''' <summary>ボタンを押し、出たメッセージを返す。</summary>
-    Private Shared Function Press(form As Form, button As String) As String()
-        Using boxes As New MessageBoxes()
-            Find(Of FunctionButton)(form, button).PerformClick()
-            Application.DoEvents()
-            Return boxes.Shown.ToArray()
-        End Using
-    End Function
 
     Private Shared Function Pdfs() As HashSet(Of String)
         Return New HashSet(Of String)(If(Directory.Exists(PdfFolder), Directory.GetFiles(PdfFolder, "*.pdf"), {}))
@@ -160,7 +122,7 @@ Public Class ReportPrintFormTests
 
     <Fact>
     Public Sub WithoutAStoredPrinterPrintSaysSoUnlessAnotherPrinterIsChosenForThisRun()
-        Execute("DELETE FROM T070MstPrintrStg WHERE comprint_no = '420107I01R01'")
+        Sql("DELETE FROM T070MstPrintrStg WHERE comprint_no = '420107I01R01'")
         Using form = Open()
             Assert.Equal("420107I01R01", form.cmbReportNM.SelectedValue)
             Dim before = Pdfs()
@@ -260,8 +222,8 @@ Public Class ReportPrintFormTests
 
     <Fact>
     Public Sub PickingListMergesTheSameProductOfAShipmentIntoOneLine()
-        Execute("INSERT INTO T070DpcPlnTrxBDw (com_member_id, com_pc_id, login_group_id, login_user_id, kanri_no, meisai_no, shohin_cd, shohin_nm, shohin_suryo, shohin_biko01)" &
-                " VALUES ('M0001', 'P01', 'G01', 'U001', 'RP0000000001', '3', 'A-100', 'りんごジュース', 5, '要冷蔵')")
+        Sql("INSERT INTO T070DpcPlnTrxBDw (com_member_id, com_pc_id, login_group_id, login_user_id, kanri_no, meisai_no, shohin_cd, shohin_nm, shohin_suryo, shohin_biko01)" &
+            " VALUES ('M0001', 'P01', 'G01', 'U001', 'RP0000000001', '3', 'A-100', 'りんごジュース', 5, '要冷蔵')")
         Using form = Open()
             SelectReport(form, "420107I01R12_1")
             Dim lines = New Ent420107I01R12_1().GetData(form).Rows.Cast(Of DataRow)().Select(Function(r) r("kanri_no") & " " & r("shohin_cd") & " " & r("shohin_suryo") & " " & r("rownum")).ToArray()
@@ -271,7 +233,7 @@ Public Class ReportPrintFormTests
 
     <Fact>
     Public Sub DeliveryNoteTotalsEachShipmentAndTaxesItAtEachRateWithTheUsersRounding()
-        Execute("UPDATE T070DpcPlnTrxBDw SET shohin_kingaku = 2150 WHERE kanri_no = 'RP0000000001' AND shohin_cd = 'B-200'")
+        Sql("UPDATE T070DpcPlnTrxBDw SET shohin_kingaku = 2150 WHERE kanri_no = 'RP0000000001' AND shohin_cd = 'B-200'")
         Dim totals = Function()
                          Using form = Open()
                              SelectReport(form, "420107I01R08")
@@ -281,11 +243,11 @@ Public Class ReportPrintFormTests
                      End Function
         ' 内税: 1080 × 8/108 = 80、2150 × 10/110 = 195.45…（切り捨て 195、切り上げ 196）
         Assert.Equal({"A-100:0/0/0/0", "B-200:1080/2150/3230/275", "C-300:0/330/330/30"}, totals())
-        Execute("UPDATE T070UsrLinMst SET seikyu_tax_calc_kbn = '1' WHERE login_user_id = 'U001'")
+        Sql("UPDATE T070UsrLinMst SET seikyu_tax_calc_kbn = '1' WHERE login_user_id = 'U001'")
         Try
             Assert.Equal("B-200:1080/2150/3230/276", totals()(1))
         Finally
-            Execute("UPDATE T070UsrLinMst SET seikyu_tax_calc_kbn = '0' WHERE login_user_id = 'U001'")
+            Sql("UPDATE T070UsrLinMst SET seikyu_tax_calc_kbn = '0' WHERE login_user_id = 'U001'")
         End Try
     End Sub
 
@@ -300,7 +262,7 @@ Public Class ReportPrintFormTests
                       "420107I01R11", "420107I01R12_1", "420107I01R12_2", "420107I01R14"}, codes("420107M01P01V01"))
         Assert.DoesNotContain("420107I01R12_1", codes("420107M01P02V01"))
         ' 郵便物の料金を後納（支払方法 2）にすると、別納の差出票の代わりに後納の差出票が並び、承認番号が入る
-        Execute("UPDATE T070MemberFarPdtDic SET LblPrtMemberPytMtdCod = '2' WHERE kamotsu_sho_cd = '801'")
+        Sql("UPDATE T070MemberFarPdtDic SET LblPrtMemberPytMtdCod = '2' WHERE kamotsu_sho_cd = '801'")
         Dim list = codes("X")
         Assert.Contains("420107I01R02", list)
         Assert.DoesNotContain("420107I01R01", list)
