@@ -11,9 +11,6 @@ Namespace C1.Win.C1FlexGrid
 
     Public Enum AllowDraggingEnum
         None
-        Columns
-        Rows
-        Both
     End Enum
 
     Public Enum AllowResizingEnum
@@ -24,19 +21,12 @@ Namespace C1.Win.C1FlexGrid
     End Enum
 
     Public Enum ScrollFlags
-        None = 0
         DelayedScroll = 1
     End Enum
 
     Public Enum SelectionModeEnum
         [Default]
-        Cell
-        CellRange
         Row
-        RowRange
-        Column
-        ColumnRange
-        ListBox
     End Enum
 
     Public Class RowColEventArgs
@@ -215,8 +205,7 @@ Namespace C1.Win.C1FlexGrid
                 Return If(MyBase.SelectionMode = DataGridViewSelectionMode.FullRowSelect, SelectionModeEnum.Row, SelectionModeEnum.Default)
             End Get
             Set(value As SelectionModeEnum)
-                Dim byRow = value = SelectionModeEnum.Row OrElse value = SelectionModeEnum.RowRange OrElse value = SelectionModeEnum.ListBox
-                MyBase.SelectionMode = If(byRow, DataGridViewSelectionMode.FullRowSelect, DataGridViewSelectionMode.CellSelect)
+                MyBase.SelectionMode = If(value = SelectionModeEnum.Row, DataGridViewSelectionMode.FullRowSelect, DataGridViewSelectionMode.CellSelect)
             End Set
         End Property
 
