@@ -14,7 +14,6 @@ Imports System.IO
 Imports System.Net
 Imports System.Text
 Imports System.Xml
-Imports Ionic.Zip
 
 Partial Public Class CenterHost
     Implements IDisposable
@@ -167,7 +166,7 @@ Partial Public Class CenterHost
             Dim info = reply.Add(reply.Doc.DocumentElement, "MasterInfo")
             reply.Add(info, "MasterCategory", name)
             reply.Add(info, "MasterVersion", held.Version)
-            reply.Files.Add(member & "_" & name & ".zip", TwoLayerZip(member & "_" & name & ".zip", member, {name & ".dat"}, {held.File}))
+            reply.Files.Add(member & "_" & name & ".zip", TwoLayerZip(member & "_" & name & ".zip", member, New Dictionary(Of String, Byte()) From {{name & ".dat", File.ReadAllBytes(held.File)}}))
             count.InnerText = (CInt(count.InnerText) + 1).ToString()
         Next
         Return reply
@@ -186,7 +185,7 @@ Partial Public Class CenterHost
         Dim zipName = "ClientSetUp_" & version & ".zip"
         reply.Add(reply.Doc.DocumentElement, "ClientVersionNo", version)
         reply.Add(reply.Doc.DocumentElement, "ClientSetUpFile", zipName)
-        reply.Files.Add(zipName, TwoLayerZip(zipName, member, sources.Select(Function(f) f.Substring(folder.Length + 1)).ToArray(), sources))
+        reply.Files.Add(zipName, TwoLayerZip(zipName, member, sources.ToDictionary(Function(f) f.Substring(folder.Length + 1), Function(f) File.ReadAllBytes(f))))
         Return reply
     End Function
 
@@ -225,22 +224,9 @@ Partial Public Class CenterHost
         End Using
     End Function
 
-    ''' <summary>An outer zip with the member's password holding one inner zip named zipName of the files.</summary>
-    Private Shared Function TwoLayerZip(zipName As String, member As String, entryNames As String(), sources As String()) As Byte()
-        Dim inner As New MemoryStream()
-        Using zip As New ZipFile()
-            For i = 0 To sources.Length - 1
-                zip.AddEntry(entryNames(i), File.ReadAllBytes(sources(i)))
-            Next
-            zip.Save(inner)
-        End Using
-        Dim outer As New MemoryStream()
-        Using zip As New ZipFile()
-            zip.Password = ZipPassword(member)
-            zip.AddEntry(zipName, inner.ToArray())
-            zip.Save(outer)
-        End Using
-        Return outer.ToArray()
+    ''' <summary>An outer zip with the member's password holding one inner zip named zipName of the entries.</summary>
+    Private Shared Function TwoLayerZip(zipName As String, member As String, entries As Dictionary(Of String, Byte())) As Byte()
+        Return Zip(ZipPassword(member), New Dictionary(Of String, Byte()) From {{zipName, Zip(String.Empty, entries)}})
     End Function
 
     Private Shared Sub Send(response As HttpListenerResponse, reply As Reply)

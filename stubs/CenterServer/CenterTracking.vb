@@ -12,7 +12,6 @@
 Imports System.IO
 Imports System.Text
 Imports System.Xml
-Imports Ionic.Zip
 
 Partial Public Class CenterHost
 
@@ -100,7 +99,7 @@ Partial Public Class CenterHost
             reply.Fail("8301", "ユーザー一覧のファイル " & zipName & " がありません。")
             Return reply
         End If
-        Dim csv = Encoding.UTF8.GetString(Unzip(Unzip(files(zipName), ZipPassword(member)), Nothing))
+        Dim csv = Encoding.UTF8.GetString(ZipEntries(ZipEntries(files(zipName), ZipPassword(member)).Values.First(), String.Empty).Values.First())
         Dim held = Path.Combine(m_Data, "members", member & "_" & pc & ".csv")
         Directory.CreateDirectory(Path.GetDirectoryName(held))
         Dim users = If(File.Exists(held), File.ReadAllLines(held), New String() {}).ToDictionary(Function(l) l.Split(","c)(0))
@@ -112,14 +111,6 @@ Partial Public Class CenterHost
         End Using
         File.WriteAllLines(held, users.Values)
         Return reply
-    End Function
-
-    ''' <summary>The first entry of a zip (with the password, if any).</summary>
-    Private Shared Function Unzip(data As Byte(), password As String) As Byte()
-        Using zip = ZipFile.Read(New MemoryStream(data)), content As New MemoryStream()
-            zip(0).ExtractWithPassword(content, password)
-            Return content.ToArray()
-        End Using
     End Function
 
     ''' <summary>The lines of tsuiseki/NAME split at commas (none when the file is missing).</summary>
