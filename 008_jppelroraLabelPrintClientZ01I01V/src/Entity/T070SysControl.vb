@@ -23,16 +23,8 @@ Namespace Entity
 
         ''' <summary>発送情報保持日数（field18、未設定は 0）</summary>
         Public Shared Function GetHoujiDays() As Integer
-            Using query = DataAccess.GetInstance().CreatePreparedQuery(
-                "SELECT field18 FROM T070SysControl WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id" &
-                " AND login_group_id = :login_group_id AND login_user_id = :login_user_id")
-                query.SetString("com_member_id", SystemContext.ComMemberID)
-                query.SetString("com_pc_id", SystemContext.ComPcID)
-                query.SetString("login_group_id", SystemContext.LoginGroupID)
-                query.SetString("login_user_id", SystemContext.LoginUserID)
-                Dim row = query.GetFirstRow()
-                Return If(row Is Nothing, 0, DBHelper.GetInt(row("field18")))
-            End Using
+            Dim row = FindByPrimaryKey()
+            Return If(row Is Nothing, 0, DBHelper.GetInt(row("field18")))
         End Function
 
     End Class
