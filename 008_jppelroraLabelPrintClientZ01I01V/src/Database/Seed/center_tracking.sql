@@ -30,6 +30,6 @@ INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_y
 ON CONFLICT DO NOTHING;
 
 -- 代引設定（一括送金を使う）
-INSERT INTO T070PodStg (com_member_id, com_pc_id, login_user_id, matome_use, daibiki_sokin_kbn, sokin_kbn, del_kbn, toroku_ymd, koshin_ymd) VALUES
-    ('M0001', 'P01', 'U001', '1', '2', '1', '0', now(), now())
+INSERT INTO T070PodStg (com_member_id, com_pc_id, login_user_id, matome_use, daibiki_sokin_kbn, sokin_kbn, del_kbn) VALUES
+    ('M0001', 'P01', 'U001', '1', '2', '1', '0')
 ON CONFLICT DO NOTHING;

@@ -5,10 +5,5 @@ CREATE TABLE IF NOT EXISTS T021Office (
     RcdAplSttYmd integer NOT NULL,
     RcdAplTmtYmd integer,
     OBsNme varchar,
-    OBsPslNum varchar,
-    OBsAdrString varchar,
-    OBsTelNum varchar,
-    SysUdtTsp timestamp,
-    SysDelFlg varchar,
     PRIMARY KEY (CorCod, OBsCod, RcdAplSttYmd)
 );

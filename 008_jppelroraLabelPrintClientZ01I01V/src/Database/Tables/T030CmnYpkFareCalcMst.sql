@@ -7,7 +7,6 @@ CREATE TABLE IF NOT EXISTS T030CmnYpkFareCalcMst (
     RcdAplSttYmd varchar NOT NULL,
     RcdAplTmtYmd varchar,
     FarPtnNum varchar,
-    SysUdtTsp timestamp,
     SysDelFlg varchar DEFAULT '0',
     PRIMARY KEY (EntCod, BEsCod, Dep001Cod, Dep002Cod, RcdAplSttYmd)
 );

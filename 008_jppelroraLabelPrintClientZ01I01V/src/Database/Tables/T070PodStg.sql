@@ -21,9 +21,5 @@ CREATE TABLE IF NOT EXISTS T070PodStg (
     accept_name varchar,
     another_shop_nm varchar,
     del_kbn varchar DEFAULT '0',
-    toroku_ymd timestamp,
-    koshin_ymd timestamp,
-    koshin_login_group_id varchar,
-    koshin_login_user_id varchar,
     PRIMARY KEY (com_member_id, com_pc_id, login_user_id)
 );
