@@ -2,14 +2,10 @@
 -- the program's SQL (SQLType 0, the Access dialect) uses. Loaded by stubs/setup.sh.
 CREATE OR REPLACE FUNCTION isnull(anyelement) RETURNS boolean
     LANGUAGE sql IMMUTABLE AS 'SELECT $1 IS NULL';
-CREATE OR REPLACE FUNCTION isnull(anycompatible, anycompatible) RETURNS anycompatible
-    LANGUAGE sql IMMUTABLE AS 'SELECT COALESCE($1, $2)';
 CREATE OR REPLACE FUNCTION iif(boolean, anycompatible, anycompatible) RETURNS anycompatible
     LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN $1 THEN $2 ELSE $3 END';
 CREATE OR REPLACE FUNCTION mid(text, integer, integer) RETURNS text
     LANGUAGE sql IMMUTABLE AS 'SELECT substr($1, $2, $3)';
-CREATE OR REPLACE FUNCTION mid(text, integer) RETURNS text
-    LANGUAGE sql IMMUTABLE AS 'SELECT substr($1, $2)';
 -- Access Format(date, pattern): the patterns the program uses, in Access's spelling.
 CREATE OR REPLACE FUNCTION format(timestamptz, text) RETURNS text
     LANGUAGE sql STABLE AS
