@@ -96,6 +96,15 @@ Public Class CenterServiceTests
     End Sub
 
     <Fact>
+    Public Sub VersionCheck2WithTheCenterVersionsHeldSaysThereIsNothingNew()
+        Sql("UPDATE T070VerInf SET update_ver = CASE ver_sbt WHEN '06' THEN '1.1.0' ELSE '20250601000000' END WHERE com_member_id = 'M0001' AND com_pc_id = 'P01'")
+        Using boxes As New MessageBoxes(DialogResult.OK)
+            Run("VersionCheck2")
+            Assert.Equal({"新しいバージョン情報はありません。"}, boxes.Shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub VersionsAreComparedPartByPartAndOnlyNewerMastersAreAsked()
         Directory.CreateDirectory(Path.Combine(m_Data, "client", "1.10.0"))
         Sql("UPDATE T070VerInf SET update_ver = '1.9.0' WHERE com_member_id = 'M0001' AND ver_sbt = '06'")

@@ -166,12 +166,15 @@ Public Class LayoutEditorTests
             Dim answers = AddField("kiji1_nm")
             Menu(form, "項目追加")
             Array.ForEach(answers, Sub(a) a.Dispose())
+            Dim s04 As Form = Nothing
             Using answer = New Answer(Of Frm420107M28P01V01_S04)(Sub(f)
+                                                            s04 = f
                                                             Find(Of TextBox)(f, "txtShohinNum").Text = "4"
                                                             Click(f, "btnOk")
                                                         End Sub)
                 Menu(form, "品名の数変更")
             End Using
+            Assert.True(s04.IsDisposed)
             Menu(form, "レイアウトの保存")
             Assert.True(form.IsDisposed)
         End Using
@@ -221,6 +224,16 @@ Public Class LayoutEditorTests
         Assert.Single(Values("SELECT * FROM T070PrtLblCnfMst WHERE comprint_no = '1100101#001' AND login_user_id = 'U001'"))
         Assert.Equal(File.ReadAllText(OrgFile), File.ReadAllText(Path.Combine(Path.GetDirectoryName(UserFile), "1100101#001.rpx")))
         Assert.Equal("元払（控え）", jp.pelrora.LabelPrintClient.Z01I01V01.Entity.T070SepDefLdgShtMstHer.GetListRow("1100101#001")("report_nm"))
+    End Sub
+
+    <Fact>
+    Public Sub ACopyWithoutAHeaderRowOpensAndSavesUnderItsOwnNameFileAndCopyNumber()
+        Sql("INSERT INTO T070DefLdgShtMst (comprint_no, report_type_nm, report_file_nm, item_cnt) VALUES ('1100101#001', 'CopyA', '1100101#001.rpx', 3)")
+        Using s02 = Mode("rdoSimpleEdit"), form = Open("1100101#001", "edit")
+            Assert.Equal("CopyA", Find(Of TextBox)(form, "txtReportNM").Text)
+            Click(form, "btnOk")
+        End Using
+        Assert.Equal({"1,CopyA,1100101#001.rpx"}, Values("SELECT copy_no, report_nm, report_file_nm FROM T070SepDefLdgShtMstHer"))
     End Sub
 
     <Fact>

@@ -111,6 +111,7 @@ Partial Public Class Frm420107M28P01V01_F03
 
             '商品数入力フォーム呼び出し
             Dim ret2 As DialogResult = subReport.showSubDialog(tmp_m_ShohinNum)
+            subReport.Dispose()
 
             'M28P01V01_S04のＯＫボタンがクリックされているとき
             If ret2 = DialogResult.OK Then
@@ -516,6 +517,7 @@ Partial Public Class Frm420107M28P01V01_F03
 
             '商品数入力フォーム呼び出し
             Dim ret As DialogResult = subReport.showSubDialog(tmp_m_ShohinNum)
+            subReport.Dispose()
 
             'M28P01V01_S04のＯＫボタンがクリックされているとき
             If ret = DialogResult.OK Then

@@ -25,20 +25,21 @@ Namespace Entity
 
         ''' <summary>
         ''' 一覧の 1 行: 送り状 comprint_no（コピーは「comprint_no#コピー番号」）の今のレイアウト。
-        ''' 編集していなければ標準（枝番 0、編集区分 0）。列は comprint_no, comprint_eda_no, copy_no, edit_kbn,
+        ''' 編集していなければ標準（枝番 0、編集区分 0、コピーはそのコピー番号で、名称・ファイルはコピーの定形ラベル送り状マスタの行のもの）。列は comprint_no, comprint_eda_no, copy_no, edit_kbn,
         ''' edit_kbn_nm, report_nm, report_file_nm, item_cnt。
         ''' </summary>
         Public Shared Function GetListRow(printNo As String) As DataRow
             Dim parts = printNo.Split("#"c)
             Using q = Query(Nothing,
-                "SELECT d.comprint_no, COALESCE(h.comprint_eda_no, 0) AS comprint_eda_no, COALESCE(h.copy_no, 0) AS copy_no," &
-                " COALESCE(h.edit_kbn, '0') AS edit_kbn, c.code_nm AS edit_kbn_nm, COALESCE(h.report_nm, d.report_type_nm) AS report_nm," &
-                " COALESCE(h.report_file_nm, d.report_file_nm) AS report_file_nm, COALESCE(h.item_cnt, d.item_cnt) AS item_cnt" &
-                " FROM T070DefLdgShtMst d LEFT JOIN T070SepDefLdgShtMstHer h ON h." & Member &
+                "SELECT d.comprint_no, COALESCE(h.comprint_eda_no, 0) AS comprint_eda_no, COALESCE(h.copy_no, :copy_no) AS copy_no," &
+                " COALESCE(h.edit_kbn, '0') AS edit_kbn, c.code_nm AS edit_kbn_nm, COALESCE(h.report_nm, k.report_type_nm) AS report_nm," &
+                " COALESCE(h.report_file_nm, k.report_file_nm) AS report_file_nm, COALESCE(h.item_cnt, k.item_cnt) AS item_cnt" &
+                " FROM T070DefLdgShtMst d JOIN T070DefLdgShtMst k ON k.comprint_no = :print_no LEFT JOIN T070SepDefLdgShtMstHer h ON h." & Member &
                 " AND h.comprint_no = d.comprint_no AND h.copy_no = :copy_no" &
                 " LEFT JOIN T070CodMst c ON c.syscode1 = '送り状編集区分' AND c.code_no = COALESCE(h.edit_kbn, '0')" &
                 " WHERE d.comprint_no = :comprint_no ORDER BY h.comprint_eda_no DESC")
                 q.SetString("comprint_no", parts(0))
+                q.SetString("print_no", printNo)
                 q.SetString("copy_no", If(parts.Length > 1, CInt(parts(1)).ToString(), "0"))
                 Return q.GetFirstRow()
             End Using
