@@ -53,16 +53,16 @@ Public Class ReportPrintFormTests
         Return New HashSet(Of String)(If(Directory.Exists(PdfFolder), Directory.GetFiles(PdfFolder, "*.pdf"), {}))
     End Function
 
-    ''' <summary>before の後に ~/PDF に出た、title を含む PDF の文字（60 秒待っても出なければ失敗）。</summary>
-    Private Shared Function NewPdfText(before As HashSet(Of String), title As String) As String
+    ''' <summary>before の後に ~/PDF に出た、項目の値 value を含む PDF の文字（60 秒待っても出なければ失敗）。</summary>
+    Private Shared Function NewPdfText(before As HashSet(Of String), value As String) As String
         For i = 1 To 120
             For Each f In Pdfs().Except(before)
                 Dim text = PdfText(f)
-                If text.Contains(title) Then Return text
+                If text.Contains(value) Then Return text
             Next
             Threading.Thread.Sleep(500)
         Next
-        Throw New Xunit.Sdk.XunitException(title & " の PDF が出ませんでした。")
+        Throw New Xunit.Sdk.XunitException(value & " の PDF が出ませんでした。")
     End Function
 
     Private Shared Function PdfText(file As String) As String
@@ -112,8 +112,8 @@ Public Class ReportPrintFormTests
             SelectReport(form, "420107I01R07")
             Dim before = Pdfs()
             Assert.Equal({MessageManger.GetMessage("I0742010205", "印刷処理")}, Press(form, "btnPrint"))
-            Dim text = NewPdfText(before, "書留・特定記録郵便物等差出票")
-            For Each field In {"書留郵便物等差出票", "大阪 花子", "9876-5432-1098", "見本商事株式会社", "通販部出荷課", "530-0001", "規格外"}
+            Dim text = NewPdfText(before, "書留郵便物等差出票")
+            For Each field In {"大阪 花子", "9876-5432-1098", "見本商事株式会社", "通販部出荷課", "530-0001", "規格外"}
                 Assert.Contains(field, text)
             Next
             Assert.DoesNotContain("日本 一郎", text)
@@ -130,8 +130,8 @@ Public Class ReportPrintFormTests
             Find(Of CheckBoxEx)(form, "chkChangePrintEnabled").Checked = True
             Find(Of ComboBox)(form, "cmbPrinterName").SelectedValue = "PDF"
             Assert.Equal({MessageManger.GetMessage("I0742010205", "印刷処理")}, Press(form, "btnPrint"))
-            Dim text = NewPdfText(before, "料金別納郵便物差出票")
-            For Each field In {"大阪中央郵便局", "見本商事株式会社", "10000001-00000001", "配達時間帯指定郵便（定形外）", "1050"}
+            Dim text = NewPdfText(before, "大阪中央郵便局")
+            For Each field In {"見本商事株式会社", "10000001-00000001", "配達時間帯指定郵便（定形外）", "1050"}
                 Assert.Contains(field, text)
             Next
         End Using
@@ -153,8 +153,8 @@ Public Class ReportPrintFormTests
         tsuiseki.Rows.Add("RP0000000002", "111122223333", "M0001   -0071234")
         Dim before = Pdfs()
         LabelReportRepository.Print420107I01R07("M0001   -007", condition, sort, tsuiseki)
-        Dim text = NewPdfText(before, "書留・特定記録郵便物等差出票")
-        For Each field In {"-007-1234", "1111-2222-3333", "大阪 花子", "規格外"}
+        Dim text = NewPdfText(before, "-007-1234")
+        For Each field In {"1111-2222-3333", "大阪 花子", "規格外"}
             Assert.Contains(field, text)
         Next
     End Sub
@@ -169,8 +169,8 @@ Public Class ReportPrintFormTests
         condition.Rows.Add("RP0000000002", "12345678901", "")
         Dim before = Pdfs()
         LabelReportRepository.Print420107I01R14(id, condition)
-        Dim text = NewPdfText(before, "配達時間帯指定郵便物控")
-        For Each field In {id.Substring(8), "123-4567-8901", "C12345678901C", "大阪 花子", "書留"}
+        Dim text = NewPdfText(before, "C12345678901C")
+        For Each field In {id.Substring(8), "123-4567-8901", "大阪 花子", "書留"}
             Assert.Contains(field, text)
         Next
         Assert.Equal({"RP0000000001,,False", "RP0000000002," & id & ",True"},

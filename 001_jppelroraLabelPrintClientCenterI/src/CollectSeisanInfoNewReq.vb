@@ -19,7 +19,7 @@ Public Class CollectSeisanInfoNewReq
             Me.InterfaceKbn = "7"
             Me.SetRequestInit()
 
-            If Me.LineMode = 0 Then
+            If Me.LineMode = LineModes.Online Then
                 If Me.GetIsNetworkAvailable() = False Then
                     Me._ErrFaise = Me.IF_ERROR_01
                     errData = Me.SetErrMsg(c_InterfaceCategory)
@@ -64,20 +64,20 @@ Public Class CollectSeisanInfoNewReq
         xmlWriter.WriteEndElement()
         CloseWriteReqXml(xmlWriter)
 
-        If Me.LineMode = 1 Then Me.SetUploadZip(c_InterfaceCategory)
+        If Me.LineMode = LineModes.TerminalOffLine Then Me.SetUploadZip(c_InterfaceCategory)
     End Sub
 
     Private Sub GetResponce(ByRef dt As DataTable)
         Me._ErrFaise = Me.IF_ERROR_05
         If Me.m_ExecMode = Me.REQUEST_ONLY Then Exit Sub
-        If Me.LineMode = 1 AndAlso Not SetDownloadFile(c_InterfaceCategory) Then Exit Sub
+        If Me.LineMode = LineModes.TerminalOffLine AndAlso Not SetDownloadFile(c_InterfaceCategory) Then Exit Sub
 
         Dim xmlDoc As New XmlDocument()
         If Not OpenResXml(c_ResponceNode, xmlDoc) Then
-            If Me.LineMode = 1 Then Directory.Delete(Me.DownloadFolder, True)
+            If Me.LineMode = LineModes.TerminalOffLine Then Directory.Delete(Me.DownloadFolder, True)
             Exit Sub
         End If
-        If Me.LineMode = 1 Then File.Delete(Path.Combine(Me.DownloadFolderBase, resZipFile))
+        If Me.LineMode = LineModes.TerminalOffLine Then File.Delete(Path.Combine(Me.DownloadFolderBase, resZipFile))
 
         UpdateCenterLog(xmlDoc, c_InterfaceCategory)
         If CheckRetry() OrElse Me._ReturnCD <> Me.IF_ERROR_NONE Then Exit Sub

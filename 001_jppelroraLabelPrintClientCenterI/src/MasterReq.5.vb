@@ -57,7 +57,7 @@ Partial Public Class MasterReq
 
                     Select Case htColumnsSetting(j)("ColumnType").ToString.ToUpper
                         Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
-                            ' Numbers go in unquoted, so GetSqlNumber reparses them first. A
+                            ' Numbers go in unquoted, so GetSqlDecimalNumber reparses them first. A
                             ' value it cannot parse throws, and no statement is returned.
                             Result.Append("[" + htColumnsSetting(j)("ColumnID").ToString() + "] =" + GetSqlDecimalNumber(sLine(j)))
 

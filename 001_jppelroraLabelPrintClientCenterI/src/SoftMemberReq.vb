@@ -2,7 +2,7 @@ Imports System
 
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.[Const]
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Const
 Imports System.Text
 Imports Byd.Connection
 ''' <summary>

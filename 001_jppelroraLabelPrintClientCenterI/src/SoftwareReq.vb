@@ -4,7 +4,7 @@ Imports System.IO
 
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Utility
 Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
-Imports jp.pelrora.LabelPrintClient.Z01I01V01.[Const]
+Imports jp.pelrora.LabelPrintClient.Z01I01V01.Const
 
 ''' <summary>
 ''' Sends the update file at sPath to the center as a zip under interface category 133406H30I02.

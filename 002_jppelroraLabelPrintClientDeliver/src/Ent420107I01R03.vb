@@ -4,7 +4,7 @@ Imports jp.pelrora.LabelPrintClient.Z01I01V01.Configuration
 Imports Byd.Connection
 
 ''' <summary>
-''' 都道府県別 発送個数・料金集計表（420107I01R03）の帳票用データクラス
+''' ShippingSummaryData の帳票用データクラス
 ''' </summary>
 Public Class Ent420107I01R03
 	Inherits EntReportDataBase
@@ -109,8 +109,8 @@ Public Class Ent420107I01R03
 		sql.AppendLine("            LEFT OUTER JOIN  T021AddressKajo AS ADR             ")
            sql.AppendLine("            ON (ADR.AdrCod = H1.todoke_kokyaku_jis             ")
            ' Only the address record in effect today matches, with both bounds inclusive.
-           sql.AppendLine("            AND ADR.RcdAplSttYmd <='" & SqlHelper.GetNowDate().ToString("yyyyMMdd") & "'")
-           sql.AppendLine("            AND ADR.RcdAplTmtYmd >='" & SqlHelper.GetNowDate().ToString("yyyyMMdd") & "')")
+           sql.AppendLine("            AND ADR.RcdAplSttYmd <='" & SqlHelper.ConvertSqlDataToLng() & "'")
+           sql.AppendLine("            AND ADR.RcdAplTmtYmd >='" & SqlHelper.ConvertSqlDataToLng() & "')")
            sql.AppendLine("           )INNER JOIN T070DpcPlnTrxHer_2 AS H2                 ")
 		sql.AppendLine("            ON H1.com_member_id = H2.com_member_id              ")
 		sql.AppendLine("            AND H1.com_pc_id = H2.com_pc_id                     ")

@@ -157,8 +157,8 @@ Public Class Ent420107I01R05
 		buf.AppendLine("           )LEFT OUTER JOIN T021Office AS OFI                    ")
 		buf.AppendLine("            ON (OFI.CorCod = MFD.shop_cop_cd                      ")
 		buf.AppendLine("            AND OFI.OBsCod = MFD.shop_cd                         ")
-		buf.AppendLine("            AND OFI.RcdAplSttYmd <=" & SqlHelper.ConvertSqlDataToLng())
-		buf.AppendLine("            AND OFI.RcdAplTmtYmd >=" & SqlHelper.ConvertSqlDataToLng() & ")")
+		buf.AppendLine("            AND OFI.RcdAplSttYmd <='" & SqlHelper.ConvertSqlDataToLng() & "'")
+		buf.AppendLine("            AND OFI.RcdAplTmtYmd >='" & SqlHelper.ConvertSqlDataToLng() & "')")
 		buf.AppendLine("           )            ")
 		buf.AppendLine("WHERE 1=1 ")
 

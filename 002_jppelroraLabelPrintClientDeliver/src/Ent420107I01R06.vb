@@ -162,8 +162,10 @@ Public Class Ent420107I01R06
             sb.AppendLine("           )LEFT OUTER JOIN T021Office AS OFI                    ")
             sb.AppendLine("            ON (OFI.CorCod = MFD.shop_cop_cd                     ")
             sb.AppendLine("            AND OFI.OBsCod = MFD.shop_cd                         ")
-            sb.AppendLine("            AND OFI.RcdAplSttYmd <=" & Utility.SqlHelper.ConvertSqlDataToLng())
-            sb.AppendLine("            AND OFI.RcdAplTmtYmd >=" & Utility.SqlHelper.ConvertSqlDataToLng() & ")")
+            ' Unlike the MLD and MFD range checks above, the OFI bounds are compared as quoted
+            ' literals.
+            sb.AppendLine("            AND OFI.RcdAplSttYmd <='" & Utility.SqlHelper.ConvertSqlDataToLng() & "'")
+            sb.AppendLine("            AND OFI.RcdAplTmtYmd >='" & Utility.SqlHelper.ConvertSqlDataToLng() & "')")
             sb.AppendLine("           )            ")
             sb.AppendLine("WHERE 1=1 ")
             sb.AppendLine(" AND H3.del_kbn = '0'                                ")

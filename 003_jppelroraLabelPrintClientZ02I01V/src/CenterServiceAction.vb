@@ -1993,8 +1993,8 @@ Public Class CenterServiceAction
 
                 countstart = countend
                 ' The kubun strings must match the SendKind values. ExecuteCenterLinkageAction
-                ' passes SendKind members formatted with "D", so NewYupacYoyaku,
-                ' BetumononiceAfter, YubinOld, SitenRenkei and Mail must have the numeric values 1
+                ' passes SendKind members formatted with "D", so YUPAC_YOYAKU,
+                ' YUPAC_KARIHIKIUKE, YUBIN_YOYAKU, SHITEN_RENKEI and MAIL_RENKEI must have the numeric values 1
                 ' to 5 for this mapping to hold.
                 Select Case kubun
                     Case "1"

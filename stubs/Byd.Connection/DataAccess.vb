@@ -1,7 +1,6 @@
 ' Stand-in for Byd.Connection.DataAccess (an outside data-access library that can't be had).
 ' One shared connection per process over Npgsql to PostgreSQL; the connection string is the
-' environment variable LABELPRINT_CONNECTION when it is set, else the program's configuration
-' (connectionStrings "LabelPrintClient").
+' program's configuration (connectionStrings "LabelPrintClient").
 Imports System.Configuration
 Imports Npgsql
 
@@ -29,8 +28,6 @@ Namespace Byd.Connection
 
         Public Shared ReadOnly Property ConnectionString As String
             Get
-                Dim fromEnvironment = Environment.GetEnvironmentVariable("LABELPRINT_CONNECTION")
-                If Not String.IsNullOrEmpty(fromEnvironment) Then Return fromEnvironment
                 Return ConfigurationManager.ConnectionStrings("LabelPrintClient").ConnectionString
             End Get
         End Property

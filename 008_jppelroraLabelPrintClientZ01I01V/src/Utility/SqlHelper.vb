@@ -56,9 +56,9 @@ Namespace Utility
             Return If(IsAccess, "Now()", "GETDATE()")
         End Function
 
-        ''' <summary>本日を数値 yyyymmdd で表すSQL式。</summary>
+        ''' <summary>本日の数値 yyyyMMdd（数値の列とは引用符なしで、文字の列とは引用符で囲んで比べる）。</summary>
         Public Shared Function ConvertSqlDataToLng() As String
-            Return If(IsAccess, "CLng(Format(Now(), 'yyyymmdd'))", "CONVERT(int, CONVERT(varchar(8), GETDATE(), 112))")
+            Return GetNowDate().ToString("yyyyMMdd")
         End Function
 
         ''' <summary>DataTable.Select 用に ' を二重化する。</summary>

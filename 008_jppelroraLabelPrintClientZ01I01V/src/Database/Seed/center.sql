@@ -1,7 +1,5 @@
--- Seed: settings of the center communication (parts 001/003). The center URL points at the
--- center server stand-in on this machine (stubs/CenterServer, port 18731); the timeout is in
--- milliseconds (RestSharp's unit). Versions of the login member M0001 / P01: masters checked a
--- day before the setup, client 1.0.0.
+-- センター通信の設定: 接続先はこの機械のセンターの代わり（stubs/CenterServer、ポート 18731）、タイムアウトはミリ秒。
+-- M0001 / P01 のバージョン情報（マスタは前日に確認済み、クライアント 1.0.0）
 
 INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT04) VALUES
     ('33', '0', '30', '30', '20000', NULL),  -- 通信フォルダ保持日数・差分取得期間日数・コミット件数

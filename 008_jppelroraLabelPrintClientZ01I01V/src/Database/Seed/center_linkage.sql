@@ -1,8 +1,4 @@
--- Seed: center linkage (parts 001/003, issue 10). A second member M0002 / P002 / U201 whose
--- shipments the login member M0001 / P01 / U001 handles (取扱施設), so that what one member sends
--- to the center stand-in reaches the other; the masters the slip telegrams (DENFD) read. The rows of
--- M0001 that other seeds hold too (user U001, fare F001, products 601 ゆうパック / 801 郵便) carry the
--- same values there, with what the telegrams add (branch linkage of U001, contractor codes of F001).
+-- センター連携: 連携先の会員 M0002 / P002 / U201（出荷を M0001 / P01 / U001 が取扱施設として扱う）と、送り状電文（DENFD）が読むマスタ
 
 INSERT INTO T070UsrLinMst (com_member_id, com_pc_id, login_user_id, login_user_name, login_group_id, login_group_nm, del_kbn, toroku_ymd, koshin_ymd) VALUES
     ('M0002', 'P002', 'U201', '連携 次郎', 'G21', '連携元グループ', '0', now(), now())
@@ -19,34 +15,28 @@ INSERT INTO T070VerInf (com_member_id, com_pc_id, ver_sbt, table_name, update_ve
     ('M0002', 'P002', '06', ' ', '1.0.0', '1.0.0', '19700101090000')
 ON CONFLICT DO NOTHING;
 
--- M0002 の出荷は M0001 が取扱施設として扱う
+-- 取扱施設連携
 INSERT INTO T070MemberHndlngPlcLnkageDic (com_member_id, com_pc_id, login_user_id, syu_com_member_id, syu_com_pc_id, syu_login_user_id,
     moto_com_member_nm, syu_com_member_nm, apl_stt_ymd, apl_tmt_ymd, PytClnHndlngPlcDiv, TrcNumClnHndlngPlcDiv, toroku_ymd, koshin_ymd) VALUES
     ('M0002', 'P002', 'U201', 'M0001', 'P01', 'U001', '連携物産', '見本商事', 20000101, 99991231, '0', '0', now(), now())
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_ymd, apl_tmt_ymd, login_user_nm, far_mot_cd, siten_ren_kahi_kbn, syu_print_kahi_kbn, Center_send_flg) VALUES
-    ('M0001', 'P01', 'U001', 20000101, 99991231, '郵便 太郎', 'F001', '1', '0', '0'),
     ('M0002', 'P002', 'U201', 20000101, 99991231, '連携 次郎', 'F21', '0', '0', '0')
 ON CONFLICT DO NOTHING;
 
 -- 種別の組 → 貨物商品（ゆうパック 601 は貨物商品コード 101、チルドゆうパック 602 は 102、郵便 801 は 801 で郵便種別コード 21010）
 INSERT INTO T070ConvrnPslClaCgoPdt (yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, label_print_shohin_cd,
     kamotsu_shohin_cd, tyui_cd, yubin_sbt_cd) VALUES
-    ('0', '0', '0', '0', '0', '601', '101', '00', ''),
-    ('0', '1', '0', '0', '0', '602', '102', '00', ''),
-    ('8', '0', '0', '0', '0', '801', '801', '00', '21010')
+    ('0', '1', '0', '0', '0', '602', '102', '00', '')
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberFarDic (com_member_id, com_pc_id, far_mot_cd, apl_stt_ymd, apl_tmt_ymd, mot_far_nm, opt_fix_dat_kbn,
     shop_cop_cd, shop_cd, LbrCorCod, LbrOBsCod) VALUES
-    ('M0001', 'P01', 'F001', 20000101, 99991231, '見本商事 料金', '0', '100', '00101', '100', '00101'),
     ('M0002', 'P002', 'F21', 20000101, 99991231, '連携物産 料金', '0', '100', '00103', '100', '00103')
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T070MemberFarPdtDic (com_member_id, com_pc_id, far_mot_cd, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd, ent_cod, bes_cod, dep001_cod, dep002_cod, LblPrtMemberPytMtdCod) VALUES
-    ('M0001', 'P01', 'F001', '601', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1'),
-    ('M0001', 'P01', 'F001', '801', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1'),
     ('M0001', 'P01', 'F001', '602', 20000101, 99991231, '10000001', '00000001', '00000001', '00000002', '1'),
     ('M0002', 'P002', 'F21', '601', 20000101, 99991231, '10000003', '00000001', '00000001', '00000001', '1'),
     ('M0002', 'P002', 'F21', '801', 20000101, 99991231, '10000003', '00000001', '00000001', '00000002', '1')

@@ -1,7 +1,4 @@
--- Seed: tracking numbers, users and cash-on-delivery settings of the login member M0001 / P01 for the
--- center jobs of issue 9 (TsuisekiNoCheck, LoginInfoSend, CollectSeisanInfo, the overlap check).
--- Frame 01/100 has 100 of its 1000 numbers left (10 %, under the 20 % threshold of center.sql), so
--- TsuisekiNoCheck asks the center for a new block; frame 02/200 has all 500 left and asks nothing.
+-- 追跡番号・ユーザー・代引の設定（M0001 / P01）: 枠 01/100 は残り 10 %（閾値 20 % 未満で新しい番号を取る）、枠 02/200 は残り 100 %
 
 INSERT INTO T070MemberTuisekiNoWaku (com_member_id, com_pc_id, TsuisekiNoShikibetsuCD, KamotsuShohinCD, tsuiseki_no_kosu,
     apl_stt_ymd, apl_tmt_ymd, toroku_ymd, koshin_ymd, koshin_login_group_id, koshin_login_user_id) VALUES
@@ -25,7 +22,6 @@ ON CONFLICT DO NOTHING;
 -- センターに知らせるこのPCのユーザー（未送信）
 INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_ymd, apl_tmt_ymd, login_user_nm, far_mot_cd,
     siten_ren_kahi_kbn, syu_print_kahi_kbn, Center_send_flg, toroku_ymd, koshin_ymd, koshin_login_group_id, koshin_login_user_id) VALUES
-    ('M0001', 'P01', 'U001', 20000101, 99991231, '郵便 太郎', 'F001', '0', '0', '0', now(), now(), ' ', ' '),
     ('M0001', 'P01', 'U002', 20000101, 99991231, '郵便 花子', 'F001', '0', '0', '0', now(), now(), ' ', ' ')
 ON CONFLICT DO NOTHING;
 

@@ -1,5 +1,4 @@
--- Seed: consolidation (420107H06P01V01). U001 consolidates ゆうパック（元払） 1100101 per consignee name
--- (お届け先名); ゆうパック（着払） 1100102 is not consolidated. Shipments come from the lists that stage them.
+-- 集約処理: U001 はゆうパック（元払） 1100101 をお届け先名で集約し、ゆうパック（着払） 1100102 は集約しない
 
 INSERT INTO T070PrtLblCnfMst (com_member_id, com_pc_id, login_user_id, comprint_no, RcdAplSttYmd, RcdAplTmtYmd,
     convenience_uketori_kbn, ittai_picking_kbn, ittai_paid_kbn) VALUES

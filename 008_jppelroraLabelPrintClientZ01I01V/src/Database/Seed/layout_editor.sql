@@ -1,6 +1,4 @@
--- Seed: slip layout editor (420107M28P01V01). Standard layouts of slips 1100101 and 1100102 (files under
--- printform/org/, free items of branch 0 for member M0001), the fields a layout can print, the edit kinds,
--- and U001's printer settings that point at the layout branch in use.
+-- 送り状レイアウト変更: 送り状 1100101・1100102 の標準レイアウト（printform/org/）、印字できる項目、編集区分、U001 のプリンタ設定
 
 INSERT INTO T070DefLdgShtMst (comprint_no, report_type_nm, report_file_nm, item_cnt) VALUES
     ('1100101', 'ゆうパック（元払）', '1100101.rpx', 3),
@@ -13,7 +11,7 @@ INSERT INTO T070CodMst (syscode1, code_no, code_nm, code_ryaku_nm) VALUES
     ('送り状編集区分', '2', '詳細編集', '詳細')
 ON CONFLICT DO NOTHING;
 
--- Output fields ('2'): the simple editor lists those with kani_use_kbn '1', the detailed one those with shosai_use_kbn '1'.
+-- 出力項目（'2'）: 簡易編集は kani_use_kbn '1'、詳細編集は shosai_use_kbn '1' のもの
 INSERT INTO T070MstDefInpOupDbs (inp_oup_kbn, field_nm, field_janm, sort_no, kani_use_kbn, shosai_use_kbn) VALUES
     ('2', 'okyakusama_kanri_no', 'お客様管理番号', 1, '1', '1'),
     ('2', 'todoke_kokyaku1_nm', 'お届け先名', 2, '1', '1'),
@@ -28,7 +26,7 @@ INSERT INTO T070MstDefInpOupDbs (inp_oup_kbn, field_nm, field_janm, sort_no, kan
     ('2', 'shohin_cnt', '商品数量', 11, '0', '1')
 ON CONFLICT DO NOTHING;
 
--- Free items of the standard layouts: group ① (three rows, ①－２ edited on its own) and group ② (two rows).
+-- 標準レイアウトのフリー欄: グループ①（3 行、①－２ は個別編集）とグループ②（2 行）
 INSERT INTO T070SepDefLdgShtMstBDw (com_member_id, comreport_no, comprint_eda_no, group_no, group_eda_no, edit_kbn, datafield,
     item_map_nm01, item_leteral01, break_kbn01, item_map_nm02, item_leteral02, break_kbn02, item_map_nm03, item_leteral03, break_kbn03,
     item_map_nm04, item_leteral04, font_nm, font_size, bold_kbn, underline_kbn, italic_kbn, toroku_ymd, koshin_ymd)

@@ -1,5 +1,4 @@
--- Seed: the login member, PC and users (LabelPrintClient.exe.config logs in as M0001 / P01 / U001).
--- Re-runnable: each row is inserted only when its key is missing.
+-- ログインする会員・PC・ユーザー（LabelPrintClient.exe.config は M0001 / P01 / U001）
 
 INSERT INTO T070UsrLinMst (com_member_id, com_pc_id, login_user_id, login_user_name, login_group_id, login_group_nm, del_kbn, toroku_ymd, koshin_ymd) VALUES
     ('M0001', 'P01', 'U001', '郵便 太郎', 'G01', '出荷グループ', '0', now(), now()),

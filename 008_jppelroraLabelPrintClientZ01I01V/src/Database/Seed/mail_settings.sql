@@ -1,5 +1,4 @@
--- Seed: mail-software link settings screen (420107S07P01V01). The lists of T070SigStgMst it offers:
--- 38 the To/Cc/Bcc addresses, 39 the name put in the subject and body, 40 the mail display items.
+-- メールソフト連携設定: T070SigStgMst 38 宛先（To/Cc/Bcc）、39 件名・本文の名称、40 メール表示項目
 INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01) VALUES
     ('38', '01', 'ご依頼主メールアドレス'),
     ('38', '02', 'お届け先メールアドレス'),

@@ -1,10 +1,7 @@
--- Seed: report printing (420107I01P01V01, ReportPrintForm) for member M0001 / PC P01 / user U001 (group G01).
--- Two shipments: RP0000000001 (ゆうパック, 2 items) and RP0000000002 (配達時間帯指定郵便 as 書留, 1 item).
---   LabelPrintClient.exe 420107I01P01V01 420107M01P01V01 RP0000000001 RP0000000002
--- Each report of the list (T070SigStgMst 42) prints to the CUPS queue "PDF" (T070MstPrintrStg).
+-- 帳票印刷（M0001 / P01 / U001）: 出荷 RP0000000001（ゆうパック 2 品）と RP0000000002（配達時間帯指定郵便・書留 1 品）、
+-- 帳票はどれもプリンタ PDF（CUPS）に出す
 
--- 42: report list. CONSTANT01 name, 02/03 ゆうパック/郵便 (with 09 the pay method; '9' = all), 04 order,
--- 05/06 listed from 420107M01P01V01 / 420107M01P02V01, 07/08 別納/後納 差出票 print kbn ('9' = all), 10 picking list.
+-- 42: 帳票一覧（CONSTANT01 名称、02/03 ゆうパック/郵便、09 支払方法、04 順、05/06 起動元、07/08 別納/後納差出票、10 ピッキング、'9' は全て）
 INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT04, CONSTANT05, CONSTANT06, CONSTANT07, CONSTANT08, CONSTANT09, CONSTANT10) VALUES
     ('42', '420107I01R01', '料金別納郵便物差出票', '0', '1', '01', '1', '1', '1', '9', '1', '0'),
     ('42', '420107I01R02', '料金後納郵便物差出票', '0', '1', '02', '1', '1', '9', '1', '2', '0'),
@@ -21,7 +18,7 @@ INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTAN
     ('41', '1', '0', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)
 ON CONFLICT DO NOTHING;
 
--- 43: sort keys of each report. CONSTANT01 report, 02 its name, 03 shown name, 04 column, 05 order.
+-- 43: 帳票ごとの並び順の項目（CONSTANT01 帳票、02 帳票名、03 表示名、04 列、05 順）
 INSERT INTO T070SigStgMst (SYS_CODE_ID, CODE_NO, CONSTANT01, CONSTANT02, CONSTANT03, CONSTANT04, CONSTANT05)
 SELECT '43', r.CODE_NO || '_' || k.n, r.CODE_NO, r.CONSTANT01, k.nm, k.col, k.n
 FROM T070SigStgMst r,
@@ -31,7 +28,7 @@ FROM T070SigStgMst r,
 WHERE r.SYS_CODE_ID = '42' AND NOT (r.CODE_NO = '420107I01R11' AND k.n IN ('1', '2'))
 ON CONFLICT DO NOTHING;
 
--- The user's print settings of 差出票, tax rounding and printer (the queue "PDF", default tray).
+-- 差出票・消費税端数・プリンタ（PDF、既定のトレイ）の設定
 UPDATE T070UsrLinMst SET betsunou_sashidashihyo_prt_kbn = '1', kounou_sashidashihyo_prt_kbn = '1', seikyu_tax_calc_kbn = '0', reduced_tax_calc_kbn = '0'
 WHERE com_member_id = 'M0001' AND com_pc_id = 'P01' AND betsunou_sashidashihyo_prt_kbn IS NULL;
 
@@ -39,7 +36,7 @@ INSERT INTO T070MstPrintrStg (com_member_id, com_pc_id, login_group_id, login_us
 SELECT 'M0001', 'P01', 'G01', 'U001', CODE_NO, 0, 'PDF', '', '', 0, 0, now(), now() FROM T070SigStgMst WHERE SYS_CODE_ID = '42'
 ON CONFLICT DO NOTHING;
 
--- Code lists the reports print by name.
+-- 帳票が名称を印字するコード
 INSERT INTO T070CodMst (syscode1, code_no, code_nm, code_ryaku_nm) VALUES
     ('郵便種別', '0', 'ゆうパック', 'ゆうパック'),
     ('郵便種別', '1', '定形外郵便', '定形外'),
@@ -70,20 +67,19 @@ INSERT INTO T070CodMst (syscode1, code_no, code_nm, code_ryaku_nm) VALUES
     ('消費税率区分', '10', '標準税率', '10')
 ON CONFLICT DO NOTHING;
 
--- The member's fare dictionaries: user U001 → fare F001 (sold at office 100/00101); products 601 (ゆうパック)
--- and 801 (配達時間帯指定郵便), both paid by 別納 (pay method 1), customer code 10000001-00000001-00000001-00000001.
-INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_ymd, apl_tmt_ymd, login_user_nm, far_mot_cd) VALUES
-    ('M0001', 'P01', 'U001', 20000101, 99991231, '郵便 太郎', 'F001')
+-- 料金辞書: U001 → 料金 F001（事業所 100/00101）、商品 601（ゆうパック）・801（配達時間帯指定郵便）は別納、お客様コード 10000001-…
+INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_ymd, apl_tmt_ymd, login_user_nm, far_mot_cd, siten_ren_kahi_kbn, syu_print_kahi_kbn, Center_send_flg) VALUES
+    ('M0001', 'P01', 'U001', 20000101, 99991231, '郵便 太郎', 'F001', '1', '0', '0')
 ON CONFLICT DO NOTHING;
-INSERT INTO T070MemberFarDic (com_member_id, com_pc_id, far_mot_cd, apl_stt_ymd, apl_tmt_ymd, mot_far_nm, opt_fix_dat_kbn, shop_cop_cd, shop_cd) VALUES
-    ('M0001', 'P01', 'F001', 20000101, 99991231, '見本商事 料金', '0', '100', '00101')
+INSERT INTO T070MemberFarDic (com_member_id, com_pc_id, far_mot_cd, apl_stt_ymd, apl_tmt_ymd, mot_far_nm, opt_fix_dat_kbn, shop_cop_cd, shop_cd, LbrCorCod, LbrOBsCod) VALUES
+    ('M0001', 'P01', 'F001', 20000101, 99991231, '見本商事 料金', '0', '100', '00101', '100', '00101')
 ON CONFLICT DO NOTHING;
 INSERT INTO T070MemberFarPdtDic (com_member_id, com_pc_id, far_mot_cd, kamotsu_sho_cd, apl_stt_ymd, apl_tmt_ymd, ent_cod, bes_cod, dep001_cod, dep002_cod, LblPrtMemberPytMtdCod) VALUES
     ('M0001', 'P01', 'F001', '601', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1'),
     ('M0001', 'P01', 'F001', '801', 20000101, 99991231, '10000001', '00000001', '00000001', '00000001', '1')
 ON CONFLICT DO NOTHING;
-INSERT INTO T070ConvrnPslClaCgoPdt (label_print_shohin_cd, yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt) VALUES
-    ('601', '0', '0', '0', '0', '0'), ('801', '8', '0', '0', '0', '0')
+INSERT INTO T070ConvrnPslClaCgoPdt (label_print_shohin_cd, yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, kamotsu_shohin_cd, tyui_cd, yubin_sbt_cd) VALUES
+    ('601', '0', '0', '0', '0', '0', '101', '00', ''), ('801', '8', '0', '0', '0', '0', '801', '00', '21010')
 ON CONFLICT DO NOTHING;
 
 INSERT INTO T070PodStg (com_member_id, com_pc_id, login_user_id, matome_use, another_shop_nm, accept_no, accept_name) VALUES
@@ -93,7 +89,7 @@ INSERT INTO T070PrtLblCnfMst (com_member_id, com_pc_id, login_user_id, comprint_
     ('M0001', 'P01', 'U001', '1100800', '20000101', '99991231', '4-4-4')
 ON CONFLICT DO NOTHING;
 
--- Offices, sort numbers and addresses.
+-- 事業所・区分番号・住所
 INSERT INTO T021Office (CorCod, OBsCod, RcdAplSttYmd, RcdAplTmtYmd, OBsNme) VALUES
     ('100', '00101', 20000101, 99991231, '大阪中央郵便局'),
     ('100', '00201', 20000101, 99991231, '銀座郵便局'),
@@ -108,7 +104,7 @@ SELECT v.* FROM (VALUES ('13101', '20000101', '99991231', '1000001', '13', '東�
                         ('27127', '20000101', '99991231', '5300001', '27', '大阪府', '大阪市北区', '0')) AS v
 WHERE NOT EXISTS (SELECT 1 FROM T021AddressKajo a WHERE a.AdrCod = v.column1);
 
--- The customer (10000001-00000001-00000001-00000001): names and address of the sender on 差出票.
+-- お客様（10000001-…）: 差出票に出す差出人の名称・住所
 INSERT INTO T030CmnCompNameAddrMst (EntCod, RcdAplSttYmd, RcdAplTmtYmd, EntNme) VALUES ('10000001', '20000101', '99991231', '見本商事株式会社') ON CONFLICT DO NOTHING;
 INSERT INTO T030CmnCstmNameAddrMst (EntCod, BEsCod, RcdAplSttYmd, RcdAplTmtYmd, DocSnTCliNme1, BEsPslNum, BEsAdrString, BEsAdrBanchiBldNme) VALUES
     ('10000001', '00000001', '20000101', '99991231', '見本商事株式会社', '5300001', '大阪府大阪市北区梅田', '2-2 見本ビル') ON CONFLICT DO NOTHING;
@@ -119,7 +115,7 @@ INSERT INTO T030CmnCstmSct2NmAddrMst (EntCod, BEsCod, Dep001Cod, Dep002Cod, RcdA
 INSERT INTO T030CmnSpayCstmerMst (EntCod, BEsCod, RcdAplSttYmd, RcdAplTmtYmd, ApvCorCod, ApvOBsCod, DPyApvNum) VALUES
     ('10000001', '00000001', '20000101', '99991231', '100', '00101', '後納第1234号') ON CONFLICT DO NOTHING;
 
--- The two shipments (one detail row each in _1/_2/_3) and their items.
+-- 出荷 2 件（_1/_2/_3 に 1 行ずつ）と品目
 INSERT INTO T070DpcPlnTrxHer_1 (com_member_id, com_pc_id, login_group_id, login_user_id, kanri_no, meisai_no, meisai_eda_no,
     okyakusama_kanri_no, tsuiseki_no, haisoyoteidd_ymd, yubin_sbt, horei_sbt, motochaku_sbt, daibiki_sbt, kakitome_security_sbt, print_no,
     todoke_kokyaku_key_cd, todoke_kokyaku_zip, todoke_kokyaku_adr1, todoke_kokyaku_adr2, todoke_kokyaku_adr3, todoke_kokyaku1_nm, todoke_kokyaku2_nm,

@@ -1,11 +1,10 @@
--- Seed: system settings screen (420107M29P01V01). The login group G01 of member M0001 / PC P01 has users
--- U001 and U002 (login.sql); U003 is in another group, G02.
+-- システム設定: グループ G01 は U001・U002（login.sql）、U003 は G02
 
 INSERT INTO T070UsrLinMst (com_member_id, com_pc_id, login_user_id, login_user_name, login_group_id, login_group_nm, del_kbn, toroku_ymd, koshin_ymd) VALUES
     ('M0001', 'P01', 'U003', '郵便 次郎', 'G02', '事務グループ', '0', now(), now())
 ON CONFLICT DO NOTHING;
 
--- Code lists the DropDowns load (SetItems() with KBN_NAME).
+-- 画面のドロップダウンのコード
 INSERT INTO T070CodMst (syscode1, code_no, code_nm, code_ryaku_nm) VALUES
     ('料金計算区分', '0', '計算しない', 'しない'),
     ('料金計算区分', '1', '計算する', 'する'),
@@ -23,8 +22,7 @@ INSERT INTO T070SysControl (com_member_id, com_pc_id, login_group_id, login_user
     ('M0001', 'P01', 'G02', 'U003', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', '0', 30, 30)
 ON CONFLICT DO NOTHING;
 
--- Slip types. 1100280 and SHITENRENKEI are always left out of the consolidation list; 1100310 is left out
--- for U001 by its convenience-store pickup flag.
+-- 送り状種別（1100280・SHITENRENKEI は集約条件に出ない、1100310 は U001 のコンビニ受取フラグで出ない）
 INSERT INTO T070DefLdgShtMst (comprint_no, report_type_nm) VALUES
     ('1100101', 'ゆうパック（元払）'),
     ('1100102', 'ゆうパック（着払）'),
