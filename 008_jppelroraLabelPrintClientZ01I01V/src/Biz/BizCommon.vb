@@ -21,7 +21,7 @@ Namespace Biz
         ''' fpd_ent_cod, fpd_bes_cod, fpd_dep001_cod, fpd_dep002_cod, fpd_LblPrtMemberPytMtdCod）。見つからなければ False と msg。
         ''' </summary>
         Public Shared Function GetDaibikiKbnStandard(trx As T070DpcPlnTrxHer.T070DpcPlnTrxData, ByRef record As DataRow, dt As DataTable, ByRef msg As String, kind As GETKIND) As Boolean
-            Dim today = Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd")
+            Dim today = Utility.SqlHelper.ConvertSqlDataToLng()
             Using query = DataAccess.GetInstance().CreatePreparedQuery("SELECT * FROM T070ConvrnPslClaCgoPdt WHERE yubin_sbt = :yubin_sbt ORDER BY label_print_shohin_cd")
                 query.SetString("yubin_sbt", trx.Head.yubin_sbt)
                 record = query.GetFirstRow()

@@ -15,7 +15,7 @@ Namespace Entity
                 " AND RcdAplSttYmd <= :today AND RcdAplTmtYmd >= :today ORDER BY OBsCod")
                 query.SetString("corcod", corCod)
                 query.SetString("obscod", obsCod)
-                query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                 query.Fill(table)
             End Using
             Return table

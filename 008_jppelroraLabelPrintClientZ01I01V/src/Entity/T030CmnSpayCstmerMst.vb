@@ -15,7 +15,7 @@ Namespace Entity
                 " AND RcdAplSttYmd <= :today AND RcdAplTmtYmd >= :today")
                 query.SetString("entcod", entCod)
                 query.SetString("bescod", besCod)
-                query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                 query.Fill(table)
             End Using
             Return table

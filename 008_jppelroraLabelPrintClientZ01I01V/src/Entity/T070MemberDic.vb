@@ -23,7 +23,7 @@ Namespace Entity
                 "SELECT * FROM T070MemberDic WHERE com_member_id = :com_member_id AND com_pc_id = :com_pc_id" & condition)
                 query.SetString("com_member_id", SystemContext.ComMemberID)
                 query.SetString("com_pc_id", SystemContext.ComPcID)
-                query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                 Return query.GetFirstRow()
             End Using
         End Function

@@ -15,7 +15,7 @@ Namespace Entity
                 " AND opt_fix_dat_kbn = '1' AND apl_stt_ymd <= :today AND apl_tmt_ymd >= :today")
                 query.SetString("com_member_id", SystemContext.ComMemberID)
                 query.SetString("com_pc_id", SystemContext.ComPcID)
-                query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                 Return DBHelper.GetInt(query.GetFirstRow()(0)) > 0
             End Using
         End Function

@@ -22,7 +22,7 @@ Namespace Entity
                     Dim loaded As New DataTable
                     Using query = DataAccess.GetInstance().CreatePreparedQuery(
                         "SELECT * FROM T070MemberHndlngPlcLnkageDic WHERE apl_stt_ymd <= :today AND apl_tmt_ymd >= :today")
-                        query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                        query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                         query.Fill(loaded)
                     End Using
                     s_Table = loaded

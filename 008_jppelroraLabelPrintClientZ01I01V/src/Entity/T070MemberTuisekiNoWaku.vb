@@ -23,7 +23,7 @@ Namespace Entity
                 " AND W.apl_stt_ymd <= CAST(:today AS integer) AND W.apl_tmt_ymd >= CAST(:today AS integer)")
                 query.SetString("com_member_id", SystemContext.ComMemberID)
                 query.SetString("com_pc_id", SystemContext.ComPcID)
-                query.SetString("today", Utility.SqlHelper.GetNowDate().ToString("yyyyMMdd"))
+                query.SetString("today", Utility.SqlHelper.ConvertSqlDataToLng())
                 query.Fill(table)
             End Using
             Return table
