@@ -305,6 +305,11 @@ Public Class BaseRequest
             Call Directory.CreateDirectory(UploadFolderBase)
         End If
 
+        Dim HojiXmlPath As String = Path.Combine(Path.Combine(My.Application.Info.DirectoryPath, "Configuration"), "HttpSettings.xml")
+        If File.Exists(HojiXmlPath) Then
+            Dim hojiXmlDoc As New XmlDocument
+            If OpenSettingXml(HojiXmlPath, hojiXmlDoc) = True AndAlso hojiXmlDoc.GetElementsByTagName("HojiDay").Count > 0 Then CheckKikanDate = Integer.Parse(hojiXmlDoc.GetElementsByTagName("HojiDay").Item(0).InnerText)
+        End If
         Dim dtToDayD As Date = stTimeStamp.AddDays(-CheckKikanDate)
         Dim diD As New DirectoryInfo(DownloadFolderBase)
         Dim sDDNm As String
@@ -378,7 +383,6 @@ Public Class BaseRequest
             If OpenSettingXml(XmlFilePath, xmlDoc) = True Then
                 If xmlDoc.GetElementsByTagName("HttpRetry").Count > 0 Then Me._RetryCountHttp = Integer.Parse(xmlDoc.GetElementsByTagName("HttpRetry").Item(0).InnerText)
                 If xmlDoc.GetElementsByTagName("HttpSleep").Count > 0 Then Me._SleepHttp = Integer.Parse(xmlDoc.GetElementsByTagName("HttpSleep").Item(0).InnerText)
-                If xmlDoc.GetElementsByTagName("HojiDay").Count > 0 Then CheckKikanDate = Integer.Parse(xmlDoc.GetElementsByTagName("HojiDay").Item(0).InnerText)
                 If xmlDoc.GetElementsByTagName("ProxySetting").Count > 0 Then Me._ProxySetting = Integer.Parse(xmlDoc.GetElementsByTagName("ProxySetting").Item(0).InnerText)
                 If xmlDoc.GetElementsByTagName("ProxyURL").Count > 0 Then Me._ProxyUrl = xmlDoc.GetElementsByTagName("ProxyURL").Item(0).InnerText
                 If xmlDoc.GetElementsByTagName("ProxyCredentials").Count > 0 Then Me._ProxyCredentials = Integer.Parse(xmlDoc.GetElementsByTagName("ProxyCredentials").Item(0).InnerText)
@@ -610,7 +614,7 @@ Public Class BaseRequest
                 _ErrFaise = IF_ERROR_TIMEOUT
             End If
             If Not res.ErrorException Is Nothing Then
-                If CType(res.ErrorException, WebException).Status = WebExceptionStatus.Timeout Then
+                If TypeOf res.ErrorException Is WebException AndAlso CType(res.ErrorException, WebException).Status = WebExceptionStatus.Timeout Then
                     _ErrFaise = IF_ERROR_TIMEOUT
                 End If
             End If
@@ -806,7 +810,7 @@ Public Class BaseRequest
 
     Protected Function CheckXmlNode(ByVal argNodeName As String, ByVal argXmlDoc As XmlDocument) As Boolean
         Dim count As Integer = argXmlDoc.GetElementsByTagName(argNodeName).Count
-        If count > 0 Then
+        If count > 1 Then
             Return True
         ElseIf count = 1 Then
             If argXmlDoc.GetElementsByTagName(argNodeName).Item(0).InnerText = String.Empty Then
@@ -1077,6 +1081,7 @@ Public Class BaseRequest
                 LineMode = c_MODE_OFFLINE
                 Dim BannerOsirase As DirectoryInfo = New DirectoryInfo(workdir)
                 Dim zipfiles As FileInfo() = BannerOsirase.GetFiles
+                Try
                 Do While True
                     zipfiles = BannerOsirase.GetFiles("*.zip")
                     If zipfiles.Length = 0 Then
@@ -1088,7 +1093,9 @@ Public Class BaseRequest
                         Next
                     End If
                 Loop
+                Finally
                 LineMode = tempLineMode
+                End Try
 
                 zipfiles = BannerOsirase.GetFiles()
                 For Each fi As FileInfo In zipfiles
@@ -1360,6 +1367,7 @@ Public Class BaseRequest
         End If
 
         myZipFile = New C1ZipFile()
+        Try
         myZipFile.Open(zipFile)
         If password <> String.Empty Then
             myZipFile.Password = password
@@ -1385,6 +1393,11 @@ Public Class BaseRequest
                 Throw outerEx
             End Try
         Next
+        Catch
+            myZipFile.Close()
+            If LineMode = c_MODE_ONLINE AndAlso Not File.Exists(tempZip) Then File.Move(zipFile, tempZip)
+            Throw
+        End Try
         myZipFile.Close()
 
         If LineMode = c_MODE_ONLINE Then
@@ -1797,7 +1810,7 @@ Public Class BaseRequest
             cnt = 0
             Do While objFile.Peek() > -1
                 Dim strTemp As String = objFile.ReadLine
-                strBuff = strBuff & strTemp
+                strBuff = strBuff & strTemp & vbCrLf
                 If CheckLine(strBuff) Then Exit Do
             Loop
 
