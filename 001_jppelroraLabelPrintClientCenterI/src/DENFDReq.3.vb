@@ -101,7 +101,7 @@ Partial Public Class DENFDReq
                             ' than three days back or more than five days ahead records
                             ' E0742019046. Both sides record the same text, carrying both
                             ' limits.
-                            If dateHass_edit < Date.Now.AddDays(-min) Then
+                            If dateHass_edit < Date.Today.AddDays(-min) Then
                                 'E0742019046=範囲外に指定された「差出日」を印字しようとしました。\n差出日は本日から{0}日前〜{1}日後の間で指定してください。
                                 _DENFD_ERR1 = MessageManger.GetMessage("E0742019046", New String() {min.ToString, max.ToString})
                             End If
@@ -1021,7 +1021,7 @@ Partial Public Class DENFDReq
                             If sss <> String.Empty Then
                                 ' For "ABC DEF" the first space is at index 3, so Mid(sss, 1,
                                 ' 3) returns "ABC".
-                                value = Mid(sss, 1, sss.IndexOf(" "))
+                                value = Mid(sss, 1, If(sss.IndexOf(" ") = -1, sss.Length, sss.IndexOf(" ")))
                             End If
                         Else
                             If Utility.Core.ReplaceNullValueAsString(dr(0).Item("cvs_hanbetsu_cd"), String.Empty) = "6" Then
@@ -1041,9 +1041,9 @@ Partial Public Class DENFDReq
                                 And Utility.Core.ReplaceNullValueAsString(dr(0).Item("cvs_ninsho_no"), String.Empty) = String.Empty Then
                             Dim sss As String = Utility.Core.ReplaceNullValueAsString(dr(0).Item("kiji1_nm"), String.Empty)
                             If sss <> String.Empty Then
-                                ' For "X(123456)" the last ")" is at index 8, so Mid starts at
-                                ' 3 and returns "123456", the six characters before it.
-                                value = Mid(sss, sss.LastIndexOf(")") - 5, 6)
+                                ' For "X(123456)" the last ")" is at index 8, so the text
+                                ' before it is cut to "123456", the six characters before it.
+                                value = Right(Left(sss, Math.Max(sss.LastIndexOf(")"), 0)), 6)
                             End If
                         Else
                             If Utility.Core.ReplaceNullValueAsString(dr(0).Item("cvs_hanbetsu_cd"), String.Empty) = "6" Then
@@ -1063,7 +1063,9 @@ Partial Public Class DENFDReq
                                 And Utility.Core.ReplaceNullValueAsString(dr(0).Item("cvs_ninsho_no"), String.Empty) = String.Empty Then
                             Dim sss As String = Utility.Core.ReplaceNullValueAsString(dr(0).Item("todoke_kokyaku_adr3"), String.Empty)
                             If sss <> String.Empty Then
-                                If sss.IndexOf("(") <> -1 Then
+                                If sss.IndexOf(" ") = -1 Then
+                                    value = String.Empty
+                                ElseIf sss.IndexOf("(") <> -1 Then
                                     ' For "ABC DEF(G)" the space is at index 3 and "(" at 7,
                                     ' so Mid(sss, 4, 4) returns " DEF". The leading space is
                                     ' kept and the text stops before "(".
