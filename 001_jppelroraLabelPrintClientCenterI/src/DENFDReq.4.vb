@@ -304,9 +304,9 @@ Partial Public Class DENFDReq
             Return retVal
         End If
 
-        ' The joined table and column set follow the flag of the call that first fills this
-        ' cache. Later calls reuse that table whatever their own flag is.
-        If m_PdtBch Is Nothing Then
+        ' The joined table and column set follow the flag of the call that fills this
+        ' cache. A later call whose flag needs the other table fills it again.
+        If m_PdtBch Is Nothing OrElse m_PdtBch.Columns.Contains("far_mot_cd") = (Siten_ren_kahi_kbn = "1") Then
 
             sbSql.Append(" select")
             sbSql.Append("     T070MemberBchShpLnkageDic.lin_shop_cop_cd as shop_cop_cd")
@@ -389,7 +389,7 @@ Partial Public Class DENFDReq
         ' far_mot_cd from the member line row.
         If Siten_ren_kahi_kbn = "1" Then
 
-            sbSql.Append(" and   lin_shop_nm   = '" & lin_shop_nm & "'")
+            sbSql.Append(" and   lin_shop_nm   = '" & lin_shop_nm.Replace("'", "''") & "'")
         Else
             sbSql.Append(" and   far_mot_cd    = '" & DBHelper.GetString(memberLin("far_mot_cd")) & "'")
         End If
@@ -553,12 +553,13 @@ Partial Public Class DENFDReq
                 objSql.Fill(dt)
                 m_Hndlng = dt
             Catch ex As Exception
-                If objSql IsNot Nothing Then
-                    objSql.Dispose()
-                End If
                 WriteErrLog.WriteErrLog(ex, False)
                 WriteErrLog.WriteErrLog(New ApplicationException("SQL:" & sbSql.ToString), False)
                 Throw ex
+            Finally
+                If objSql IsNot Nothing Then
+                    objSql.Dispose()
+                End If
             End Try
         End If
 
