@@ -242,13 +242,13 @@ Partial Public Class DENFDReq
 
         Catch ex As Exception
 
-            If cmd IsNot Nothing Then
-                cmd.Dispose()
-            End If
-
             WriteErrLog.WriteErrLog(ex, False)
             WriteErrLog.WriteErrLog(New ApplicationException("SQL:" & sql.ToString), False)
             Throw ex
+        Finally
+            If cmd IsNot Nothing Then
+                cmd.Dispose()
+            End If
         End Try
 
         Return _MemberInChrgBchShpCod
