@@ -345,9 +345,11 @@ Partial Public Class MasterReq
 
                 While sr_csv.Peek() > -1
                     s_InRec = sr_csv.ReadLine()
-                    ' The return code is not checked. A line whose conversion throws is written
-                    ' with whatever s_OtRec holds, which was reset to "" on entry.
-                    SQL_CRE_CSV_CNV(s_InRec, i_Cor_max, i_chk, s_Cor_length_dec, s_OtRec)
+                    ' A line whose conversion fails stops the copy, and the file result is -1.
+                    If SQL_CRE_CSV_CNV(s_InRec, i_Cor_max, i_chk, s_Cor_length_dec, s_OtRec) <> 0 Then
+                        i_RtnCode = -1
+                        Exit While
+                    End If
                     ' Each output line ends in CRLF, whatever the input used.
                     sw_csv.Write(s_OtRec & vbCrLf)
                 End While
@@ -435,7 +437,7 @@ Partial Public Class MasterReq
                             i_commaCnt = 1
                             '２つめの""この場合は終わり
                             i_mtflg = 0
-                        ElseIf s_InRec.Substring(i_cnt, 1) = """" And s_InRec.Substring(i_cnt + 1, 1) = "," Then
+                        ElseIf s_InRec.Substring(i_cnt, 1) = """" AndAlso s_InRec.Substring(i_cnt + 1, 1) = "," Then
                             '２つめの""この場合は終わり
                             i_mtflg = 0
                         Else
@@ -544,10 +546,13 @@ Partial Public Class MasterReq
             If editDate.IndexOf("-") = -1 And _
              editDate.IndexOf("/") = -1 Then '区切り文字がない場合
 
-                ' Digits only: 8 digits give 0000/00/00, 14 give the full date-time form. Any
-                ' other length is right-padded with zeros or cut to 14. Example: 123456 gives
+                ' Digits only: 8 digits give 0000/00/00, 14 give the full date-time form. An
+                ' empty value stays empty. Any other length is right-padded with zeros or cut
+                ' to 14. Example: 123456 gives
                 ' 1234/56/00 00:00:00. Non-digit text throws to the caller's catch.
                 Select Case editDate.Length
+                    Case 0
+                        retString = System.String.Empty
                     Case 8
                         retString = Format(System.Int64.Parse(editDate), "0000/00/00")
                     Case 14

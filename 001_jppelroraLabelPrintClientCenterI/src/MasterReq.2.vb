@@ -80,7 +80,7 @@ Partial Public Class MasterReq
                                 ' so this wait must stay between the two calls.
                                 WaitForFileReady(upMasterFolder & "\_" & fl.Name, 10000)
                                 '_CSVファイルをバインドするLNKファイル作成
-                                ret = tblsql.SQL_CRE_LNKTB(sTable, "_" & fl.Name, fl.Directory.FullName,
+                                If ret = 0 Then ret = tblsql.SQL_CRE_LNKTB(sTable, "_" & fl.Name, fl.Directory.FullName,
                                                         htColumns.Length,
                                                         GetHashCalumnArrayString("ColumnID", htColumns),
                                                         GetHashCalumnArrayString("ColumnType", htColumns),
