@@ -33,7 +33,7 @@ Partial Public Class MasterReq
         If System.IO.Directory.Exists(sMasterPath) Then
             'ディレクトリ内ファイルの取得
             Dim dscsv As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(sMasterPath)
-            Dim arListTables() As String = Nothing
+            Dim arListTables() As String = New String() {}
             Dim LenListTables As Integer = 0
 
             Dim fl As System.IO.FileInfo
@@ -94,12 +94,14 @@ Partial Public Class MasterReq
                                 Return False
                             Finally
                                 If tblsql IsNot Nothing Then
-                                    ' ret is overwritten here, so the check that follows tests
-                                    ' the value returned by close.
-                                    ret = tblsql.close
+                                    ' The value returned by close replaces ret only when the
+                                    ' earlier steps returned 0.
+                                    Dim retClose As Integer = tblsql.close
+                                    If ret = 0 Then ret = retClose
                                 End If
                             End Try
 
+                            If ret <> 0 Then delfg = False
                             If ret = 0 Then
                                 'DBに書き込む
                                 Dim fls As System.IO.FileInfo
@@ -386,7 +388,7 @@ Partial Public Class MasterReq
                         Me.UpdateVersion(sTable)
                     End If
                     ' The local table list collects tables that loaded with a non-empty file.
-                    ' It stays Nothing if none did.
+                    ' It stays empty if none did.
                     If delfg = True Then
                         'Local用リストの処理
                         If nullfg = False Then
@@ -411,7 +413,7 @@ Partial Public Class MasterReq
 
                 blnRnt = UpdateLrgLotPslNumNotPbnFlg()
 
-                blnRnt = UpdateAddressKajo()
+                blnRnt = UpdateAddressKajo() And blnRnt
 
                 Dim ex_target As DataRow
 
@@ -427,7 +429,7 @@ Partial Public Class MasterReq
 
                 If SQLType = 0 Then
                     '全ての要求処理が終了後、データコピー処理を行う。
-                    blnRnt = UpdateLocalTable(arListTables)
+                    blnRnt = UpdateLocalTable(arListTables) And blnRnt
                 End If
 
 
@@ -458,7 +460,7 @@ Partial Public Class MasterReq
                 ' The match is case-sensitive against names taken from the CSV file names. The
                 ' table is listed only when its file was not empty.
                 If Array.IndexOf(arListTables, "T021PostalCodeList") <> -1 Then
-                    blnRnt = CreateMasterCsvData("T021PostalCodeList", enc, "ZIPAREA")
+                    blnRnt = CreateMasterCsvData("T021PostalCodeList", enc, "ZIPAREA") And blnRnt
 
                     ' Makes sure the io folder under SystemPath exists before the SHRJIS
                     ' calls.
