@@ -44,6 +44,7 @@ Partial Public Class MasterReq
             ' SystemPath must already exist, because this branch does not create it. With
             ' append set to False, any earlier contents are replaced.
             Dim sw As New System.IO.StreamWriter(System.IO.Path.Combine(sUploadPath, FileNameCsv), False, enc)
+            Try
 
             ' Partition codes are passed as the strings "0" to "9", and the rows of each are
             ' appended in that order. Only one partition is held in memory at a time.
@@ -65,7 +66,9 @@ Partial Public Class MasterReq
                 End If
             Next
 
-            sw.Close()
+            Finally
+                sw.Close()
+            End Try
 
             RetBool = True
 
@@ -109,6 +112,7 @@ Partial Public Class MasterReq
                     Utility.Core.DeleteFile(System.IO.Path.Combine(SystemContext.SysInfo.ApplicationDrive, FileNameCsv))
                 End If
                 Utility.Core.CopyFile(System.IO.Path.Combine(sPcShisetuPath, FileNameCsv), System.IO.Path.Combine(SystemContext.SysInfo.ApplicationDrive, FileNameCsv))
+                RetBool = True
             End If
         End If
         Return (RetBool)
