@@ -278,16 +278,23 @@ Partial Public Class MasterReq
                         End If
                     Case Else
                         '追加
+                        If SystemContext.SysInfo.SQLType = 1 OrElse SystemContext.SysInfo.SQLType = 0 Then
+                            Select Case htColumnsSetting(i)("ColumnType").ToString().ToUpper()
+                                Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
+                                    If Core.ReplaceNullValueAsString(sLine(i), String.Empty) = String.Empty Then
+                                        Continue For
+                                    End If
+                            End Select
+                        End If
                         If isFirstValue Then
                             isFirstValue = False
                         Else
-                            ' An empty numeric value gets no separator because, under SQLType
-                            ' 0 and 1, that column is left out of SET below. An update
-                            ' therefore keeps the stored value, where an insert would write
-                            ' null.
+                            ' Under SQLType 0 and 1 an empty numeric value is skipped above
+                            ' and left out of SET. An update therefore keeps the stored
+                            ' value, where an insert would write null.
                             Select Case htColumnsSetting(i)("ColumnType").ToString().ToUpper()
                                 Case "NUMBER", "NUMERIC", "INT", "DECIMAL"
-                                    If Core.ReplaceNullValueAsString(sLine(i), String.Empty) <> String.Empty Then
+                                    If Core.ReplaceNullValueAsString(sLine(i), String.Empty) <> String.Empty OrElse (SystemContext.SysInfo.SQLType <> 1 AndAlso SystemContext.SysInfo.SQLType <> 0) Then
                                         'LH-51
                                         sb.Append(" ,")
                                     End If
