@@ -174,19 +174,25 @@ Public Class ShukkaSakiInjiInfoNewReq
                 ' root name matches the DataSet name used when reading these files back.
                 writer = System.Xml.XmlWriter.Create(IO.Path.Combine(UploadFolder, sTable(I) & ".xml"), settings)
 
-                writer.WriteStartElement("HassoDataSet")
-                For J = 0 To dt.Rows.Count - 1
-                    writer.WriteStartElement(sTable(I))
-                    For K = 0 To dt.Columns.Count - 1
-                        ' primary_key is never sent.
-                        If dt.Columns(K).ColumnName <> "primary_key" Then
-                            WriteXmlParam(writer, dt.Columns(K).ColumnName, dt.Rows(J).Item(K).ToString)
-                        End If
+                Try
+                    writer.WriteStartElement("HassoDataSet")
+                    For J = 0 To dt.Rows.Count - 1
+                        writer.WriteStartElement(sTable(I))
+                        For K = 0 To dt.Columns.Count - 1
+                            ' primary_key is never sent.
+                            If dt.Columns(K).ColumnName <> "primary_key" Then
+                                WriteXmlParam(writer, dt.Columns(K).ColumnName, dt.Rows(J).Item(K).ToString)
+                            End If
+                        Next
+                        writer.WriteEndElement()
                     Next
                     writer.WriteEndElement()
-                Next
-                writer.WriteEndElement()
-                writer.Close()
+                    writer.Close()
+                Catch
+                    writer.Close()
+                    File.Delete(IO.Path.Combine(UploadFolder, sTable(I) & ".xml"))
+                    Throw
+                End Try
 
                 sAttFileName = sFileID(I) & "_" & sTable(I) & ".zip"
 
