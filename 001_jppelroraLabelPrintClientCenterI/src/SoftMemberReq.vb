@@ -64,13 +64,22 @@ Public Class SoftMemberReq
                 ' SetRequest runs once, so every attempt posts the same files. With
                 ' _RetryCount zero or less no post is made and the method still returns True.
                 ' The loop stops as soon as CheckRetry reports that no retry is needed.
+                Dim bRetry As Boolean = False
                 For loopCnt As Integer = 1 To _RetryCount
                     RequestPost()
                     GetResponce()
-                    If Not CheckRetry() Then
+                    bRetry = CheckRetry()
+                    If Not bRetry Then
                         Exit For
                     End If
                 Next loopCnt
+
+                If bRetry Then
+                    centerSysDate = _CenterSysDate
+                    _ErrFaise = BaseRequest.IF_ERROR_NONE
+                    errData = SetErrMsg(c_InterfaceCategory)
+                    Return False
+                End If
 
             Else
                 ' オフラインモード 等
@@ -82,7 +91,7 @@ Public Class SoftMemberReq
                 Call SetRequest()
             End If
 
-            ' Reached whether the loop ended through CheckRetry or by using up all attempts.
+            ' Reached only when the loop ended through CheckRetry or made no attempt.
             centerSysDate = _CenterSysDate
 
             _ErrFaise = BaseRequest.IF_ERROR_NONE
@@ -283,9 +292,8 @@ Public Class SoftMemberReq
         'データベース更新-----------------------------------------------------------
         Call CheckAdBannerAnnounce(doc)
 
-        ' With LineMode 1 the send flag is set whatever _ReturnCD holds. In every other mode
-        ' it is set only when _ReturnCD equals IF_ERROR_NONE.
-        If LineMode = 1 Then
+        ' In every mode the send flag is set only when _ReturnCD equals IF_ERROR_NONE.
+        If LineMode = 1 AndAlso _ReturnCD = BaseRequest.IF_ERROR_NONE Then
             Call UpdateMemberLinDic()
         ElseIf _ReturnCD = BaseRequest.IF_ERROR_NONE Then
             Call UpdateMemberLinDic()
@@ -429,7 +437,7 @@ Public Class SoftMemberReq
             Dim SQL As New StringBuilder
 
             ' The WHERE clause does not refer to the rows written to the CSV. It marks every
-            ' row of this member and PC that is valid today and has Center_send_flg '0'.
+            ' row of this member and PC that is valid today and has Center_send_flg '0' or NULL.
             SQL.Append(" UPDATE T070MemberLinDic SET ")
             SQL.Append("    Center_send_flg = '1'")
             SQL.Append("   ,center_send_ymd = " & SqlHelper.ConvertSqlDate)
@@ -437,7 +445,8 @@ Public Class SoftMemberReq
             SQL.Append(" AND com_pc_id = " & SqlHelper.GetSqlCharForString(SystemContext.ComPcID))
             SQL.Append(" AND apl_stt_ymd <= " & SqlHelper.GetNowDate.ToString("yyyyMMdd"))
             SQL.Append(" AND apl_tmt_ymd >= " & SqlHelper.GetNowDate.ToString("yyyyMMdd"))
-            SQL.Append(" AND Center_send_flg = '0'")
+            SQL.Append(" AND (Center_send_flg = '0'")
+            SQL.Append(" OR  Center_send_flg IS NULL)")
 
             Try
                 pq = DataAccess.GetInstance.CreatePreparedQuery(SQL.ToString)
