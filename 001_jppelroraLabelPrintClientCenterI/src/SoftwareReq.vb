@@ -60,7 +60,7 @@ Public Class SoftwareReq
                 ' データのセットと送信
                 SetRequest(sPath)
                 ' SetRequest has already run, so each attempt posts the same zip. With
-                ' _RetryCount zero or less nothing is posted, yet True is returned.
+                ' _RetryCount zero or less nothing is posted and False is returned.
                 For loopCnt = 1 To _RetryCount
                     RequestPost()
                     GetResponce()
@@ -68,6 +68,12 @@ Public Class SoftwareReq
                         Exit For
                     End If
                 Next loopCnt
+
+                If m_ExecMode <> REQUEST_ONLY AndAlso _ErrFaise <> BaseRequest.IF_ERROR_NONE Then
+                    If CheckRetry() Then _ErrFaise = BaseRequest.IF_ERROR_NONE
+                    errData = SetErrMsg(c_InterfaceCategory)
+                    Return False
+                End If
 
             Else
                 ' オフラインモード 等
@@ -211,6 +217,7 @@ Public Class SoftwareReq
 
         'データベース更新-----------------------------------------------------------
         Call CheckAdBannerAnnounce(doc)
+        _ErrFaise = BaseRequest.IF_ERROR_NONE
 
     End Sub
 
