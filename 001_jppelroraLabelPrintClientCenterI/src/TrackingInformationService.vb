@@ -271,7 +271,7 @@ Public Class TrackingInformationService
             '資格情報(クレデンシャル)入力の場合
             If Not Me._ProxyCredentials = 0 Then
                 'ユーザー名がない場合指定しない
-                If Me._ProxyUserID <> String.Empty Then
+                If Me._ProxyUserID <> String.Empty AndAlso Not client.Proxy Is Nothing Then
                     client.Proxy.Credentials = New NetworkCredential(Me._ProxyUserID, Me._ProxyPassword)
                 End If
             End If
@@ -291,8 +291,14 @@ Public Class TrackingInformationService
                     webres = cRes
                 Else
                     'HTTPステータスコードの取得
-                    Dim cRes As IRestResponse
-                    cRes = DirectCast(ex.Response, IRestResponse)
+                    Dim cRes As New RestResponse
+                    Dim hRes As HttpWebResponse = TryCast(ex.Response, HttpWebResponse)
+                    If Not hRes Is Nothing Then
+                        cRes.StatusCode = hRes.StatusCode
+                        cRes.StatusDescription = hRes.StatusDescription
+                    End If
+                    cRes.ErrorMessage = ex.Message
+                    cRes.ErrorException = ex
 
                     webres = cRes
                 End If
@@ -309,8 +315,8 @@ Public Class TrackingInformationService
                 Me._ErrFaise = Me.IF_ERROR_TIMEOUT
             End If
             If Not webres.ErrorException Is Nothing Then
-                Dim WebEX As WebException = CType(webres.ErrorException, WebException)
-                If WebEX.Status = WebExceptionStatus.Timeout Then
+                Dim WebEX As WebException = TryCast(webres.ErrorException, WebException)
+                If Not WebEX Is Nothing AndAlso WebEX.Status = WebExceptionStatus.Timeout Then
                     Me._ErrFaise = Me.IF_ERROR_TIMEOUT
                 End If
             End If
@@ -440,7 +446,7 @@ Public Class TrackingInformationService
                     '2010/11/15 srdtspr.xml is end
 
                     'ボディー部をファイルに格納
-                    If Not body Is Nothing AndAlso IsInFolder(Me.DownloadFolder, fName) Then
+                    If Not body Is Nothing AndAlso fName <> String.Empty AndAlso IsInFolder(Me.DownloadFolder, fName) Then
                         'ストリームを開く
                         Dim strm As FileStream
                         ' The name comes from the reply header. It is written only when its full
@@ -558,7 +564,7 @@ Public Class TrackingInformationService
         Dim i As Integer, j As Integer
 
         sbData = System.Text.Encoding.UTF8.GetBytes(str)
-        For i = startpos To dt.Length - 1 - sbData.Length
+        For i = startpos To dt.Length - sbData.Length
             found = False
             For j = 0 To sbData.Length - 1
                 If dt(i + j) <> sbData(j) Then
@@ -579,7 +585,7 @@ Public Class TrackingInformationService
 
     ''' <summary>
     ''' Returns the text after "Key=" up to the next ";". For example, "multipart/mixed;
-    ''' boundary=abc; x=1" gives "abc". The match is case-sensitive, quotes are kept, and an absent
+    ''' boundary=abc; x=1" gives "abc". The match is case-sensitive, surrounding double quotes are removed, and an absent
     ''' key gives an empty string.
     ''' </summary>
     Private Function GetParam(ByVal Key As String, ByVal Value As String) As String
@@ -587,7 +593,7 @@ Public Class TrackingInformationService
         Dim tagKey As String = Key & "="
         Dim s As Integer = Value.IndexOf(tagKey)
         If s >= 0 Then
-            ret = Value.Substring(s + tagKey.Length).Split(";")(0)
+            ret = Value.Substring(s + tagKey.Length).Split(";")(0).Trim(""""c)
         End If
         Return ret
     End Function
@@ -709,7 +715,11 @@ Public Class TrackingInformationService
             xmlDoc.Load(xmlFile)
 
             '例外でデータが壊れてる場合にファイルも壊れた場合是を最後にする
-            _TrackingReturnCD = xmlDoc.GetElementsByTagName("ResultCode").Item(0).InnerText.Trim
+            If xmlDoc.GetElementsByTagName("ResultCode").Count > 0 Then
+                _TrackingReturnCD = xmlDoc.GetElementsByTagName("ResultCode").Item(0).InnerText.Trim
+            Else
+                _TrackingReturnCD = String.Empty
+            End If
 
             'Rev071:郵便局留め処理でレスポンスファイルの保存場所変更対応 add end
             'diff1.1から転用
