@@ -488,7 +488,7 @@ Public Class TsuisekiNoNewReq
             Throw ex
         Finally
             If iQuery IsNot Nothing Then iQuery.Dispose()
-            daidb.Dispose()
+            If daidb IsNot Nothing Then daidb.Dispose()
             daidb = Nothing
         End Try
     End Sub
