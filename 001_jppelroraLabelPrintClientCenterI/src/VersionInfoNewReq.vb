@@ -314,7 +314,7 @@ Public Class VersionInfoNewReq
 
                 ' A split range is inserted only after the original range has been closed, so the
                 ' two never overlap as active rows.
-                If DBHelper.GetString(dr("UpStartTsuisekiNoFrom")) <> String.Empty Then
+                If kamotsuShohinCD <> "" AndAlso DBHelper.GetString(dr("UpStartTsuisekiNoFrom")) <> String.Empty Then
                     '分割後の追跡Noを頭データに設定する
                     InsertTsuisekiNoNew(dr, kamotsuShohinCD)
                 End If
@@ -349,6 +349,7 @@ Public Class VersionInfoNewReq
         '出力XMLファイルオープン(Write準備)
         Dim xmlWriter As XmlWriter = Nothing
         OpenWriteReqXml(xmlWriter)
+        Try
 
         'ルートノード書き込み
         xmlWriter.WriteStartElement("VersionInfoNewReqInfo") 'ルートノード(開始)
@@ -457,8 +458,10 @@ Public Class VersionInfoNewReq
 
         xmlWriter.WriteEndElement() 'ルートノード(終了)
 
-        '出力XMLファイルクローズ
-        CloseWriteReqXml(xmlWriter)
+        Finally
+            '出力XMLファイルクローズ
+            CloseWriteReqXml(xmlWriter)
+        End Try
 
     End Sub
 
