@@ -156,6 +156,8 @@ Public Class Ent420107I01R04
         ' carried as RID. When either outer join finds no row, the concatenation yields null.
         MHERE.AppendLine("  ,MFPD.ent_cod + MFPD.bes_cod + MFPD.dep001_cod + MFPD.dep002_cod AS com_member_id")
         MHERE.AppendLine("  ,H1.kanri_no")
+        MHERE.AppendLine("  ,H1.meisai_no")
+        MHERE.AppendLine("  ,H1.meisai_eda_no")
         '商品名
         MHERE.AppendLine("  ,'' AS shohin_nm1")
         MHERE.AppendLine("  ,'' AS shohin_nm2")
@@ -247,9 +249,9 @@ Public Class Ent420107I01R04
         'ソート機能
         MHERE.AppendLine(Me.GetSortString(form).Replace("T070DpcPlnTrxHer_1", "H1").Replace("T070DpcPlnTrxHer_3", "H3"))
         ' This text starts with a comma, so the sort string above must already end with ORDER BY
-        ' and at least one key. Putting the detail number last keeps a shipment's items in line
-        ' order.
-        MHERE.AppendLine(",BD.meisai_no")
+        ' and at least one key. Putting the piece and detail numbers last keeps each piece's items
+        ' together and in line order.
+        MHERE.AppendLine(",H1.meisai_no,H1.meisai_eda_no,BD.meisai_no")
 
         Try
             Using query As PreparedQuery = DataAccess.GetInstance.CreatePreparedQuery(MHERE.ToString)
@@ -316,9 +318,11 @@ Public Class Ent420107I01R04
                     '摘要の設定項目を初期化
                     strTekiyou = String.Empty
 
-                    ' The group key is only kanri_no, and a null becomes an empty string.
+                    ' The group key is kanri_no, meisai_no and meisai_eda_no, and a null becomes an empty string.
                     wBeforeDr("group_condition") = String.Empty
                     wBeforeDr("group_condition") += Utility.Core.ReplaceNullValueAsString(wBeforeDr("kanri_no"), String.Empty)
+                    wBeforeDr("group_condition") += "|" + Utility.Core.ReplaceNullValueAsString(wBeforeDr("meisai_no"), String.Empty)
+                    wBeforeDr("group_condition") += "|" + Utility.Core.ReplaceNullValueAsString(wBeforeDr("meisai_eda_no"), String.Empty)
 
                     '商品名と数量を設定
                     If group_condition <> wBeforeDr("group_condition").ToString Then
