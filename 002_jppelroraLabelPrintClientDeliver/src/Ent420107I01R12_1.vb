@@ -70,6 +70,8 @@ Public Class Ent420107I01R12_1
 
         '個口管理番号
         sql.AppendLine("    ,T070DpcPlnTrxHer_1.kanri_no")
+        sql.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_no")
+        sql.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_eda_no")
         '届け先顧客郵便番号
         sql.AppendLine("    ,T070DpcPlnTrxHer_1.todoke_kokyaku_zip")
         '届け先顧客電話番号
@@ -400,6 +402,7 @@ Public Class Ent420107I01R12_1
                 '複数納品書の情報が混じるため納品書単位でソート
                 result_grp = (From x In dtResult.Rows Order By Core.ReplaceNullValueAsString(x("group_condition"), String.Empty), Core.ReplaceNullValueAsString(x("shohin_cd"), String.Empty), Core.ReplaceNullValueAsString(x("shohin_nm"), String.Empty), Core.ReplaceNullValueAsString(x("shohin_biko01"), String.Empty) Select x).ToList
                 Dim rowsGrp As DataRow = Nothing
+                Dim grpMeisai As New Dictionary(Of String, String)
 
                 'グルーピング処理
                 For Each rowsGrp In result_grp
@@ -409,6 +412,8 @@ Public Class Ent420107I01R12_1
                     ' Rows that agree on all of these become one printed line, and
                     ' shohin_suryo is left out of the key because it is summed.
                     strGrp = rowsGrp("group_condition").ToString + rowsGrp("shohin_cd").ToString + rowsGrp("shohin_nm").ToString + rowsGrp("shohin_biko01").ToString
+                    Dim strKanri As String = rowsGrp("kanri_no").ToString
+                    Dim strMeisai As String = rowsGrp("meisai_no").ToString + "-" + rowsGrp("meisai_eda_no").ToString
 
                     If grp_kanri_no <> strGrp Then
 
@@ -421,11 +426,18 @@ Public Class Ent420107I01R12_1
 
                         grp_kanri_no = strGrp
                         rowResultSave = rowsGrp
+                        grpMeisai.Clear()
+                        grpMeisai(strKanri) = strMeisai
 
                     Else
 
                         '納品書のMAX項目以外は初回の項目をMAX項目に加算していく
-                        rowResultSave("shohin_suryo") = Core.ReplaceNullValueAsLong(rowResultSave("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(rowsGrp("shohin_suryo"), 0)
+                        If Not grpMeisai.ContainsKey(strKanri) Then
+                            grpMeisai(strKanri) = strMeisai
+                        End If
+                        If grpMeisai(strKanri) = strMeisai Then
+                            rowResultSave("shohin_suryo") = Core.ReplaceNullValueAsLong(rowResultSave("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(rowsGrp("shohin_suryo"), 0)
+                        End If
 
                     End If
 
