@@ -179,6 +179,16 @@ Public Class Ent420107I01R12_2
                     ' Unchecked print items are blanked before the group key is built, so a
                     ' field left off the print cannot split groups.
                     Call SetPrintColumn(form, resultDR)
+                    ' gg prints the era name and yy the year within the era only when the
+                    ' culture's calendar is the JapaneseCalendar.
+                    Dim ci As New System.Globalization.CultureInfo("ja-JP") '元号表示するためカルチャーインフォを明示
+                    Dim jCalendar As New System.Globalization.JapaneseCalendar '日本の元号カレンダー
+                    ci.DateTimeFormat.Calendar = jCalendar
+                    '****************差出人印字日****************
+                    If Not Convert.IsDBNull(resultDR("sashidashiprint_ymd1")) Then
+                        resultDR("sashidashiprint_ymd") = DirectCast(resultDR("sashidashiprint_ymd1"), DateTime).ToString("ggyy年MM月dd日", ci)
+                    End If
+                    '******************************************
                     'グループ条件を作成するため、該当項目使用の文字列を連結する。
                     resultDR("group_condition") = String.Empty
                     resultDR("group_condition") += Core.ReplaceNullValueAsString(resultDR("sashidashiprint_ymd"), String.Empty)
@@ -233,19 +243,9 @@ Public Class Ent420107I01R12_2
                                                         "/" & resultDR("haisoyoteidd_ymd").ToString.Substring(6, 2)
                     End If
 
-                    ' gg prints the era name and yy the year within the era only when the
-                    ' culture's calendar is the JapaneseCalendar.
-                    Dim ci As New System.Globalization.CultureInfo("ja-JP") '元号表示するためカルチャーインフォを明示
-                    Dim jCalendar As New System.Globalization.JapaneseCalendar '日本の元号カレンダー
-                    ci.DateTimeFormat.Calendar = jCalendar
-                    ' Unlike sashidashiprint_ymd1 below, systemdate1 is not checked for DBNull
+                    ' Unlike sashidashiprint_ymd1 above, systemdate1 is not checked for DBNull
                     ' before DirectCast.
                     resultDR("systemdate") = DirectCast(resultDR("systemdate1"), DateTime).ToString("ggyy年MM月dd日", ci)
-                    '****************差出人印字日****************
-                    If Not Convert.IsDBNull(resultDR("sashidashiprint_ymd1")) Then
-                        resultDR("sashidashiprint_ymd") = DirectCast(resultDR("sashidashiprint_ymd1"), DateTime).ToString("ggyy年MM月dd日", ci)
-                    End If
-                    '******************************************
                 Next resultDR
 
                 '***********************************************************************************
@@ -350,9 +350,9 @@ Public Class Ent420107I01R12_2
                         Dim grp_okyakusama_kanri_noAry() As String = Core.ReplaceNullValueAsString(checkDR("grp_okyakusama_kanri_no"), String.Empty).Split(CChar(","))
                         ' The page's customer and tracking numbers build up row by row, so the
                         ' last row of a page holds them all. An empty piece from Split is
-                        ' skipped, because Contains("") is always true.
+                        ' skipped.
                         For Each kanrinoAry As String In grp_okyakusama_kanri_noAry
-                            If Not keystring.Contains(kanrinoAry) Then
+                            If kanrinoAry <> String.Empty AndAlso Array.IndexOf(keystring.Split(CChar(",")), kanrinoAry) < 0 Then
                                 keystring = keystring & "," & kanrinoAry
                             End If
                         Next kanrinoAry
@@ -360,7 +360,7 @@ Public Class Ent420107I01R12_2
                         '追跡No
                         Dim grp_tsuiseki_noAry() As String = Core.ReplaceNullValueAsString(checkDR("grp_tsuiseki_no"), String.Empty).Split(CChar(","))
                         For Each tsuisekinoAry As String In grp_tsuiseki_noAry
-                            If Not sGroup.Contains(tsuisekinoAry) Then
+                            If tsuisekinoAry <> String.Empty AndAlso Array.IndexOf(sGroup.Split(CChar(",")), tsuisekinoAry) < 0 Then
                                 sGroup = sGroup & "," & tsuisekinoAry
                             End If
                         Next tsuisekinoAry
