@@ -474,10 +474,10 @@ Public Class Ent420107I01R01
                                    sb.AppendLine("    " & SqlHelper.GetSqlCharForString(m_WK_KEY & " " & traffic_no))
                                    sb.AppendLine("   ," & SqlHelper.GetSqlCharForString(deiriguchi_value))
                                    sb.AppendLine(")")
-                                   Dim cmd As PreparedQuery = Nothing
-                                   cmd = DataAccess.GetInstance().CreatePreparedQuery(sb.ToString())
-                                   ' Each insert runs on its own, outside any transaction.
-                                   cmd.ExecuteNoQuery()
+                                   Using cmd As PreparedQuery = DataAccess.GetInstance().CreatePreparedQuery(sb.ToString())
+                                       ' Each insert runs on its own, outside any transaction.
+                                       cmd.ExecuteNoQuery()
+                                   End Using
 
                                End If
                            End If
@@ -491,6 +491,8 @@ Public Class Ent420107I01R01
 			End If
 		Catch ex As Exception
                WriteErrLog.WriteErrLog(ex, False)
+               T070DpcPlnTrxHer.DelWorkTable(m_WK_KEY)
+               DelWorkTable(m_WK_KEY)
 		End Try
 
 		Return result
