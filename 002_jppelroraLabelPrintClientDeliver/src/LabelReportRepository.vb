@@ -696,6 +696,8 @@ Public Class LabelReportRepository
                 ' the display. With 11 characters, "12345678901" shows as "123-4567-8901".
                 ' Shorter numbers are left as stored.
                 tsuisekiNoTmp = Core.ReplaceNullValueAsString(rIra(0)("tsuiseki_no"), String.Empty).Replace("-", String.Empty).Trim
+                tsuisekiChar = String.Empty
+                tsuisekiCharDB = String.Empty
 
                 If tsuisekiNoTmp.Length >= 12 Then
                     r("tsuiseki_no") = tsuisekiNoTmp.Substring(0, 4) & "-" & _
