@@ -193,6 +193,17 @@ Public Class Ent420107I01R11
                 For Each drow In dt1.Rows
                     '印刷列設定メソッド設定
                     SetPrintColumn(form, drow)
+
+                    Dim otherJpCulture As New System.Globalization.CultureInfo("ja-JP")
+                    Dim otherJpCalendar As New System.Globalization.JapaneseCalendar
+                    ' With the Japanese calendar set on the culture, "gg" prints the era name and
+                    ' "yy" the year within the era.
+                    otherJpCulture.DateTimeFormat.Calendar = otherJpCalendar
+
+                    If Not Convert.IsDBNull(drow("sashidashiprint_ymd1")) Then
+                        ' A null print date leaves sashidashiprint_ymd null.
+                        drow("sashidashiprint_ymd") = DirectCast(drow("sashidashiprint_ymd1"), DateTime).ToString("ggyy年MM月dd日", otherJpCulture)
+                    End If
                     'グループ条件の作成
                     drow("group_condition") = String.Empty
                     drow("group_condition") += ReplaceNullValueAsString(drow("sashidashiprint_ymd"), String.Empty)
@@ -218,17 +229,7 @@ Public Class Ent420107I01R11
                         drow("haisoyoteidd_ymd") = drow("haisoyoteidd_ymd").ToString.Substring(0, 4) + "/" + drow("haisoyoteidd_ymd").ToString.Substring(4, 2) + "/" + drow("haisoyoteidd_ymd").ToString.Substring(6, 2)
                     End If
 
-                    Dim otherJpCulture As New System.Globalization.CultureInfo("ja-JP")
-                    Dim otherJpCalendar As New System.Globalization.JapaneseCalendar
-                    ' With the Japanese calendar set on the culture, "gg" prints the era name and
-                    ' "yy" the year within the era.
-                    otherJpCulture.DateTimeFormat.Calendar = otherJpCalendar
                     drow("systemdate") = DirectCast(drow("systemdate1"), DateTime).ToString("ggyy年MM月dd日", otherJpCulture)
-
-                    If Not Convert.IsDBNull(drow("sashidashiprint_ymd1")) Then
-                        ' A null print date leaves sashidashiprint_ymd null.
-                        drow("sashidashiprint_ymd") = DirectCast(drow("sashidashiprint_ymd1"), DateTime).ToString("ggyy年MM月dd日", otherJpCulture)
-                    End If
                 Next
 
                 ' Copies the schema only, including the columns added above, with no rows.
