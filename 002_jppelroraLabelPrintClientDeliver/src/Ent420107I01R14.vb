@@ -189,6 +189,9 @@ Public Class Ent420107I01R14
                         dr("tsuiseki_no") = tsuiseki_no_Num.Substring(0, 3) & "-" & tsuiseki_no_Num.Substring(3, 4) & "-" & tsuiseki_no_Num.Substring(7, 4)
                         tsuiseki_no_Left = "C"
                         tsuiseki_no_Right = "C"
+                    Else
+                        tsuiseki_no_Left = String.Empty
+                        tsuiseki_no_Right = String.Empty
                     End If
                     dr("tsuiseki_no_Bar") = String.Format("{0}{1}{2}", tsuiseki_no_Left, tsuiseki_no_Num, tsuiseki_no_Right)
 
