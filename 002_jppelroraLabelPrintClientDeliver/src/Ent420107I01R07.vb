@@ -345,7 +345,7 @@ Public Class Ent420107I01R07
         ' Unlike GetData, only the H1 table name is rewritten here, because GetSortStringByDt
         ' prefixes every column with T070DpcPlnTrxHer_1.
         commandText.AppendLine(GetSortStringByDt(dtSort).Replace("T070DpcPlnTrxHer_1", "H1"))
-        commandText.AppendLine(",goirai_kokyaku_zip")
+        commandText.AppendLine(If(dtSort.Rows.Count > 0, ",", " ORDER BY ") & "goirai_kokyaku_zip")
         commandText.AppendLine(",goirai_kokyaku1_nm + goirai_kokyaku2_nm")
         commandText.AppendLine(",goirai_kokyaku_adr1 + goirai_kokyaku_adr2 + goirai_kokyaku_adr3")
         commandText.AppendLine(",todoke_kokyaku1_nm + todoke_kokyaku2_nm")
@@ -387,7 +387,7 @@ Public Class Ent420107I01R07
                 ' DataView.Sort accepts only a column list, so both the ORDER BY keyword and the
                 ' table prefix are removed. The DataTable columns carry no table qualifier.
                 commandText.AppendLine(GetSortStringByDt(dtSort).Replace("T070DpcPlnTrxHer_1.", String.Empty).Replace("ORDER BY", String.Empty))
-                commandText.AppendLine(",goirai_kokyaku_zip")
+                commandText.AppendLine(If(dtSort.Rows.Count > 0, ",", String.Empty) & "goirai_kokyaku_zip")
                 commandText.AppendLine(",s_goirai_kokyaku_nm")
                 commandText.AppendLine(",s_goirai_kokyaku_adr")
                 commandText.AppendLine(",s_todoke_kokyaku_nm")
