@@ -311,12 +311,14 @@ Public Class ReportPrintForm
             TrayName = cmbTrayName.Text
         End If
 
-        ' Integer Nothing is 0. If either the printer or the tray equals the stored default, both
-        ' margins become zero. The fields keep that value until settings are reloaded.
-        If PrinterName.Equals(DefPrinterName) Or TrayCd.Equals(DefTrayCd) Then
+        ' Integer Nothing is 0. If either the printer or the tray differs from the stored default,
+        ' both margins become zero; otherwise the stored margins are used.
+        If Not PrinterName.Equals(DefPrinterName) Or Not TrayCd.Equals(DefTrayCd) Then
             TopSpace = Nothing
             LeftSpace = Nothing
-
+        Else
+            TopSpace = DefTopSpace
+            LeftSpace = DefLeftSpace
         End If
         Dim intTray As Integer = 0
         ' TrayCd is used as an index into the printer's PaperSources, not as a paper source kind.
