@@ -39,6 +39,8 @@ Public Class Ent420107I01R02
         If Not SetWorkTable(form.lstKANRI_NO) Then
             ' When SetWorkTable reports no data, an empty DataTable with no columns is returned
             ' and no query runs.
+            Z01I01V01.Entity.T070DpcPlnTrxHer.DelWorkTable(m_WK_KEY)
+            DelWorkTable(m_WK_KEY)
             Return dtResult
         End If
 
@@ -108,7 +110,7 @@ Public Class Ent420107I01R02
             sql.AppendLine(" and cod3.code_no = iif(isnull(H1.todoke_kokyaku_jis), '', mid(H1.todoke_kokyaku_jis, 1, 2))")
         Else
             ' MS SQL
-            sql.AppendLine(" and cod3.code_no = isnull(H1.todoke_kokyaku_jis, substring(H1.todoke_kokyaku_jis, 1, 2))")
+            sql.AppendLine(" and cod3.code_no = isnull(substring(H1.todoke_kokyaku_jis, 1, 2), '')")
         End If
         sql.AppendLine(")")
         sql.AppendLine("           )INNER JOIN T070DpcPlnTrxHer_2 AS H2                 ")
@@ -507,7 +509,11 @@ Public Class Ent420107I01R02
                                 q = DataAccess.GetInstance.CreatePreparedQuery(sql.ToString)
                                 ' Each insert runs on its own, with no transaction around the
                                 ' loop.
-                                q.ExecuteNoQuery()
+                                Try
+                                    q.ExecuteNoQuery()
+                                Finally
+                                    q.Dispose()
+                                End Try
                             End If
                         End If
                     End If
