@@ -1992,6 +1992,7 @@ Public Class CenterServiceAction
                 Next
 
                 countstart = countend
+                If countend >= sendData.Rows.Count Then RingFlg = False
                 ' The kubun strings must match the SendKind values. ExecuteCenterLinkageAction
                 ' passes SendKind members formatted with "D", so YUPAC_YOYAKU,
                 ' YUPAC_KARIHIKIUKE, YUBIN_YOYAKU, SHITEN_RENKEI and MAIL_RENKEI must have the numeric values 1
@@ -2452,7 +2453,7 @@ Public Class CenterServiceAction
                     Next
 
                     If localclientData Is Nothing = False Then
-                        If DBHelper.GetString(localclientData("update_ver")) < DBHelper.GetString(newVerInfo("NewVersionClientNo")) Then
+                        If VersionComp(DBHelper.GetString(localclientData("update_ver")), DBHelper.GetString(newVerInfo("NewVersionClientNo"))) < 0 Then
                             'クライアントアップデート情報がある場合
 
                             Dim strSyureisyubetuChangeApplication As String = "I0742010020"
