@@ -35,6 +35,12 @@ Partial Public Class MailSettingsForm
         ' The base initialisation runs first, before any control here is filled or cleared.
         MyBase.InitializeForm()
 
+        ' Without a repository the lists cannot be filled and nothing can be saved.
+        If service Is Nothing Then
+            btnSubmit.Enabled = False
+            Exit Sub
+        End If
+
         '会社コード等の初期値設定
         Member.Text = SystemContext.ComMemberID
 
@@ -107,7 +113,7 @@ Partial Public Class MailSettingsForm
         'システム初期化
         If SystemContext.Initialize() = False Then
             ' On failure the constructor returns before service is created, so service stays
-            ' Nothing. InitializeForm calls service without a check and needs it set.
+            ' Nothing. InitializeForm then leaves the controls unfilled and disables saving.
             Exit Sub
         End If
 
