@@ -222,18 +222,18 @@ Public Class MailTextRepository
             q.SetString("mail_body_text08", m_form.txtMAIL_BODY_TEXT08.Text)
             q.SetString("mail_body_text09", m_form.txtMAIL_BODY_TEXT09.Text)
             q.SetString("mail_body_text10", m_form.txtMAIL_BODY_TEXT10.Text)
-            ' Value.ToString() is called directly, so each body combo must hold a non-null Value
-            ' at this point.
-            q.SetString("mail_body_combo01", Me.m_form.cmbMAIL_BODY_COMBO01.Value.ToString().Trim())
-            q.SetString("mail_body_combo02", Me.m_form.cmbMAIL_BODY_COMBO02.Value.ToString().Trim())
-            q.SetString("mail_body_combo03", Me.m_form.cmbMAIL_BODY_COMBO03.Value.ToString().Trim())
-            q.SetString("mail_body_combo04", Me.m_form.cmbMAIL_BODY_COMBO04.Value.ToString().Trim())
-            q.SetString("mail_body_combo05", Me.m_form.cmbMAIL_BODY_COMBO05.Value.ToString().Trim())
-            q.SetString("mail_body_combo06", Me.m_form.cmbMAIL_BODY_COMBO06.Value.ToString().Trim())
-            q.SetString("mail_body_combo07", Me.m_form.cmbMAIL_BODY_COMBO07.Value.ToString().Trim())
-            q.SetString("mail_body_combo08", Me.m_form.cmbMAIL_BODY_COMBO08.Value.ToString().Trim())
-            q.SetString("mail_body_combo09", Me.m_form.cmbMAIL_BODY_COMBO09.Value.ToString().Trim())
-            q.SetString("mail_body_combo10", Me.m_form.cmbMAIL_BODY_COMBO10.Value.ToString().Trim())
+            ' A null combo Value is stored as an empty string rather than raising an error,
+            ' matching UpdateData.
+            q.SetString("mail_body_combo01", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO01.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo02", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO02.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo03", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO03.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo04", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO04.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo05", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO05.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo06", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO06.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo07", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO07.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo08", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO08.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo09", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO09.Value, String.Empty).Trim())
+            q.SetString("mail_body_combo10", Core.ReplaceNullValueAsString(Me.m_form.cmbMAIL_BODY_COMBO10.Value, String.Empty).Trim())
             q.SetString("mail_body_suffix", m_form.txtMAIL_BODY_SUFFIX.Text)
             q.ExecuteNoQuery()
 
