@@ -1225,6 +1225,8 @@ Public Class DpcPlanTrxDao
             query.SetString("meisai_no")
             query.SetString("meisai_eda_no")
             query.Insert(argDtUpdate)
+            query.Dispose()
+            query = Nothing
 
             '1レコード更新
             sbSql = New StringBuilder
@@ -1278,6 +1280,8 @@ Public Class DpcPlanTrxDao
             query.SetString("meisai_no")
             query.SetString("meisai_eda_no")
             query.Insert(argDtUpdate)
+            query.Dispose()
+            query = Nothing
 
             ' This is the running state for the release branch. Rows that share a
             ' yuso_kosu_syuyaku_no are numbered 1, 2, ... in argDtUpdate order, so those rows
@@ -1362,6 +1366,8 @@ Public Class DpcPlanTrxDao
 
                 query = dDataAccess.CreatePreparedQuery(sbSql.ToString)
                 query.ExecuteNoQuery()
+                query.Dispose()
+                query = Nothing
 
             Next
 
@@ -1406,6 +1412,8 @@ Public Class DpcPlanTrxDao
 
                         query = dDataAccess.CreatePreparedQuery(sbSql.ToString)
                         query.ExecuteNoQuery()
+                        query.Dispose()
+                        query = Nothing
                     Next
                 Next
             End If
