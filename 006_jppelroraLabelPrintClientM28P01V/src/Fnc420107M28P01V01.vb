@@ -684,9 +684,8 @@ Public Class Fnc420107M28P01V01
                                         ByVal argHeight As String, _
                                         ByVal argStyle As String) As Object
 
-        ' Returns one self-closing Control element as a String typed as Object. Arguments are
-        ' inserted as they are, with no XML escaping, so a double quote, & or < in any of them
-        ' yields malformed XML once the line is written into a layout.
+        ' Returns one self-closing Control element as a String typed as Object. Argument
+        ' values are XML-escaped before they are inserted as attribute values.
         Dim strTmpResult As String = String.Empty
 
         '20140709 Start
@@ -696,23 +695,23 @@ Public Class Fnc420107M28P01V01
         'Typeは"AR.Field"に固定
         strTmpResult &= " Type=""AR.Field"""
         'customs_控件岛数
-        strTmpResult &= " Name=""" & strCustomNM & """"
+        strTmpResult &= " Name=""" & System.Security.SecurityElement.Escape(strCustomNM) & """"
         'item_map_nm
-        strTmpResult &= " DataField=""" & strFieldNM & """"
+        strTmpResult &= " DataField=""" & System.Security.SecurityElement.Escape(strFieldNM) & """"
         '文字NM
-        strTmpResult &= " Text=""" & strName & """"
+        strTmpResult &= " Text=""" & System.Security.SecurityElement.Escape(strName) & """"
         'Modプロパティ（非表示）
-        strTmpResult &= " MOD=""" & argMod & """"
+        strTmpResult &= " MOD=""" & System.Security.SecurityElement.Escape(argMod) & """"
         '縦方向印刷開始位置
-        strTmpResult &= " Left=""" & argLeft & """"
+        strTmpResult &= " Left=""" & System.Security.SecurityElement.Escape(argLeft) & """"
         '横方向印刷開始位置
-        strTmpResult &= " Top=""" & argTop & """"
+        strTmpResult &= " Top=""" & System.Security.SecurityElement.Escape(argTop) & """"
         '文字の横方向印刷サイズ
-        strTmpResult &= " Width=""" & argWidth & """"
+        strTmpResult &= " Width=""" & System.Security.SecurityElement.Escape(argWidth) & """"
         '文字の縦方向印刷サイズ
-        strTmpResult &= " Height=""" & argHeight & """"
+        strTmpResult &= " Height=""" & System.Security.SecurityElement.Escape(argHeight) & """"
         'スタイル
-        strTmpResult &= " Style=""" & argStyle & """"
+        strTmpResult &= " Style=""" & System.Security.SecurityElement.Escape(argStyle) & """"
         'Controlタグの終了
         strTmpResult &= " />"
         '20140709 End
@@ -825,14 +824,15 @@ Public Class Fnc420107M28P01V01
             'is sourcePath folder or file listing that embraces
             Dim fileList() As String = IO.Directory.GetFileSystemEntries(sourcePath)
 
-            ' The nested CopyDir result is not checked. A subfolder that fails returns False
-            ' only inside the nested call, and the top call can still return True. An error
+            ' A subfolder whose nested CopyDir fails makes this call return False. An error
             ' partway leaves a partial copy.
             For Each file As String In fileList
                 'file is an directory
                 If IO.Directory.Exists(file) Then
                     'file loop in local.
-                    CopyDir(file, targetPath + "\" + IO.Path.GetFileName(file))
+                    If Not CopyDir(file, targetPath + "\" + IO.Path.GetFileName(file)) Then
+                        Return False
+                    End If
                 Else
                     ' Existing target files are overwritten. Files that exist only in the
                     ' target are left alone.
