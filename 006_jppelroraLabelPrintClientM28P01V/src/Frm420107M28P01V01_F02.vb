@@ -205,7 +205,7 @@ Public Class Frm420107M28P01V01_F02
             htbl_prm.Add("report_nm", txtReportNM.Text)
             htbl_prm.Add("report_file_nm", _selectRowData("report_file_nm").ToString.Trim)
             htbl_prm.Add("edit_kbn", "1")
-            If _selectRowData("comprint_eda_no").ToString = "0" Then
+            If _selectRowData("comprint_eda_no").ToString.Trim = "0" Then
                 T070SepDefLdgShtMstHer.SelectInsertHeadData(da, htbl_prm)
             Else
                 T070SepDefLdgShtMstHer.UpdateData(da, htbl_prm)
@@ -467,20 +467,27 @@ Public Class Frm420107M28P01V01_F02
         Dim files() As FileInfo = parentFolder.GetFiles("*", SearchOption.TopDirectoryOnly)
         Dim fileCheck As Boolean = False
         For Each file As FileInfo In files
-            ' The match is on a name prefix with any extension. The file loaded below is always
-            ' the one named with the report and ".jpg".
-            If file.Name.IndexOf(report) = 0 Then
+            ' The match is on the exact name loaded below, the report and ".jpg".
+            If String.Equals(file.Name, report & ".jpg", StringComparison.OrdinalIgnoreCase) Then
                 fileCheck = True
                 Exit For
             End If
         Next
 
         If (fileCheck) Then
-            ' GDI+ keeps the file open while this Bitmap is alive.
-            reportImage = CType(Bitmap.FromFile(imagePath & "\" & report & ".jpg"), Bitmap)
+            ' The file is copied into this Bitmap so that it is not held open.
+            Using img As Image = Bitmap.FromFile(imagePath & "\" & report & ".jpg")
+                reportImage = New Bitmap(img)
+            End Using
             picRegistredPackage.Image = reportImage
             ' toolTip1_Popup and toolTip1_Draw use this Tag to decide whether to draw the image.
             picRegistredPackage.Tag = _selectRowData.Item("comprint_no")
+        End If
+    End Sub
+    Private Sub Frm420107M28P01V01_F02_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If reportImage IsNot Nothing Then
+            reportImage.Dispose()
+            reportImage = Nothing
         End If
     End Sub
     Private Sub toolTip1_Popup(sender As Object, e As PopupEventArgs) Handles ToolTip1.Popup
