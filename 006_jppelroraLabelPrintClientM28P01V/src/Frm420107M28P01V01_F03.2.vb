@@ -22,6 +22,9 @@ Partial Public Class Frm420107M28P01V01_F03
     ''' <summary>実行形系ルートパス</summary>
     Private m_UserGroupPath As String = String.Empty
 
+    ''' <summary>ツールバー表示更新中</summary>
+    Private m_toolbarUpdating As Boolean = False
+
     '添付商品番号
     Public m_ShohinNum As String = String.Empty
     '添付セット番号
@@ -268,6 +271,7 @@ Partial Public Class Frm420107M28P01V01_F03
 
         ' One distinct value is shown. Several values blank the combo but keep it enabled for bulk
         ' change. Zero means no text-bearing control is selected, so it is disabled.
+        m_toolbarUpdating = True
         If arrFont.Count > 1 Then
             cmbFonts.Text = ""
             cmbFonts.Enabled = True
@@ -300,6 +304,7 @@ Partial Public Class Frm420107M28P01V01_F03
             cmbClassName.Text = arrClassName.Item(0).ToString()
             cmbClassName.Enabled = True
         End If
+        m_toolbarUpdating = False
 
     End Sub
     ''' <summary>
@@ -320,6 +325,8 @@ Partial Public Class Frm420107M28P01V01_F03
             setModes(toolbarModes.twoControls)
         ElseIf cnt > 2 Then
             setModes(toolbarModes.multiControls)
+        Else
+            setModes(toolbarModes.noControls)
         End If
 
     End Sub
@@ -418,7 +425,7 @@ Partial Public Class Frm420107M28P01V01_F03
     Private Sub cmbFonts_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFonts.SelectedIndexChanged
         ' Empty text means mixed values or a blanked combo. Skipping it keeps the blanking in
         ' selChangeReportToolbar from writing to the controls.
-        If cmbFonts.Text = "" Then
+        If cmbFonts.Text = "" OrElse m_toolbarUpdating Then
             Exit Sub
         Else
             setFont()
@@ -426,7 +433,7 @@ Partial Public Class Frm420107M28P01V01_F03
     End Sub
 
     Private Sub cmbFontSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFontSize.SelectedIndexChanged
-        If cmbFontSize.Text = "" Then
+        If cmbFontSize.Text = "" OrElse m_toolbarUpdating Then
             Exit Sub
         Else
             setFontSize()
@@ -434,7 +441,7 @@ Partial Public Class Frm420107M28P01V01_F03
     End Sub
 
     Private Sub cmbClassName_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClassName.SelectedIndexChanged
-        If cmbClassName.Text = "" Then
+        If cmbClassName.Text = "" OrElse m_toolbarUpdating Then
             Exit Sub
         Else
             setClassName()
@@ -456,15 +463,15 @@ Partial Public Class Frm420107M28P01V01_F03
 
                 Select Case (ctl)
                     Case "DataDynamics.ActiveReports.TextBox"
-                        ' Only the family changes here. The size is copied from the control, and
-                        ' the style is reset to Regular by this Font constructor.
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Size)
+                        ' Only the family changes here. The size and style are copied from the
+                        ' control.
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Size, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Style)
 
                     Case "DataDynamics.ActiveReports.Label"
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Size)
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Size, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Style)
 
                     Case "DataDynamics.ActiveReports.CheckBox"
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Size)
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font = New Font(cmbFonts.Text, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Size, CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Style)
 
                 End Select
 
