@@ -591,7 +591,19 @@ Partial Public Class Frm420107M28P01V01_F03
             ElseIf dlgResult = DialogResult.Yes Then
                 e.Cancel = False
                 ' レポートを保存してから閉じる
-                SaveLayoutFromView()
+                Try
+                    SaveLayoutFromView()
+                Catch ex As Exception
+                    MessageBox.Show( _
+                       MessageManger.GetMessage("ERR0000078"), _
+                         "警告", _
+                         MessageBoxButtons.OK, _
+                         MessageBoxIcon.Error)
+                End Try
+                If Not m_dataSaved Then
+                    e.Cancel = True
+                    Return
+                End If
                 If IO.File.Exists(m_tmpFilePath) Then
                     IO.File.Delete(m_tmpFilePath)
                 End If
