@@ -210,10 +210,8 @@ Partial Public Class Frm420107M28P01V01_F03
 
                 End Select
 
-                ' New boxes are named from the number of existing custom_ controls, not from
-                ' the highest number in use. With two present, the next name is custom_003. If
-                ' that name is already taken, AddReportControl rebinds that box instead of
-                ' adding a new one.
+                ' New boxes are named from the highest custom_ number in use. With custom_001
+                ' and custom_004 present, the next name is custom_005.
                 custom_num = GetCustomCnt()
 
                 ' For product fields the loop runs from one past the last index already bound
@@ -424,12 +422,12 @@ Partial Public Class Frm420107M28P01V01_F03
     ''' <summary>
     ''' 追加項目数を取得
     ''' </summary>
-    ''' <returns>既に追加された項目数</returns>
+    ''' <returns>既に追加された項目の最大連番</returns>
     ''' <remarks></remarks>
     Private Function GetCustomCnt() As Integer
-        ' A name counts when everything except its last three characters is exactly custom_,
-        ' whether or not those three are digits. custom_012 and custom_abc both count;
-        ' custom_1000 does not.
+        ' A name counts when everything except its last three characters is exactly custom_
+        ' and those three form a number. The highest such number is returned; custom_abc and
+        ' custom_1000 are ignored.
         Dim customCnt As Integer = 0
 
         '商品数
@@ -438,6 +436,7 @@ Partial Public Class Frm420107M28P01V01_F03
         Dim iLen As Integer
 
         Dim strCustomNM As String
+        Dim customNo As Integer
         '「項目追加」分の差し込み項目をチェック
 
         For i As Integer = 0 To Designer1.Report.Sections.Count - 1
@@ -449,8 +448,10 @@ Partial Public Class Frm420107M28P01V01_F03
 
                 'コントロール名が「custom_」＋連番の場合
                 If iLen > 3 AndAlso
-                       strCustomNM.Substring(0, iLen - 3).Equals("custom_") Then
-                    customCnt += 1
+                       strCustomNM.Substring(0, iLen - 3).Equals("custom_") AndAlso
+                       Integer.TryParse(strCustomNM.Substring(iLen - 3), customNo) AndAlso
+                       customNo > customCnt Then
+                    customCnt = customNo
 
                 End If
             Next j
@@ -596,6 +597,7 @@ Partial Public Class Frm420107M28P01V01_F03
             xmldoc.Load("InsatsuDataTable.xml")
 
             beforeNode = xmldoc("InsatsuDataTable")("PrintShohin")
+            Dim removeNodes As New ArrayList
 
             'そのルートノードの、すべての子孫を一つ一つ処理する。
             For Each rootNode In xmldoc("InsatsuDataTable")("PrintShohin")
@@ -626,11 +628,14 @@ Partial Public Class Frm420107M28P01V01_F03
                         End If
                     End While
 
-                    xmldoc("InsatsuDataTable")("PrintShohin").RemoveChild(rootNode)
+                    removeNodes.Add(rootNode)
 
                     xReader.Close()
 
                 End If
+            Next
+            For Each removeNode As XmlNode In removeNodes
+                beforeNode.RemoveChild(removeNode)
             Next
 
             'DESINKEYノードの追加
@@ -741,10 +746,10 @@ Partial Public Class Frm420107M28P01V01_F03
         Dim fileFullPath As String = m_FilePath
         ' m_FilePath must contain a backslash; these Substring calls run outside the Try and
         ' throw otherwise. Example: C:\rpt\a.rpx gives viewPath C:\rpt\ViewTemp\a.rpx and
-        ' orgPath \a.rpx, which is rooted at the current drive rather than at C:\rpt.
+        ' orgPath C:\rpt\a.rpx.
         Dim fileName As String = fileFullPath.Substring(fileFullPath.LastIndexOf("\") + 1)
         Dim viewPath As String = fileFullPath.Substring(0, fileFullPath.LastIndexOf("\")) & "\ViewTemp\" & fileName
-        Dim orgPath As String = "\" & fileName
+        Dim orgPath As String = fileFullPath
         Try
             If System.IO.File.Exists(orgPath) Then
 
@@ -757,7 +762,11 @@ Partial Public Class Frm420107M28P01V01_F03
                 System.IO.File.Move(orgPath, viewPath)
 
                 '表示用フォルダにコピー
-                FileCopyWithReadOnly(m_tmpFilePath, orgPath)
+                If Not FileCopyWithReadOnly(m_tmpFilePath, orgPath) Then
+                    System.IO.File.Move(viewPath, orgPath)
+                    MessageBox.Show(MessageManger.GetMessage("ERR2000053"), "警告", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return False
+                End If
 
             Else
                 MessageBox.Show(MessageManger.GetMessage("ERR2000063"), "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -778,7 +787,7 @@ Partial Public Class Frm420107M28P01V01_F03
         Dim fileFullPath As String = m_FilePath
         Dim fileName As String = fileFullPath.Substring(fileFullPath.LastIndexOf("\") + 1)
         Dim viewPath As String = fileFullPath.Substring(0, fileFullPath.LastIndexOf("\")) & "\ViewTemp\" & fileName
-        Dim orgPath As String = "\" & fileName
+        Dim orgPath As String = fileFullPath
 
         ' Every failure in this method is swallowed, so the caller gets no signal.
         Try
@@ -898,7 +907,7 @@ Partial Public Class Frm420107M28P01V01_F03
             ht.Add("item_cnt", Utility.ReplaceNullValueAsString(m_ShohinNum, "0"))
 
             '既存帳票改造処理の場合
-            If _selectRowData.Item("comprint_eda_no").ToString = "0" Then
+            If _selectRowData.Item("comprint_eda_no").ToString.Trim = "0" Then
                 '共通テーブルに登録
                 ' 印刷定義レイアウト基本
                 T070SepDefLdgShtMstHer.SelectInsertHeadData(ac, ht)
