@@ -158,6 +158,7 @@ Public Class Frm420107M28P01V01_S01
             ' On any failure the rows are rolled back, and the dialog stays open without setting
             ' DialogResult.
             da.Rollback()
+            MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 #End Region
