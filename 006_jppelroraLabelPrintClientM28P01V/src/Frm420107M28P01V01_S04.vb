@@ -60,9 +60,11 @@ Public Class Frm420107M28P01V01_S04
         ' 画面(サブフォーム)起動
         Me.ShowDialog()
 
-        ' The field is set only when OK passes the checks, so on cancel or close the caller's
-        ' argument is overwritten with an empty string.
-        argShohinNum = Me.shohinNum
+        ' The field is set only when OK passes the checks, so the caller's argument is
+        ' updated only on OK.
+        If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+            argShohinNum = Me.shohinNum
+        End If
 
         Return Me.DialogResult
     End Function
