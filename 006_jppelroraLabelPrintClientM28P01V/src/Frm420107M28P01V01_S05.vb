@@ -86,7 +86,7 @@ Public Class Frm420107M28P01V01_S05
 
         Select Case e.Col
             Case 2
-                Dim frm420107M28P01V01_S06 As New Frm420107M28P01V01_S06()
+                Using frm420107M28P01V01_S06 As New Frm420107M28P01V01_S06()
                 Dim retRowS06 As T070MstDefInpOupDbs.retSubRow
                 If frm420107M28P01V01_S06.showSubDialog(retRowS06) = Windows.Forms.DialogResult.OK Then
                     ' Assigning field_janm can raise CellChanged, which blanks field_nm, so
@@ -97,6 +97,7 @@ Public Class Frm420107M28P01V01_S05
                     ' and "3" as they are.
                     frgGrid.Rows(e.Row)("field_kbn") = setFieldKbn(frgGrid.Rows(e.Row)("field_kbn").ToString())
                 End If
+                End Using
         End Select
     End Sub
 
