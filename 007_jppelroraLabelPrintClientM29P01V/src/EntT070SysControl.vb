@@ -357,9 +357,9 @@ Public Class EntT070SysControl
     ''' </remarks>
     Public Sub DeleteCndSummaryData(ByVal dataAccess As Byd.Connection.DataAccess, ByVal IsChkGroup As Boolean)
 
+        Dim query As Byd.Connection.PreparedQuery = Nothing
         Try
             Dim CmdWord As New StringBuilder
-            Dim query As Byd.Connection.PreparedQuery = Nothing
 
             CmdWord.AppendLine(" DELETE FROM T070CndSummary   ")
             CmdWord.AppendLine("WHERE 1=1 ")
@@ -378,6 +378,10 @@ Public Class EntT070SysControl
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If query IsNot Nothing Then
+                query.Dispose()
+            End If
         End Try
 
     End Sub
@@ -405,9 +409,9 @@ Public Class EntT070SysControl
 
         '設定されたユーザー数分insert処理をする
         For index As Integer = 0 To maxCnt - 1
+            Dim query As Byd.Connection.PreparedQuery = Nothing
             Try
                 Dim CmdWord As New StringBuilder
-                Dim query As Byd.Connection.PreparedQuery = Nothing
 
                 ' No column list is given, so the VALUES order must match the table's column
                 ' order: four key IDs, comprint_no, the fourteen display columns, two dates,
@@ -475,6 +479,10 @@ Public Class EntT070SysControl
 
             Catch ex As Exception
                 Throw ex
+            Finally
+                If query IsNot Nothing Then
+                    query.Dispose()
+                End If
             End Try
         Next
 
@@ -486,9 +494,9 @@ Public Class EntT070SysControl
     ''' <remarks>置き配指定票デフォルト設定マスタを更新する</remarks>
     Public Sub UpdateCndSummaryData(ByVal dataAccess As Byd.Connection.DataAccess, ByVal dt As DataTable, ByVal IsChkGroup As Boolean)
 
+        Dim query As Byd.Connection.PreparedQuery = Nothing
         Try
             Dim CmdWord As New StringBuilder
-            Dim query As Byd.Connection.PreparedQuery = Nothing
 
             CmdWord.AppendLine(" UPDATE  T070CndSummary   ")
             CmdWord.AppendLine(" SET ")
@@ -546,6 +554,10 @@ Public Class EntT070SysControl
 
         Catch ex As Exception
             Throw ex
+        Finally
+            If query IsNot Nothing Then
+                query.Dispose()
+            End If
         End Try
 
     End Sub
