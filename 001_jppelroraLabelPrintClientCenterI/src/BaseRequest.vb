@@ -581,7 +581,7 @@ Public Class BaseRequest
             If Not Me._ProxyCredentials = 0 Then
                 'Credentials 使用指定中のとき
                 'Userが空白でないとき
-                If Me._ProxyUserID <> String.Empty Then
+                If Me._ProxyUserID <> String.Empty AndAlso Not RestClientTemp.Proxy Is Nothing Then
                     RestClientTemp.Proxy.Credentials = New NetworkCredential(_ProxyUserID, _ProxyPassword)
                 End If
             End If
@@ -602,7 +602,14 @@ Public Class BaseRequest
                     resstate.ErrorException = wex
                     res = resstate
                 Else
-                    Dim tp As IRestResponse = wex.Response
+                    Dim tp As New RestSharp.RestResponse
+                    Dim hRes As HttpWebResponse = TryCast(wex.Response, HttpWebResponse)
+                    If Not hRes Is Nothing Then
+                        tp.StatusCode = hRes.StatusCode
+                        tp.StatusDescription = hRes.StatusDescription
+                    End If
+                    tp.ErrorMessage = wex.Message
+                    tp.ErrorException = wex
                     res = tp
                 End If
                 If wex.Status = System.Net.WebExceptionStatus.Timeout Then
@@ -697,7 +704,7 @@ Public Class BaseRequest
                             Next
                         End If
                     End If
-                    If ResponseBody IsNot Nothing Then
+                    If ResponseBody IsNot Nothing AndAlso fileName <> String.Empty Then
                         '本文の保持
                         fs2 = New FileStream(Path.Combine(Me.DownloadFolder, fileName), FileMode.Create, FileAccess.Write)
                         For Cnt = 0 To ResponseBody.Length - 1
@@ -828,7 +835,7 @@ Public Class BaseRequest
         Dim sKey As String = Key & "="
         Dim pos As Integer = Value.IndexOf(sKey)
         If pos >= 0 Then
-            rng = Value.Substring(pos + sKey.Length).Split(";")(0)
+            rng = Value.Substring(pos + sKey.Length).Split(";")(0).Trim(""""c)
         End If
         Return rng
     End Function
@@ -937,7 +944,7 @@ Public Class BaseRequest
         Dim r As Boolean
         Dim i, j As Integer
 
-        For i = startpos To dt.Length - 1 - istr.Length
+        For i = startpos To dt.Length - istr.Length
             r = False
             For j = 0 To istr.Length - 1
                 If dt(i + j) <> istr(j) Then
@@ -1504,6 +1511,8 @@ Public Class BaseRequest
                 End Try
             Loop
         Catch outerEx As Exception
+            myZipFile.Close()
+            If LineMode = c_MODE_ONLINE AndAlso Not File.Exists(tempZip) Then File.Move(zipFile, tempZip)
             Throw outerEx
         End Try
         myZipFile.Close()
