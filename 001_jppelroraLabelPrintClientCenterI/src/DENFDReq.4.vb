@@ -489,7 +489,7 @@ Partial Public Class DENFDReq
         sbSql.Append("       login_user_id = '" & DBHelper.GetString(dr.Item("login_user_id")) & "'")
 
         If kbn <> 0 Then
-            sbSql.Append(" AND lin_shop_nm = '" & DBHelper.GetString(dr.Item("lin_shop_nm")) & "'")
+            sbSql.Append(" AND lin_shop_nm = '" & DBHelper.GetString(dr.Item("lin_shop_nm")).Replace("'", "''") & "'")
         End If
 
         Try
