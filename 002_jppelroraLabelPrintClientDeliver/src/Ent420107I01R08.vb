@@ -24,6 +24,9 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
         Query_SQL.AppendLine("SELECT ")
         Query_SQL.AppendLine("    H1.okyakusama_kanri_no as okyakusama_kanri_no") '顧客管理番号
         Query_SQL.AppendLine("    ,H1.haisoyoteidd_ymd as hassou_ymd")     '発送予定日
+        Query_SQL.AppendLine("    ,H1.kanri_no")
+        Query_SQL.AppendLine("    ,H1.meisai_no AS h1_meisai_no")
+        Query_SQL.AppendLine("    ,H1.meisai_eda_no AS h1_meisai_eda_no")
         Query_SQL.AppendLine("    ,H2.jyuchu_no as jyuchu_no")            '受注№
         Query_SQL.AppendLine("    ,H3.field_yobi07 as field_yobi07")      '納品書№
         Query_SQL.AppendLine("    ,H2.haitatsushitei_ymd ")      '配達指定日
@@ -186,9 +189,12 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                                 .ThenBy(Function(c) DBHelper.GetString(c("shohin_tanka"))) _
                                 .ThenBy(Function(c) DBHelper.GetString(c("tax_rate_kbn"))) _
                                 .Select(Function(c) c).ToList()
+            Dim grpMeisai As New Dictionary(Of String, String)
             For Each row As DataRow In lstDecrate
                 Dim strGroupCdition As String = String.Empty
                 Dim strGroupCdition1 As String = String.Empty
+                Dim strKanri As String = row("kanri_no").ToString
+                Dim strMeisai As String = row("h1_meisai_no").ToString + "-" + row("h1_meisai_eda_no").ToString
                 ' The shipment key is the recipient fields, sender fields, jyuchu_no and
                 ' field_yobi07 joined with no separator; nulls add nothing.
                 strGroupCdition &= ReplaceNullValueAsString(row.Item("todoke_kokyaku_key_cd"), String.Empty)          '届け先顧客キー
@@ -287,8 +293,13 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                     ' Quantity and amount are added into the kept row; unit price needs no
                     ' update because it is part of the key. Two rows of one item at 500, with
                     ' quantities 2 and 1, become one row with quantity 3 and amount 1500.
-                    row_old("shohin_suryo") = (ReplaceNullValueAsLong(row_old("shohin_suryo"), 0) + ReplaceNullValueAsLong(row("shohin_suryo"), 0))
-                    row_old("shohin_kingaku") = (ReplaceNullValueAsLong(row_old("shohin_kingaku"), 0) + ReplaceNullValueAsLong(row("shohin_kingaku"), 0))
+                    If Not grpMeisai.ContainsKey(strKanri) Then
+                        grpMeisai(strKanri) = strMeisai
+                    End If
+                    If grpMeisai(strKanri) = strMeisai Then
+                        row_old("shohin_suryo") = (ReplaceNullValueAsLong(row_old("shohin_suryo"), 0) + ReplaceNullValueAsLong(row("shohin_suryo"), 0))
+                        row_old("shohin_kingaku") = (ReplaceNullValueAsLong(row_old("shohin_kingaku"), 0) + ReplaceNullValueAsLong(row("shohin_kingaku"), 0))
+                    End If
                 Else
                     ' The kept row is copied into dt only when a new key begins, so all merged
                     ' sums are already in it.
@@ -297,6 +308,8 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                     End If
                     strJuchuNo = strGroupCdition
                     row_old = row
+                    grpMeisai.Clear()
+                    grpMeisai(strKanri) = strMeisai
                 End If
             Next
 

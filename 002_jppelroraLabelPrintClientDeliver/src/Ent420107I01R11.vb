@@ -58,6 +58,9 @@ Public Class Ent420107I01R11
             sbSql.AppendLine("    ,CONVERT(varchar(10), T070DpcPlnTrxHer_3.toroku_ymd, 111) AS toroku_ymd ")
         End If
         sbSql.AppendLine("    ,T070DpcPlnTrxHer_1.haisoyoteidd_ymd ")
+        sbSql.AppendLine("    ,T070DpcPlnTrxHer_1.kanri_no")
+        sbSql.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_no")
+        sbSql.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_eda_no")
         sbSql.AppendLine("    ,T070DpcPlnTrxHer_3.shiwake_no ")
         sbSql.AppendLine("    ,Office1.OBsNme AS haiten_cd")
         sbSql.AppendLine("    ,T070DpcPlnTrxBDw.shohin_cd ")
@@ -243,10 +246,13 @@ Public Class Ent420107I01R11
                 orderby_excep_list = (From c In dt1.Rows Order By ReplaceNullValueAsString(c("group_condition"), String.Empty), ReplaceNullValueAsString(c("shohin_cd"), String.Empty), ReplaceNullValueAsString(c("shohin_nm"), String.Empty), ReplaceNullValueAsString(c("shohin_biko01"), String.Empty) Select c).ToList
 
                 Dim sBreakVal_brk As String = String.Empty
+                Dim grpMeisai As New Dictionary(Of String, String)
                 For Each drow In orderby_excep_list
 
                     sBreakVal_brk = String.Empty
                     sBreakVal_brk = drow("group_condition").ToString & drow("shohin_cd").ToString & drow("shohin_nm").ToString & drow("shohin_biko01").ToString
+                    Dim strKanri As String = drow("kanri_no").ToString
+                    Dim strMeisai As String = drow("meisai_no").ToString + "-" + drow("meisai_eda_no").ToString
 
                     If sBreakVal <> sBreakVal_brk Then
                         'データテーブルを分割する
@@ -255,12 +261,19 @@ Public Class Ent420107I01R11
                         End If
                         sBreakVal = sBreakVal_brk
                         drow_copy = drow
+                        grpMeisai.Clear()
+                        grpMeisai(strKanri) = strMeisai
 
                     Else
                         ' Quantities are summed into the first row of the run, which is still a
                         ' row of dt1. For example, three identical lines of 2, 3 and 5 leave one
                         ' row of 10. Null quantities count as 0.
-                        drow_copy("shohin_suryo") = ReplaceNullValueAsLong(drow_copy("shohin_suryo"), 0) + ReplaceNullValueAsLong(drow("shohin_suryo"), 0)
+                        If Not grpMeisai.ContainsKey(strKanri) Then
+                            grpMeisai(strKanri) = strMeisai
+                        End If
+                        If grpMeisai(strKanri) = strMeisai Then
+                            drow_copy("shohin_suryo") = ReplaceNullValueAsLong(drow_copy("shohin_suryo"), 0) + ReplaceNullValueAsLong(drow("shohin_suryo"), 0)
+                        End If
                     End If
                 Next
 

@@ -305,12 +305,25 @@ Public Class Ent420107I01R12_1
                     ' hidden field can never split one shipment into two groups.
                     Call Me.SetPrintColumn(form, rowSetSuperior)
 
+                    Dim jpCulture As CultureInfo = New CultureInfo("ja-JP")
+                    Dim jpCalendar As JapaneseCalendar = New JapaneseCalendar()
+                    ' With JapaneseCalendar set, "gg" prints the era name and "yy" the year
+                    ' within that era.
+                    jpCulture.DateTimeFormat.Calendar = jpCalendar
+
+                    '出力日(和暦)
+                    If (Not Convert.IsDBNull(rowSetSuperior("sashidashiprint_ymd1"))) Then
+                        ' When the source date is null, sashidashiprint_ymd stays null instead
+                        ' of holding an empty string.
+                        rowSetSuperior("sashidashiprint_ymd") = (DirectCast(rowSetSuperior("sashidashiprint_ymd1"), DateTime)).ToString("ggyy年MM月dd日", jpCulture)
+                    End If
+
                     '納品書情報の初期設定
                     rowSetSuperior("group_condition") = String.Empty
 
                     ' The group key is built from the raw values before the zip and date
-                    ' reformatting below. It includes tsuiseki_no, so each tracking number
-                    ' forms its own group.
+                    ' reformatting below; only the print date is formatted above. It includes
+                    ' tsuiseki_no, so each tracking number forms its own group.
                     rowSetSuperior("group_condition") += Core.ReplaceNullValueAsString(rowSetSuperior("sashidashiprint_ymd"), String.Empty)
                     rowSetSuperior("group_condition") += Core.ReplaceNullValueAsString(rowSetSuperior("lin_shop_nm"), String.Empty)
                     rowSetSuperior("group_condition") += Core.ReplaceNullValueAsString(rowSetSuperior("yubin_sbt"), String.Empty)
@@ -376,20 +389,8 @@ Public Class Ent420107I01R12_1
                         rowSetSuperior("haitatsushitei_ymd") = rowSetSuperior("haitatsushitei_ymd").ToString().Substring(0, 4) + "/" + rowSetSuperior("haitatsushitei_ymd").ToString().Substring(4, 2) + "/" + rowSetSuperior("haitatsushitei_ymd").ToString().Substring(6, 2)
                     End If
 
-                    Dim jpCulture As CultureInfo = New CultureInfo("ja-JP")
-                    Dim jpCalendar As JapaneseCalendar = New JapaneseCalendar()
-                    ' With JapaneseCalendar set, "gg" prints the era name and "yy" the year
-                    ' within that era.
-                    jpCulture.DateTimeFormat.Calendar = jpCalendar
-
                     'システム日付(和暦)
                     rowSetSuperior("systemdate") = (DirectCast(rowSetSuperior("systemdate1"), DateTime)).ToString("ggyy年MM月dd日", jpCulture)
-                    '出力日(和暦)
-                    If (Not Convert.IsDBNull(rowSetSuperior("sashidashiprint_ymd1"))) Then
-                        ' When the source date is null, sashidashiprint_ymd stays null instead
-                        ' of holding an empty string.
-                        rowSetSuperior("sashidashiprint_ymd") = (DirectCast(rowSetSuperior("sashidashiprint_ymd1"), DateTime)).ToString("ggyy年MM月dd日", jpCulture)
-                    End If
 
                     rowSetSuperior("grp_tsuiseki_no") = Core.ReplaceNullValueAsString(rowSetSuperior("tsuiseki_no"), String.Empty)
                 Next

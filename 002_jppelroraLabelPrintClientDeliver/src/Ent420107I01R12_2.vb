@@ -65,6 +65,9 @@ Public Class Ent420107I01R12_2
         retSB.AppendLine("    ,T070DpcPlnTrxHer_1.haisoyoteidd_ymd ")
         retSB.AppendLine("    ,T070DpcPlnTrxHer_1.okyakusama_kanri_no")
         retSB.AppendLine("    ,T070DpcPlnTrxHer_1.tsuiseki_no")
+        retSB.AppendLine("    ,T070DpcPlnTrxHer_1.kanri_no")
+        retSB.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_no")
+        retSB.AppendLine("    ,T070DpcPlnTrxHer_1.meisai_eda_no")
         retSB.AppendLine("    ,T070DpcPlnTrxBDw.shohin_cd ")
         retSB.AppendLine("    ,T070DpcPlnTrxBDw.shohin_nm ")
         retSB.AppendLine("    ,T070DpcPlnTrxBDw.shohin_biko01 ")
@@ -265,6 +268,7 @@ Public Class Ent420107I01R12_2
                                      , Core.ReplaceNullValueAsString(c("shohin_biko01"), String.Empty) _
                                     Select c).ToList()
 
+                Dim grpMeisai As New Dictionary(Of String, String)
                 For Each checkDR As DataRow In itemList
 
                     '商品情報取得
@@ -275,6 +279,8 @@ Public Class Ent420107I01R12_2
                     nowGroupCondition = checkDR("group_condition").ToString() & checkDR("shohin_cd").ToString() & checkDR("shohin_nm").ToString() & checkDR("shohin_biko01").ToString()
                     grp_okyakusama_kanri_no = Core.ReplaceNullValueAsString(checkDR("okyakusama_kanri_no"), String.Empty)
                     grp_tsuiseki_no = Core.ReplaceNullValueAsString(checkDR("tsuiseki_no"), String.Empty)
+                    Dim strKanri As String = checkDR("kanri_no").ToString
+                    Dim strMeisai As String = checkDR("meisai_no").ToString + "-" + checkDR("meisai_eda_no").ToString
 
                     If groupCondition <> nowGroupCondition Then
                         ' A finished group is copied into deleteDT only when the key changes,
@@ -293,11 +299,18 @@ Public Class Ent420107I01R12_2
                         groupDR = checkDR
                         keystring = grp_okyakusama_kanri_no
                         sGroup = grp_tsuiseki_no
+                        grpMeisai.Clear()
+                        grpMeisai(strKanri) = strMeisai
                     Else
                         '条件（グループ）が同じ場合
 
                         '数量を加算
-                        groupDR("shohin_suryo") = Core.ReplaceNullValueAsLong(groupDR("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(checkDR("shohin_suryo"), 0)
+                        If Not grpMeisai.ContainsKey(strKanri) Then
+                            grpMeisai(strKanri) = strMeisai
+                        End If
+                        If grpMeisai(strKanri) = strMeisai Then
+                            groupDR("shohin_suryo") = Core.ReplaceNullValueAsLong(groupDR("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(checkDR("shohin_suryo"), 0)
+                        End If
 
                         ' Contains is a substring test: with "123" already listed, "12" is not
                         ' added. Blank numbers are never added.
