@@ -490,18 +490,17 @@ Partial Public Class Frm420107M28P01V01_F03
 
                 Select Case (ctl)
                     Case "DataDynamics.ActiveReports.TextBox"
-                        ' New Font(String, Single) builds a Regular font, so changing the size
-                        ' keeps only the family name and drops bold, italic and underline on each
+                        ' Only the size changes here. The family and style are copied from the
                         ' control.
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Name, Long.Parse(cmbFontSize.Text))
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Name, Long.Parse(cmbFontSize.Text), CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.TextBox).Font.Style)
 
                     ' Only whole numbers parse. Text such as "10.5" throws FormatException, and
                     ' nothing in this method catches it.
                     Case "DataDynamics.ActiveReports.Label"
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Name, Long.Parse(cmbFontSize.Text))
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Name, Long.Parse(cmbFontSize.Text), CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.Label).Font.Style)
 
                     Case "DataDynamics.ActiveReports.CheckBox"
-                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Name, Long.Parse(cmbFontSize.Text))
+                        CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font = New Font(CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Name, Long.Parse(cmbFontSize.Text), CType(Designer1.Selection.Item(i), DataDynamics.ActiveReports.CheckBox).Font.Style)
 
                 End Select
 

@@ -72,6 +72,7 @@ Partial Public Class Frm420107M28P01V01_F03
 
         '　ポップアップ表示
         ret = subReport1.showSubDialog(retDt)
+        subReport1.Dispose()
 
         'Cancelならば処理を行わない
         If ret <> Windows.Forms.DialogResult.OK Then
