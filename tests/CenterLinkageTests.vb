@@ -157,6 +157,20 @@ Public Class CenterLinkageTests
         Assert.Equal("1", errData("ReturnCD"))
         Assert.Contains("差出日", CStr(errData("ErrorInfo")))
         Assert.Empty(Telegram("01"))
+        ' 範囲の端（本日から 3 日前）は範囲内
+        Sql("UPDATE T070DpcPlnTrxHer_1 SET haisoyoteidd_ymd = :d, hassou_ymd = :d WHERE kanri_no = '202506010001000000000012'", "d", DateTime.Today.AddDays(-3).ToString("yyyyMMdd"))
+        Assert.True(New DENFDReq().CheckDENFD(SendKind.YUPAC_YOYAKU, Rows(Pending("1"), "202506010001000000000012"), errData))
+    End Sub
+
+    <Fact>
+    Public Sub AConvenienceStoreSlipWhoseThirdAddressLineHasNoSpaceIsSent()
+        Shipment(Facility, "202506010001000000000013", "tsuiseki_no=123456789013", "cvs_hanbetsu_cd=2", "cvs_gyosya_cd=510001", "todoke_kokyaku_adr3=見本ビル1階", "kiji1_nm=見本店")
+
+        Assert.Equal(True, Run("ExecuteCenterLinkageAction", "YUPAC_YOYAKU"))
+
+        ' コンビニ名・店舗コード・店舗名（15-2～15-4）は通販業者コード（15-6）の前に並ぶ
+        Dim line = Telegram("01").Single()
+        Assert.Equal({"見本ビル1階", "", ""}, line.Skip(Array.LastIndexOf(line, "510001") - 4).Take(3))
     End Sub
 
     <Fact>

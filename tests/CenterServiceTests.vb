@@ -55,6 +55,9 @@ Public Class CenterServiceTests
         Assert.All({"01", "02", "06"}, Sub(sbt) Assert.StartsWith(today, Value("SELECT before_check_date FROM T070VerInf WHERE com_member_id = 'M0001' AND ver_sbt = :v", "v", sbt)))
         Assert.Single(Received("133406H10I01"))
         Assert.Equal("1000000000-1,1000000500-0", Value("SELECT string_agg(TsuisekiNoFrom || '-' || canter_delete_flg, ',' ORDER BY TsuisekiNoFrom) FROM T070TsuisekiNo WHERE com_member_id = 'M0001'"))
+        ' センターは削除済みの枠を次の確認でも返す。閉じた枠は二度と分割されない
+        Assert.Equal("", Run("VersionCheck"))
+        Assert.Equal("1000000000-1,1000000500-0", Value("SELECT string_agg(TsuisekiNoFrom || '-' || canter_delete_flg, ',' ORDER BY TsuisekiNoFrom) FROM T070TsuisekiNo WHERE com_member_id = 'M0001'"))
     End Sub
 
     <Fact>

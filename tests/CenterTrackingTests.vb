@@ -108,6 +108,11 @@ Public Class CenterTrackingTests
                                                 " ORDER BY login_user_id) FROM T070MemberLinDic WHERE com_member_id = 'M0001'"))
         Assert.Equal(Date.Now.ToString("yyyyMMdd") & "000000," & m_LastVersion,
                      Value("SELECT string_agg(update_ver, ',' ORDER BY ver_sbt) FROM T070VerInf WHERE com_member_id = 'M0001' AND com_pc_id = 'P01' AND ver_sbt IN ('AA', 'AB')"))
+        ' 送信フラグのない利用者も、送れば送信済みになる
+        Sql("INSERT INTO T070MemberLinDic (com_member_id, com_pc_id, login_user_id, apl_stt_ymd, apl_tmt_ymd, login_user_nm, far_mot_cd, siten_ren_kahi_kbn, syu_print_kahi_kbn) VALUES" &
+            " ('M0001', 'P01', 'U003', 20000101, 99991231, '郵便 次郎', 'F001', '0', '0')")
+        Assert.Equal("", Run("LoginInfoSend"))
+        Assert.Equal("1", Value("SELECT Center_send_flg FROM T070MemberLinDic WHERE login_user_id = 'U003'"))
     End Sub
 
     <Fact>

@@ -185,6 +185,20 @@ Public Class LayoutEditorTests
     End Sub
 
     <Fact>
+    Public Sub AnAddedFieldTakesTheNumberAfterTheHighestCustomFieldOfTheLayout()
+        Directory.CreateDirectory(Path.GetDirectoryName(UserFile))
+        File.WriteAllText(UserFile, File.ReadAllText(OrgFile).Replace("<Section Type=""Detail"" Name=""Detail"" Height=""4680"">",
+            "<Section Type=""Detail"" Name=""Detail"" Height=""4680""><Control Type=""AR.Field"" Name=""custom_002"" DataField=""goirai_kokyaku1_nm"" Text=""ご依頼主名"" Left=""360"" Top=""3600"" Width=""1800"" Height=""288"" />"))
+        Using s02 = Mode("rdoComplexEdit"), form = Open("1100101", "edit")
+            Dim answers = AddField("kiji1_nm")
+            Menu(form, "項目追加")
+            Array.ForEach(answers, Sub(a) a.Dispose())
+            Menu(form, "レイアウトの保存")
+        End Using
+        Assert.Equal({"custom_002=goirai_kokyaku1_nm", "custom_003=kiji1_nm"}, Controls(UserFile).Where(Function(c) c.StartsWith("custom_")).OrderBy(Function(c) c))
+    End Sub
+
+    <Fact>
     Public Sub DetailedSaveKeepsThePreviousUserLayoutAsBackupAndLoadsUserBeforeGroupBeforeStandard()
         Dim group = Path.Combine(MemberFolder, "GROUP", "G01", "1100101.rpx")
         Directory.CreateDirectory(Path.GetDirectoryName(group))
@@ -209,6 +223,28 @@ Public Class LayoutEditorTests
         Assert.Equal("ユーザーの様式", loaded)
         Assert.Contains("ユーザーの様式", File.ReadAllText(UserFile & ".backup"))
         Assert.Contains("変更後", File.ReadAllText(UserFile))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheSaveAskedOnClosingKeepsTheEditorOpenWithItsEdits()
+        Sql("INSERT INTO T070SepDefLdgShtMstHer VALUES ('M0001', '1100101', 1, 0, 'ゆうパック（元払）', '1100101.rpx', '2', 3)")
+        Directory.CreateDirectory(Path.GetDirectoryName(UserFile))
+        File.Copy(OrgFile, UserFile)
+        Using s02 = Mode("rdoComplexEdit"), form = Open("1100101", "edit")
+            Dim designer = Find(Of DataDynamics.ActiveReports.Design.Designer)(form, "Designer1")
+            designer.Report.Sections(1).Controls(2).Text = "変更後"
+            ' 保存して終了する → 詳細編集の確認をキャンセル
+            Using boxes As New MessageBoxes(DialogResult.Yes, DialogResult.Cancel)
+                form.Close()
+                Assert.Equal(2, boxes.Shown.Count)
+            End Using
+            Assert.True(form.Visible)
+            Assert.Equal("変更後", designer.Report.Sections(1).Controls(2).Text)
+            Using boxes As New MessageBoxes(DialogResult.No)
+                form.Close()
+            End Using
+        End Using
+        Assert.DoesNotContain("変更後", File.ReadAllText(UserFile))
     End Sub
 
     <Fact>

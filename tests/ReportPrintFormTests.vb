@@ -99,12 +99,35 @@ Public Class ReportPrintFormTests
 
     ''' <summary>プレビュー画面の頁ごとの文字（帳票の Document の頁の項目）。</summary>
     Private Shared Function PreviewPages(preview As FrmPrintPreview) As List(Of String)
+        Return PreviewItems(preview, "Text").Select(Function(p) String.Join(" ", p.Cast(Of String)())).ToList()
+    End Function
+
+    ''' <summary>プレビュー画面の頁ごとの、項目の field の値。</summary>
+    Private Shared Function PreviewItems(preview As FrmPrintPreview, field As String) As List(Of Object())
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Dim control = CType(GetType(FrmPrintPreview).GetField("m_Preview", flags).GetValue(preview), PrintPreviewControl)
         Dim document = control.Document.GetType().GetField("m_Document", flags).GetValue(control.Document)
         Dim pages = CType(document.GetType().GetField("Pages", flags).GetValue(document), IEnumerable)
-        Return pages.Cast(Of IEnumerable)().Select(Function(p) String.Join(" ", p.Cast(Of Object)().Select(Function(i) CStr(i.GetType().GetField("Text", flags).GetValue(i))))).ToList()
+        Return pages.Cast(Of IEnumerable)().Select(Function(p) p.Cast(Of Object)().Select(Function(i) i.GetType().GetField(field, flags).GetValue(i)).ToArray()).ToList()
     End Function
+
+    <Fact>
+    Public Sub TheStoredPrinterPrintsWithItsStoredMargins()
+        Dim top = Function()
+                      Using form = Open()
+                          SelectReport(form, "420107I01R04")
+                          Assert.Empty(Press(form, "btnPreview"))
+                          Dim preview = Application.OpenForms.OfType(Of FrmPrintPreview)().Single()
+                          Dim result = PreviewItems(preview, "Bounds")(0).Min(Function(b) CType(b, RectangleF).Top)
+                          preview.Close()
+                          Return result
+                      End Using
+                  End Function
+        Dim withoutMargin = top()
+        Sql("UPDATE T070MstPrintrStg SET yohaku_top = 20 WHERE comprint_no = '420107I01R04'")
+        ' 余白 20 は 2 cm
+        Assert.Equal(2 / 2.54, top() - withoutMargin, 3)
+    End Sub
 
     <Fact>
     Public Sub PrintGoesToTheStoredPrinterAndShowsTheShipmentsFields()
@@ -157,6 +180,11 @@ Public Class ReportPrintFormTests
         For Each field In {"1111-2222-3333", "大阪 花子", "規格外"}
             Assert.Contains(field, text)
         Next
+        ' 並べ替えの指定がなくても印刷する
+        sort.Rows.Clear()
+        before = Pdfs()
+        LabelReportRepository.Print420107I01R07("M0001   -007", condition, sort, tsuiseki)
+        Assert.Contains("大阪 花子", NewPdfText(before, "-007-1234"))
     End Sub
 
     <Fact>
@@ -228,6 +256,14 @@ Public Class ReportPrintFormTests
             SelectReport(form, "420107I01R12_1")
             Dim lines = New Ent420107I01R12_1().GetData(form).Rows.Cast(Of DataRow)().Select(Function(r) r("kanri_no") & " " & r("shohin_cd") & " " & r("shohin_suryo") & " " & r("rownum")).ToArray()
             Assert.Equal({"RP0000000001 A-100 7 1", "RP0000000001 B-200 1 2", "RP0000000002 C-300 3 1"}, lines)
+        End Using
+        ' 明細が 2 行ある出荷でも、商品の数量は 1 回だけ数える
+        Sql("CREATE TEMP TABLE h1 AS SELECT * FROM T070DpcPlnTrxHer_1 WHERE kanri_no = 'RP0000000001'; UPDATE h1 SET meisai_no = 2; INSERT INTO T070DpcPlnTrxHer_1 SELECT * FROM h1;" &
+            " CREATE TEMP TABLE h2 AS SELECT * FROM T070DpcPlnTrxHer_2 WHERE kanri_no = 'RP0000000001'; UPDATE h2 SET meisai_no = 2; INSERT INTO T070DpcPlnTrxHer_2 SELECT * FROM h2;" &
+            " CREATE TEMP TABLE h3 AS SELECT * FROM T070DpcPlnTrxHer_3 WHERE kanri_no = 'RP0000000001'; UPDATE h3 SET meisai_no = 2; INSERT INTO T070DpcPlnTrxHer_3 SELECT * FROM h3; DROP TABLE h1, h2, h3")
+        Using form = Open()
+            SelectReport(form, "420107I01R12_1")
+            Assert.Equal({"A-100 7", "B-200 1", "C-300 3"}, New Ent420107I01R12_1().GetData(form).Rows.Cast(Of DataRow)().Select(Function(r) r("shohin_cd") & " " & r("shohin_suryo")).ToArray())
         End Using
     End Sub
 
