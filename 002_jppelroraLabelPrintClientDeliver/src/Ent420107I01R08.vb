@@ -226,8 +226,8 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                 strGroupCdition &= row.Item("tax_rate_kbn").ToString
                 Dim cf_Roop_Row As DataRow = Nothing
                 Dim cf_New As String = String.Empty
-                Dim ButUnSH As Boolean = False
-                Dim KQKQ As Boolean = False
+                Dim hassouYmdDiffers As Boolean = False
+                Dim haitatsushiteiYmdDiffers As Boolean = False
                 ' Scans every row of the same shipment, and blanks this row's ship date or
                 ' delivery date if any other row has a different one. Earlier rows were
                 ' already blanked in place, and a blank still differs from a real date. So
@@ -256,28 +256,28 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                     If strGroupCdition1 = cf_New Then
                         ' ToString makes a DBNull and an empty string compare equal.
                         If Not cf_Roop_Row("hassou_ymd").ToString = row("hassou_ymd").ToString Then
-                            ButUnSH = True
+                            hassouYmdDiffers = True
                         End If
 
                         If Not cf_Roop_Row("haitatsushitei_ymd").ToString = row("haitatsushitei_ymd").ToString Then
-                            KQKQ = True
+                            haitatsushiteiYmdDiffers = True
                         End If
 
                         ' Once both dates are known to differ, the rest of the scan cannot
                         ' change the outcome.
-                        If ButUnSH = True Then
-                            If KQKQ = True Then
+                        If hassouYmdDiffers = True Then
+                            If haitatsushiteiYmdDiffers = True Then
                                 Exit For
                             End If
                         End If
                     End If
                 Next
 
-                If ButUnSH = True Then
+                If hassouYmdDiffers = True Then
                     row("hassou_ymd") = ""
                 End If
 
-                If KQKQ = True Then
+                If haitatsushiteiYmdDiffers = True Then
                     row("haitatsushitei_ymd") = ""
                 End If
 
