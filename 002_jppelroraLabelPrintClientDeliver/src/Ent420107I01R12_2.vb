@@ -338,7 +338,7 @@ Public Class Ent420107I01R12_2
                     If groupCondition <> checkDR("group_condition").ToString() Then
                         '条件（グループ）が異なる場合
                         rowNum = 1
-                        groupCondition = CType(checkDR("group_condition").ToString(), String)
+                        groupCondition = checkDR("group_condition").ToString()
                     Else
                         '条件（グループ）が同じ場合
                         '連番をカウントアップ

@@ -437,7 +437,7 @@ Partial Public Class Frm420107M28P01V01_F03
         jobPrintNM = String.Empty
         ' Keeps the trimmed part of report_file_nm before the first dot. For example,
         ' "label01.rpx" gives "label01", and a name with more dots keeps only its first segment.
-        jobPrintNM = Trim(CType(_selectRowData("report_file_nm").ToString(), String).Split(".")(0))
+        jobPrintNM = Trim(_selectRowData("report_file_nm").ToString().Split(".")(0))
 
         ' The template name is used only when its .rpx file exists at the path from GetFilePath.
         ' Otherwise reprintName stays empty.
