@@ -115,7 +115,7 @@ Partial Public Class DENFDReq
             ' With LineMode 0 the request is posted first and its response is read in the same
             ' run. Otherwise the response of the previous run is read before the new request
             ' file is built.
-            If Me.LineMode = 0 Then
+            If Me.LineMode = c_MODE_ONLINE Then
                 '＊＊＊ ネットワーク接続確認 ＊＊＊
                 If Not GetIsNetworkAvailable() Then
                     _ErrFaise = IF_ERROR_01
@@ -249,7 +249,7 @@ Partial Public Class DENFDReq
         CreateReqXmlData(zipFileName, ufLng)
 
         'オンライン直接連携の場合
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'ファイルアップロード
             SetUploadZip(c_InterfaceCategory)
         End If
@@ -267,7 +267,7 @@ Partial Public Class DENFDReq
         If m_ExecMode = REQUEST_ONLY Then Exit Sub
 
         'オンライン直接連携で前回処理分ﾚｽﾎﾟﾝｽを取得
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             ' If nothing could be downloaded, there is no response to process in this run.
             If Not SetDownloadFile(c_InterfaceCategory) Then Exit Sub
         End If
@@ -276,7 +276,7 @@ Partial Public Class DENFDReq
 
         If Not OpenResXml(c_ResponceNode, resXml) Then
             '失敗の場合
-            If Me.LineMode = 1 Then
+            If Me.LineMode = c_MODE_OFFLINE Then
                 ' The whole download folder is removed recursively when the response XML
                 ' cannot be opened.
                 Directory.Delete(DownloadFolder, True)
@@ -285,7 +285,7 @@ Partial Public Class DENFDReq
         End If
 
         'オンライン直接連携の場合
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'ダウンロードファイル消去
             File.Delete(Path.Combine(DownloadFolderBase, resZipFile))
         End If

@@ -38,7 +38,7 @@ Public Class PCHanbetsuCDNewReq
             ' goes into the request XML. An argument shorter than two characters throws, and
             ' Request returns False.
             Me._Password = Password.Substring(2)
-            If Me.LineMode = 0 Then
+            If Me.LineMode = c_MODE_ONLINE Then
                 'オンライン接続
 
                 'ネットワーク判定
@@ -119,7 +119,7 @@ Public Class PCHanbetsuCDNewReq
 
         'リクエストXMLを作成
         Me.CreateReqXmlData(Password)
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'アップロードファイルのZip圧縮
             Me.SetUploadZip(c_InterfaceCategory)
         End If
@@ -140,7 +140,7 @@ Public Class PCHanbetsuCDNewReq
             Exit Sub
         End If
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             If SetDownloadFile(c_InterfaceCategory) = False Then
                 Exit Sub
             End If
@@ -149,13 +149,13 @@ Public Class PCHanbetsuCDNewReq
         ' If the response cannot be opened, the whole download folder is deleted. On success only
         ' the response zip is removed.
         If Me.OpenResXml(c_ResponceNode, resXml) = False Then
-            If Me.LineMode = 1 Then
+            If Me.LineMode = c_MODE_OFFLINE Then
                 System.IO.Directory.Delete(Me.DownloadFolder, True)
             End If
             Exit Sub
         End If
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             System.IO.File.Delete(IO.Path.Combine(Me.DownloadFolderBase, Me.resZipFile))
         End If
         Me.UpdateCenterLog(resXml, c_InterfaceCategory)

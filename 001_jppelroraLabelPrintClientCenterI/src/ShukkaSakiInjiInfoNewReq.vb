@@ -55,7 +55,7 @@ Public Class ShukkaSakiInjiInfoNewReq
 
             ' LineMode 0 posts and then reads the response, with retries. Any other mode
             ' handles the response before preparing the request.
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 ''# ネットワーク接続可能チェック
                 If GetIsNetworkAvailable() = False Then
                     _ErrFaise = IF_ERROR_01
@@ -223,7 +223,7 @@ Public Class ShukkaSakiInjiInfoNewReq
         reqAttFile = sZipFileName
         CreateReqXmlData(sendData, sZipFileName, lZipFileByte)
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             SetUploadZip(c_InterfaceCategory)
         End If
     End Sub
@@ -244,7 +244,7 @@ Public Class ShukkaSakiInjiInfoNewReq
         If m_ExecMode = REQUEST_ONLY Then Exit Sub
 
         ''#添付ファイルの格納先を取得します
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             If SetDownloadFile(c_InterfaceCategory) = False Then
                 Exit Sub
             End If
@@ -253,7 +253,7 @@ Public Class ShukkaSakiInjiInfoNewReq
         ''# 応答XML取得
         resXml = New XmlDocument
         If OpenResXml(c_ResponceNode, resXml) = False Then
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 ' If no response XML could be opened, the whole download folder is removed
                 ' recursively.
                 Directory.Delete(DownloadFolder, True)
@@ -262,7 +262,7 @@ Public Class ShukkaSakiInjiInfoNewReq
         End If
 
         ' The received zip is deleted only after the response XML opened.
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ''# zipファイル削除
             File.Delete(IO.Path.Combine(DownloadFolderBase, resZipFile))
         End If

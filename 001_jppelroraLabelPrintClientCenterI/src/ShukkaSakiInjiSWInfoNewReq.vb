@@ -42,7 +42,7 @@ Public Class ShukkaSakiInjiSWInfoNewReq
             ''# 初期処理
             SetRequestInit()
 
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 ''# ネットワーク接続可能チェック
                 If GetIsNetworkAvailable() = False Then
                     _ErrFaise = IF_ERROR_01
@@ -108,7 +108,7 @@ Public Class ShukkaSakiInjiSWInfoNewReq
         CreateReqXmlData(sendData)
 
         ''#履歴サーバなしの場合
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             SetUploadZip(c_InterfaceCategory)
         End If
 
@@ -128,7 +128,7 @@ Public Class ShukkaSakiInjiSWInfoNewReq
         If m_ExecMode = REQUEST_ONLY Then Exit Sub
 
         ''#添付ファイルの格納先を取得します
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             If SetDownloadFile(c_InterfaceCategory) = False Then
                 Exit Sub
             End If
@@ -137,14 +137,14 @@ Public Class ShukkaSakiInjiSWInfoNewReq
         ''# 応答XML取得
         resXml = New XmlDocument
         If OpenResXml(c_ResponceNode, resXml) = False Then
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 Directory.Delete(DownloadFolder, True)
             End If
             ''# 次の処理の前処理
             Exit Sub
         End If
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ''# zipファイル削除
             File.Delete(IO.Path.Combine(DownloadFolderBase, resZipFile))
         End If

@@ -50,7 +50,7 @@ Public Class SoftMemberReq
             InterfaceKbn = CenterInterface.BaseRequest.IFKBN_133406H30I03
             Call SetRequestInit()
 
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 ' オフラインモード＝0 の時は以下を通る
                 '「LAN」接続可否の確認
                 If Not (GetIsNetworkAvailable()) Then
@@ -229,7 +229,7 @@ Public Class SoftMemberReq
         Call CreateReqXmlData(sZipFile, lZipFileByte)
 
         '添付ファイルのzip化、ハッシュ化、暗号化と送信用添付ファイルパスの取得
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ' Only LineMode 1 prepares the upload attachment; other modes stop after writing
             ' the zip and the request XML.
             Call SetUploadZip(c_InterfaceCategory)
@@ -257,7 +257,7 @@ Public Class SoftMemberReq
         End If
 
         'オンラインモードの場合、添付ファイルを解凍し、応答XMLを取得する
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ' A failed download ends handling with no log update and no database change.
             If Not SetDownloadFile(c_InterfaceCategory) Then
                 Exit Sub
@@ -267,14 +267,14 @@ Public Class SoftMemberReq
         '受信用Xmlをクラスに読み込む
         If OpenResXml(c_ResponceNode, doc) = False Then
             'Xml読込エラーは致命的なエラーとして処理終了
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 'ダウンロードした添付ファイルを削除する
                 System.IO.Directory.Delete(DownloadFolder, True)
             End If
             Exit Sub
         End If
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             'ダウンロードしたZIPファイルを削除する
             System.IO.File.Delete(System.IO.Path.Combine(DownloadFolderBase, resZipFile))
         End If
@@ -293,7 +293,7 @@ Public Class SoftMemberReq
         Call CheckAdBannerAnnounce(doc)
 
         ' In every mode the send flag is set only when _ReturnCD equals IF_ERROR_NONE.
-        If LineMode = 1 AndAlso _ReturnCD = BaseRequest.IF_ERROR_NONE Then
+        If LineMode = c_MODE_OFFLINE AndAlso _ReturnCD = BaseRequest.IF_ERROR_NONE Then
             Call UpdateMemberLinDic()
         ElseIf _ReturnCD = BaseRequest.IF_ERROR_NONE Then
             Call UpdateMemberLinDic()

@@ -48,7 +48,7 @@ Public Class SoftwareReq
                 Return False
             End If
 
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 ' オフラインモード＝0 の時は以下を通る
                 '「LAN」接続可否の確認
                 If Not (GetIsNetworkAvailable()) Then
@@ -158,7 +158,7 @@ Public Class SoftwareReq
         Call CreateReqXmlData(sZipFile, lZipFileByte)
 
         '添付ファイルのzip化、ハッシュ化、暗号化と送信用添付ファイルパスの取得
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             Call SetUploadZip(c_InterfaceCategory)
         End If
 
@@ -184,7 +184,7 @@ Public Class SoftwareReq
 
 
         'オンラインモードの場合、添付ファイルを解凍し、応答XMLを取得する
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             If Not SetDownloadFile(c_InterfaceCategory) Then
                 Exit Sub
             End If
@@ -193,14 +193,14 @@ Public Class SoftwareReq
         '受信用Xmlをクラスに読み込む
         If OpenResXml(c_ResponceNode, doc) = False Then
             'Xml読込エラーは致命的なエラーとして処理終了
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 'ダウンロードした添付ファイルを削除する
                 System.IO.Directory.Delete(DownloadFolder, True)
             End If
             Exit Sub
         End If
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             'ダウンロードしたZIPファイルを削除する
             System.IO.File.Delete(System.IO.Path.Combine(DownloadFolderBase, resZipFile))
         End If

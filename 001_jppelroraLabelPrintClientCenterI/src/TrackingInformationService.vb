@@ -29,7 +29,7 @@ Public Class TrackingInformationService
             Me.SetRequestInit()
 
             'リクエスト
-            If Me.LineMode = 0 Then
+            If Me.LineMode = c_MODE_ONLINE Then
                 'ネットワークの状態をチェック
                 If Me.GetIsNetworkAvailable() = False Then
                     Me._ErrFaise = Me.IF_ERROR_01
@@ -92,7 +92,7 @@ Public Class TrackingInformationService
         '送信データ作成
         CreateReqXmlData(sendData)
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'アップロードファイルの作成(USB・SDカード時)
             Me.SetUploadZip(c_InterfaceCategory)
         End If
@@ -129,7 +129,7 @@ Public Class TrackingInformationService
             Exit Sub
         End If
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'ダウンロードファイルの読み込み(USB・SDカード時)
             If (SetDownloadFile(c_InterfaceCategory) = False) Then
                 Exit Sub
@@ -141,7 +141,7 @@ Public Class TrackingInformationService
         If TrackingOpenResXml(c_ResponceNode, xmlDoc) = False Then
             ' In removable-media mode, a reply that fails to open or has the wrong root removes
             ' the whole download folder.
-            If Me.LineMode = 1 Then
+            If Me.LineMode = c_MODE_OFFLINE Then
                 'ディレクトリの削除(USB・SDカード時)
                 System.IO.Directory.Delete(Me.DownloadFolder, True)
             End If
@@ -149,7 +149,7 @@ Public Class TrackingInformationService
         End If
 
         'ダウンロードデータの削除
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             ' The zip is removed only after the XML has opened with the expected root.
             System.IO.File.Delete(System.IO.Path.Combine(Me.DownloadFolderBase, resZipFile))
         End If

@@ -26,7 +26,7 @@ Public Class TsuisekiInfoStatusNewReq
             Me.SetRequestInit()
 
             'リクエスト
-            If Me.LineMode = 0 Then
+            If Me.LineMode = c_MODE_ONLINE Then
                 'ネットワークの状態をチェック
                 If Me.GetIsNetworkAvailable() = False Then
                     Me._ErrFaise = Me.IF_ERROR_01
@@ -91,7 +91,7 @@ Public Class TsuisekiInfoStatusNewReq
         '送信データ作成
         CreateReqXmlData(rangeDateFrom)
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'アップロードファイルの作成(USB・SDカード時)
             Me.SetUploadZip(c_InterfaceCategory)
         End If
@@ -107,7 +107,7 @@ Public Class TsuisekiInfoStatusNewReq
             Exit Sub
         End If
 
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             'ダウンロードファイルの読み込み(USB・SDカード時)
             If (SetDownloadFile(c_InterfaceCategory) = False) Then
                 Exit Sub
@@ -119,7 +119,7 @@ Public Class TsuisekiInfoStatusNewReq
         '受信データ以外が受信された場合、読み込み処理を中止
         If OpenResXml(c_ResponceNode, xmlDoc) = False Then
             ' A reply that fails to open or has the wrong root removes the whole download folder.
-            If Me.LineMode = 1 Then
+            If Me.LineMode = c_MODE_OFFLINE Then
                 'ディレクトリの削除(USB・SDカード時)
                 System.IO.Directory.Delete(Me.DownloadFolder, True)
             End If
@@ -127,7 +127,7 @@ Public Class TsuisekiInfoStatusNewReq
         End If
 
         'ダウンロードデータの削除
-        If Me.LineMode = 1 Then
+        If Me.LineMode = c_MODE_OFFLINE Then
             System.IO.File.Delete(System.IO.Path.Combine(Me.DownloadFolderBase, resZipFile))
         End If
 

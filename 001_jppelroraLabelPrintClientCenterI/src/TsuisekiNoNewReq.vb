@@ -109,7 +109,7 @@ Public Class TsuisekiNoNewReq
             SetRequestInit()
 
             ' LineMode 0 sends online; any other value works through zip files.
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
 
                 '-----------------
                 '電文送信
@@ -183,7 +183,7 @@ Public Class TsuisekiNoNewReq
         If m_ExecMode = RESPONSE_ONLY Then
         Else
             CreateReqXmlData(sendData)
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 'ZIP圧縮
                 SetUploadZip(c_InterfaceCategory)
 
@@ -206,7 +206,7 @@ Public Class TsuisekiNoNewReq
         If m_ExecMode = REQUEST_ONLY Then
         Else
             '応答処理
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 If SetDownloadFile(c_InterfaceCategory) = False Then
                     Return
                 End If
@@ -216,14 +216,14 @@ Public Class TsuisekiNoNewReq
             If OpenResXml(c_ResponceNode, m_resXmlDoc) = False Then
                 ' After an unreadable response, the whole download folder is deleted
                 ' recursively; after a readable one, only the zip file is removed.
-                If LineMode = 1 Then
+                If LineMode = c_MODE_OFFLINE Then
                     '後処理   
                     System.IO.Directory.Delete(DownloadFolder, True)
                 End If
                 Return
             Else
 
-                If LineMode = 1 Then
+                If LineMode = c_MODE_OFFLINE Then
                     '応答ファイル削除
                     Dim filePath As String = System.IO.Path.Combine(DownloadFolderBase, resZipFile)
                     System.IO.File.Delete(filePath)

@@ -32,7 +32,7 @@ Public Class TsuisekiNoOverlapCheckReq
             ' LineMode 0 is the online path. In the offline path GetResponce runs before
             ' SetRequest, so the response package from an earlier exchange is read before the new
             ' request file is written.
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 If Not GetIsNetworkAvailable() Then
                     Me._ErrFaise = Me.IF_ERROR_01
                     errData = SetErrMsg(c_InterfaceCategory)
@@ -100,7 +100,7 @@ Public Class TsuisekiNoOverlapCheckReq
 
         Me.CreateReqXmlData(sendData)
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ' Offline only: the request XML is packed for file exchange instead of being posted.
             SetUploadZip(c_InterfaceCategory)
         End If
@@ -119,7 +119,7 @@ Public Class TsuisekiNoOverlapCheckReq
         End If
 
         '応答ファイルチェック
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ' No response package is available yet, so there is nothing to parse.
             If Not SetDownloadFile(c_InterfaceCategory) Then
                 Return
@@ -130,14 +130,14 @@ Public Class TsuisekiNoOverlapCheckReq
         If Not Me.OpenResXml(c_ResponceNode, xmlDoc) Then
             ' When the response cannot be opened, the whole working download folder is removed
             ' recursively.
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 ' 作業用ダウンロードフォルダを削除する。
                 Directory.Delete(DownloadFolder, True)
             End If
             Return
         End If
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             ' The response zip is removed once its XML is open, so the same package is not read
             ' again.
             File.Delete(System.IO.Path.Combine(DownloadFolderBase, resZipFile))

@@ -43,7 +43,7 @@ Public Class VersionInfoNewReq
             SetRequestInit()
 
             '共通部の生成(XML要求データ生成)
-            If LineMode = 0 Then
+            If LineMode = c_MODE_ONLINE Then
                 '常時回線
 
                 'ネットワーク使用可能な状態かどうかをチェック
@@ -136,7 +136,7 @@ Public Class VersionInfoNewReq
         '要求XMLデータ作成
         CreateReqXmlData(dtAd, dtAnnounce, dtClientSoft, dt3, dt_del)
 
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             '時限回線
 
             'アップ用zipファイル作成後、アップ処理
@@ -171,7 +171,7 @@ Public Class VersionInfoNewReq
         End If
 
         'ダウンロードファイルのセット
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             '時限回線
 
             'ダウンロードファイルの圧縮を解凍とダウンロードフォルダへの移動処理
@@ -187,7 +187,7 @@ Public Class VersionInfoNewReq
         If OpenResXml(c_ResponceNode, xmlDoc) = False Then
 
             'ダウンロードファイルの削除
-            If LineMode = 1 Then
+            If LineMode = c_MODE_OFFLINE Then
                 '時限回線
                 Directory.Delete(DownloadFolder, True)
             End If
@@ -196,7 +196,7 @@ Public Class VersionInfoNewReq
         End If
 
         'ダウンロードファイルの削除
-        If LineMode = 1 Then
+        If LineMode = c_MODE_OFFLINE Then
             '時限回線
             File.Delete(IO.Path.Combine(DownloadFolderBase, resZipFile))
         End If
