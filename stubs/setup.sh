@@ -27,7 +27,7 @@ if [ -z "$(su postgres -c "psql -tAc \"SELECT 1 FROM pg_database WHERE datname =
 fi
 load() { PGPASSWORD=$role PGOPTIONS='-c client_min_messages=warning' psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U $role -d $db -f "$1" >/dev/null; }
 load "$root/stubs/Byd.Connection/access_dialect.sql"
-database="$root/008_jppelroraLabelPrintClientZ01I01V/src/Database"
+database="$root/Z01I01V01/Database"
 for f in "$database"/Tables/*.sql "$database"/Seed/*.sql; do load "$f"; done
 echo "PostgreSQL: database $db ready on 127.0.0.1:5432"
 

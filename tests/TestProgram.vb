@@ -16,9 +16,9 @@ Public Module TestProgram
         mono_runtime_set_main_args(1, {Path.Combine(AppDir, "LabelPrintClient.exe")})
     End Sub
 
-    ''' <summary>共通ライブラリのソース（008_…\src）の下のファイル</summary>
+    ''' <summary>共通ライブラリのソース（Z01I01V01\）の下のファイル</summary>
     Public Function LibraryFile(ParamArray parts As String()) As String
-        Return Path.Combine({AppDir, "..", "..", "..", "..", "008_jppelroraLabelPrintClientZ01I01V", "src"}.Concat(parts).ToArray())
+        Return Path.Combine({AppDir, "..", "..", "..", "..", "Z01I01V01"}.Concat(parts).ToArray())
     End Function
 
     ''' <summary>起動処理が作った画面を表示する。</summary>
