@@ -293,10 +293,7 @@ Public Class Ent420107I01R08 : Inherits EntReportDataBase
                     ' Quantity and amount are added into the kept row; unit price needs no
                     ' update because it is part of the key. Two rows of one item at 500, with
                     ' quantities 2 and 1, become one row with quantity 3 and amount 1500.
-                    If Not grpMeisai.ContainsKey(strKanri) Then
-                        grpMeisai(strKanri) = strMeisai
-                    End If
-                    If grpMeisai(strKanri) = strMeisai Then
+                    If IsFirstHeaderRow(grpMeisai, strKanri, strMeisai) Then
                         row_old("shohin_suryo") = (ReplaceNullValueAsLong(row_old("shohin_suryo"), 0) + ReplaceNullValueAsLong(row("shohin_suryo"), 0))
                         row_old("shohin_kingaku") = (ReplaceNullValueAsLong(row_old("shohin_kingaku"), 0) + ReplaceNullValueAsLong(row("shohin_kingaku"), 0))
                     End If

@@ -268,10 +268,7 @@ Public Class Ent420107I01R11
                         ' Quantities are summed into the first row of the run, which is still a
                         ' row of dt1. For example, three identical lines of 2, 3 and 5 leave one
                         ' row of 10. Null quantities count as 0.
-                        If Not grpMeisai.ContainsKey(strKanri) Then
-                            grpMeisai(strKanri) = strMeisai
-                        End If
-                        If grpMeisai(strKanri) = strMeisai Then
+                        If IsFirstHeaderRow(grpMeisai, strKanri, strMeisai) Then
                             drow_copy("shohin_suryo") = ReplaceNullValueAsLong(drow_copy("shohin_suryo"), 0) + ReplaceNullValueAsLong(drow("shohin_suryo"), 0)
                         End If
                     End If

@@ -433,10 +433,7 @@ Public Class Ent420107I01R12_1
                     Else
 
                         '納品書のMAX項目以外は初回の項目をMAX項目に加算していく
-                        If Not grpMeisai.ContainsKey(strKanri) Then
-                            grpMeisai(strKanri) = strMeisai
-                        End If
-                        If grpMeisai(strKanri) = strMeisai Then
+                        If IsFirstHeaderRow(grpMeisai, strKanri, strMeisai) Then
                             rowResultSave("shohin_suryo") = Core.ReplaceNullValueAsLong(rowResultSave("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(rowsGrp("shohin_suryo"), 0)
                         End If
 

@@ -305,10 +305,7 @@ Public Class Ent420107I01R12_2
                         '条件（グループ）が同じ場合
 
                         '数量を加算
-                        If Not grpMeisai.ContainsKey(strKanri) Then
-                            grpMeisai(strKanri) = strMeisai
-                        End If
-                        If grpMeisai(strKanri) = strMeisai Then
+                        If IsFirstHeaderRow(grpMeisai, strKanri, strMeisai) Then
                             groupDR("shohin_suryo") = Core.ReplaceNullValueAsLong(groupDR("shohin_suryo"), 0) + Core.ReplaceNullValueAsLong(checkDR("shohin_suryo"), 0)
                         End If
 

@@ -19,6 +19,18 @@ Public Class EntReportDataBase
     End Function
 
     ''' <summary>
+    ''' Items are joined to a shipment on kanri_no alone, so every header row of the shipment
+    ''' (meisai_no, meisai_eda_no) carries all of its items. A merged line counts an item only
+    ''' from the first header row it meets of each shipment; pieces keeps that row per kanri_no.
+    ''' </summary>
+    Protected Shared Function IsFirstHeaderRow(ByVal pieces As Dictionary(Of String, String), ByVal kanriNo As String, ByVal meisai As String) As Boolean
+        If Not pieces.ContainsKey(kanriNo) Then
+            pieces(kanriNo) = meisai
+        End If
+        Return pieces(kanriNo) = meisai
+    End Function
+
+    ''' <summary>
     ''' 管理NO抽出範囲のSQL取得
     ''' </summary>
     Public Overridable Function GetKANRI_NOConditions(ByVal lstKANRI_NO As List(Of String), Optional ByVal argTableName As String = "T070DpcPlnTrxHer_1") As String
