@@ -602,15 +602,7 @@ Public Class BaseRequest
                     resstate.ErrorException = wex
                     res = resstate
                 Else
-                    Dim tp As New RestSharp.RestResponse
-                    Dim hRes As HttpWebResponse = TryCast(wex.Response, HttpWebResponse)
-                    If Not hRes Is Nothing Then
-                        tp.StatusCode = hRes.StatusCode
-                        tp.StatusDescription = hRes.StatusDescription
-                    End If
-                    tp.ErrorMessage = wex.Message
-                    tp.ErrorException = wex
-                    res = tp
+                    res = ResponseOf(wex)
                 End If
                 If wex.Status = System.Net.WebExceptionStatus.Timeout Then
                     _ErrFaise = IF_ERROR_TIMEOUT
@@ -828,6 +820,19 @@ Public Class BaseRequest
         Else
             Return False
         End If
+    End Function
+
+    ''' <summary>The status of the HTTP response a WebException carries, with the exception as the error.</summary>
+    Protected Shared Function ResponseOf(ByVal wex As WebException) As RestResponse
+        Dim res As New RestResponse
+        Dim hRes As HttpWebResponse = TryCast(wex.Response, HttpWebResponse)
+        If Not hRes Is Nothing Then
+            res.StatusCode = hRes.StatusCode
+            res.StatusDescription = hRes.StatusDescription
+        End If
+        res.ErrorMessage = wex.Message
+        res.ErrorException = wex
+        Return res
     End Function
 
     Private Function GetParam(ByVal Key As String, ByVal Value As String) As String

@@ -291,16 +291,7 @@ Public Class TrackingInformationService
                     webres = cRes
                 Else
                     'HTTPステータスコードの取得
-                    Dim cRes As New RestResponse
-                    Dim hRes As HttpWebResponse = TryCast(ex.Response, HttpWebResponse)
-                    If Not hRes Is Nothing Then
-                        cRes.StatusCode = hRes.StatusCode
-                        cRes.StatusDescription = hRes.StatusDescription
-                    End If
-                    cRes.ErrorMessage = ex.Message
-                    cRes.ErrorException = ex
-
-                    webres = cRes
+                    webres = ResponseOf(ex)
                 End If
                 'WebExceptionの詳細
                 If ex.Status = System.Net.WebExceptionStatus.Timeout Then
