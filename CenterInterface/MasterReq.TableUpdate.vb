@@ -138,8 +138,9 @@ Partial Public Class MasterReq
                                 New System.IO.StreamReader(sPath, System.Text.Encoding.UTF8)
 
                             Try
-                                ' DeleteTblAll runs before BeginTransaction, so the rollback
-                                ' below cannot bring the deleted rows back.
+                                ' The delete is made in the transaction of the first
+                                ' batch, so rolling that batch back restores the rows.
+                                DataAccess.GetInstance.BeginTransaction()
                                 delfg = DeleteTblAll(sTable)
 
                                 If (delfg = True) Then
@@ -147,7 +148,6 @@ Partial Public Class MasterReq
                                     If (fl.Length > 0) Then
                                         Dim dacc As DataAccess = DataAccess.GetInstance
 
-                                        dacc.BeginTransaction()
                                         Try
                                             Dim ins_cnt As Long = 0
                                             Dim blnIteam_Chk As Boolean
@@ -228,10 +228,10 @@ Partial Public Class MasterReq
                                                 ins_cnt += 1
                                             End While
 
-                                            ' A column-count mismatch does not throw, so the
-                                            ' rows read before it are committed after the whole
-                                            ' table was deleted.
-                                            dacc.Commit()
+                                            ' A column-count mismatch rolls back the open batch,
+                                            ' so a mismatch in the first batch keeps the old
+                                            ' rows. Earlier batches stay committed.
+                                            If errfg Then dacc.Rollback() Else dacc.Commit()
                                         Catch ex As Exception
                                             Utility.WriteErrLog.WriteErrLog(ex, False)
                                             dacc.Rollback()
@@ -241,9 +241,11 @@ Partial Public Class MasterReq
                                         End Try
                                     Else
                                         nullfg = True
+                                        DataAccess.GetInstance.Commit()
                                     End If
                                 End If
                             Catch ex As Exception
+                                DataAccess.GetInstance.Rollback()
                                 _ReturnCD = IF_ERROR_01
                                 _ErrorInfo = sTable & ":" & ex.Message
                                 Dim newExp = New Exception(sTable & ":" & ex.Message, ex)
@@ -260,6 +262,8 @@ Partial Public Class MasterReq
                             Dim srcsv As System.IO.StreamReader =
                                 New System.IO.StreamReader(sPath, System.Text.Encoding.UTF8)
                             Try
+                                ' A full download deletes in the transaction of the first batch.
+                                DataAccess.GetInstance.BeginTransaction()
                                 If DownloadType = "A" Then
                                     delfg = DeleteTblAll(sTable)
                                 Else
@@ -272,7 +276,6 @@ Partial Public Class MasterReq
                                     'DBに書き込む
                                     Dim dacc As DataAccess = DataAccess.GetInstance
 
-                                    dacc.BeginTransaction()
                                     Try
                                         Dim ins_cnt As Long = 0
                                         Dim blnIteam_Chk As Boolean
@@ -363,7 +366,7 @@ Partial Public Class MasterReq
                                             ins_cnt += 1
                                         End While
 
-                                        dacc.Commit()
+                                        If errfg And DownloadType = "A" Then dacc.Rollback() Else dacc.Commit()
                                     Catch ex As Exception
                                         Utility.WriteErrLog.WriteErrLog(ex, False)
                                         dacc.Rollback()
@@ -371,6 +374,7 @@ Partial Public Class MasterReq
                                     End Try
                                 End If
                             Catch ex As Exception
+                                DataAccess.GetInstance.Rollback()
                                 _ReturnCD = IF_ERROR_01
                                 _ErrorInfo = sTable & ":" & ex.Message
                                 Dim newExp = New Exception(sTable & ":" & ex.Message, ex)
