@@ -21,7 +21,7 @@ Public Class UsbImport
     Private Const c_USB_BaseFolder As String = "yuprir"
     Private Const c_USB_UploadFolder As String = "upload"
     Private Const c_USB_DownLoadFolder As String = "download"
-    Private Const c_USB_BasePassword As String = "YUPRIR01"
+    Private ReadOnly c_USB_BasePassword As String = SystemContext.UsbPassword
 
 #End Region
 

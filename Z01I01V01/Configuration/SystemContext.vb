@@ -71,6 +71,13 @@ Namespace Configuration
             End Get
         End Property
 
+        ''' <summary>媒体経由で受け取るパッケージのパスワード</summary>
+        Public Shared ReadOnly Property UsbPassword As String
+            Get
+                Return Setting("UsbPassword", String.Empty)
+            End Get
+        End Property
+
         Public Shared ReadOnly Property SysInfo As SystemInfo
             Get
                 If s_SysInfo Is Nothing Then
